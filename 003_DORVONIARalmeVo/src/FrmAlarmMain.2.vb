@@ -1,0 +1,4 @@
+Partial Public Class FrmAlarmMain
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,861 @@
+Option Strict Off
+Option Explicit On
+
+Imports B310CTRL
+
+
+Partial Module Module1
+
+    ''' <summary>
+    ''' TestAlarm passes this value, 32, as the loop index when it posts a hardware-module
+    ''' alarm. The loop scan itself only covers indexes 0 to 31, so module alarms are filed
+    ''' under an index that no loop uses.
+    ''' </summary>
+    Public Const TOKEN_ADJUST_PRIVILEGES As Int32 = 32
+    Public Const KEY_NOTIFY As Int32 = 16
+
+    '---------------------------------------------------------------------------------------
+    ' Procedure : TestAlarm
+    ' DateTime  : 2/21/2003 09:24
+    ' Purpose   : Test all alarm variables trough boolean statements
+    '             When a condition is hit, we wait by increasing
+    '             if and when the delay is reached, the right
+    '             actions are taken.
+    '---------------------------------------------------------------------------------------
+    '
+    Public Sub TestAlarm(ByVal iunit As Integer)
+        ' Each call scans one unit. Per-loop counters are kept in gAlmActive between calls, so
+        ' TestAlarm must be called repeatedly for them to advance. Each alarm type (comm,
+        ' absolute high, absolute low, deviation high, deviation low) has its own state
+        ' counter. An out-of-limit scan raises the counter by one, up to 2. At 2 the alarm is
+        ' posted to the file and the counter jumps to 16. One in-limit scan resets the counter
+        ' to 0 and clears the flag. The audible output is decided once for the whole unit,
+        ' after all loops.
+        Dim sAlmMsg As String
+        Dim ABhSpoint As Double
+        Dim ABlSpoint As Double
+        Dim DvHilimit As Double
+        Dim DvLolimit As Double
+        Dim ABHiAud As Boolean
+        Dim AHiAud As Boolean
+        Dim iLpIdx As Integer
+        Dim sName As String
+        Dim lSpt As Double
+        Dim lCurrVal As Double
+        Dim lDevAd As Double
+        Dim bAbs As Boolean
+        Dim bDev As Boolean
+        Dim bActPt As Boolean
+        Dim ModLoop As Integer
+
+        Dim Plckdirmask As Integer
+        Dim isOK As Boolean
+
+        Dim lrc As Boolean
+
+        ' 255 is only a starting value; iLpIdx is set to 0 before the loop scan begins.
+        iLpIdx = 255
+        lSpt = 0
+        lCurrVal = 0
+        lDevAd = 0
+        ' bActPt stays True (audible off) unless at least one loop in this scan asks for
+        ' sound. A single loop turning it False is enough to switch the unit's audible alarm
+        ' on below.
+        bActPt = True
+
+        '---------------------------------------------------------------------------------------
+
+        Try
+            ' Without hardware nothing else runs: no module check, no loop alarms, no change
+            ' to the audible output and no ProcessShutDn calls.
+            If bHasHdw = False Then
+                Exit Sub
+            End If
+
+            ' Each unit has eight hardware modules. A module reporting active has its alarm
+            ' and acknowledgement flags cleared. A module that was active last scan and is
+            ' inactive now posts one file alarm on that transition. Because gHdwModuleActive
+            ' is then False, later scans of a still-inactive module post nothing more until it
+            ' becomes active again.
+            For ModLoop = 0 To 7
+                If (objController(iunit).HdwModules(ModLoop).Active = True) Then
+                    gHdwModuleActive(iunit, ModLoop) = True
+                    gHdwModuleAlarm(iunit, ModLoop) = False
+                    gHdwModuleAlmAck(iunit, ModLoop) = False
+                Else
+                    If (gHdwModuleActive(iunit, ModLoop) = True) Then
+                        gHdwModuleActive(iunit, ModLoop) = False
+                        gHdwModuleAlarm(iunit, ModLoop) = True
+                        ' The message is the module's own name followed by " not Active.", so
+                        ' modules with identical names give identical alarm texts.
+                        SetNewFileAlarm(iunit, (TOKEN_ADJUST_PRIVILEGES), objController(iunit).HdwModules(ModLoop).ModuleName & " not Active.")
+                    End If
+                End If
+            Next
+            ' An inactive controller skips the loop alarms, the audible output and
+            ' ProcessShutDn, although the module checks above have already run.
+            If objController(iunit).Active = True Then
+                iLpIdx = 0
+                While iLpIdx < 32      ' must be less than Max # of loops
+                    ' These two flags are cleared for every index, active or not. After the
+                    ' scan they therefore reflect only conditions seen in this scan, while the
+                    ' state counters carry history between scans.
+                    gAlmActive(iunit, iLpIdx).UnAckAlarm = False
+                    gAlmActive(iunit, iLpIdx).AudAlarm = False
+
+
+                    ' Inactive loops keep whatever state counters and alarm flags they already
+                    ' had; only their UnAckAlarm and AudAlarm were cleared above.
+                    If goLoops(iunit, iLpIdx).Active = True Then
+
+                        ' Get alarm settings for this loop
+                        sName = goLoops(iunit, iLpIdx).LpName
+
+                        ABhSpoint = goLoops(iunit, iLpIdx).ABSHighLimit
+                        ABlSpoint = goLoops(iunit, iLpIdx).ABSLowLimit
+
+                        bAbs = goLoops(iunit, iLpIdx).ABSEnable
+                        ABHiAud = goLoops(iunit, iLpIdx).ABSAudible
+
+                        DvHilimit = goLoops(iunit, iLpIdx).DEVHighLimit
+                        DvLolimit = goLoops(iunit, iLpIdx).DEVLowLimit
+
+                        bDev = goLoops(iunit, iLpIdx).DEVEnable
+                        AHiAud = goLoops(iunit, iLpIdx).DEVAudible
+
+
+                        ' Get setpoint and value for this loop
+                        lSpt = goLoops(iunit, iLpIdx).SetPoint
+                        lCurrVal = goLoops(iunit, iLpIdx).CurrValue
+
+                        ' Only loops of type lpGSE get a serial comm check. For every other
+                        ' loop type the comm state and CommFail are reset on each scan. A True
+                        ' SerialDriverStatus is treated as the fault condition.
+                        If goLoops(iunit, iLpIdx).LoopType = clsB310Loop.LpType.lpGSE Then
+                            If goLoops(iunit, iLpIdx).SerialDriverStatus Then
+                                ' Test for serial signal loss. 
+                                ' State 1: Possible signal loss due to corrupted packet.
+                                ' State 2: Loss of signal from serial device.
+
+                                If gAlmActive(iunit, iLpIdx).CommState < 2 Then
+                                    ' Counting stops at 2, so this step never raises the state
+                                    ' to 16; only the posting branch sets that value.
+                                    gAlmActive(iunit, iLpIdx).CommState += 1
+                                End If
+
+                                If gAlmActive(iunit, iLpIdx).CommState >= 2 Then
+                                    ' And binds tighter than Or, so this reads (state < 16) Or
+                                    ' (state > 16 And RePostCount > 300). Trace: on the first
+                                    ' faulty scan the state goes 0 to 1 and nothing is posted.
+                                    ' On the second it goes 1 to 2, the alarm is posted and
+                                    ' the state is set to 16. On the third the state stays 16,
+                                    ' neither test holds, and the Else branch keeps the alarm
+                                    ' unacknowledged and audible without posting it again.
+                                    If gAlmActive(iunit, iLpIdx).CommState < 16 Or gAlmActive(iunit, iLpIdx).CommState > 16 And gAlmActive(iunit, iLpIdx).RePostCount > 300 Then
+                                        ' Update state
+                                        gAlmActive(iunit, iLpIdx).CommState = 16
+                                        gAlmActive(iunit, iLpIdx).RePostCount = 0
+
+                                        ' Set alarm
+                                        sAlmMsg = RM.Rs("ACM")
+                                        ' The comm alarm always sounds; no per-loop audible
+                                        ' setting is consulted for it.
+                                        SetNewFileAlarm(iunit, iLpIdx, sAlmMsg)
+
+                                        ' CommFail stays True until a scan sees the serial
+                                        ' status as OK or the loop is no longer of type lpGSE.
+                                        gAlmActive(iunit, iLpIdx).CommFail = True
+                                        gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+
+                                        bActPt = False
+                                        gAlmActive(iunit, iLpIdx).AudAlarm = True
+
+                                    Else
+                                        If gAlmActive(iunit, iLpIdx).CommState > 16 Then
+                                            ' RePostCount is a single counter per loop, shared
+                                            ' by all of that loop's alarm types. Posting any one
+                                            ' of them resets it to 0.
+                                            gAlmActive(iunit, iLpIdx).RePostCount += 1
+                                        Else
+                                            gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+
+                                            bActPt = False
+                                            gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                        End If
+                                    End If
+                                End If
+                            Else
+                                ' Serial status OK.
+                                gAlmActive(iunit, iLpIdx).CommState = 0
+                                gAlmActive(iunit, iLpIdx).CommFail = False
+                            End If
+                        Else
+                            ' Reset signal loss state for non-SS inputs.
+                            gAlmActive(iunit, iLpIdx).CommState = 0
+                            gAlmActive(iunit, iLpIdx).CommFail = False
+                        End If
+
+                        ' Absolute Alarms
+                        ' Test for absolute high alarm
+                        If bAbs = True Then
+                            ' The comparison is strict, so a value exactly equal to
+                            ' ABSHighLimit does not count. Example with a limit of 40.0: a
+                            ' value of 40.0 resets the counter, while 40.1 on two consecutive
+                            ' scans posts the alarm.
+                            If lCurrVal > ABhSpoint Then
+                                If gAlmActive(iunit, iLpIdx).ABHiState < 2 Then
+                                    gAlmActive(iunit, iLpIdx).ABHiState += 1
+                                End If
+                                If gAlmActive(iunit, iLpIdx).ABHiState >= 2 Then
+                                    ' Same posting rule as the comm check, but with the
+                                    ' ABHiState counter and the absolute-high message.
+                                    If gAlmActive(iunit, iLpIdx).ABHiState < 16 Or gAlmActive(iunit, iLpIdx).ABHiState > 16 And gAlmActive(iunit, iLpIdx).RePostCount > 300 Then
+                                        ' Update state
+                                        gAlmActive(iunit, iLpIdx).ABHiState = 16
+                                        gAlmActive(iunit, iLpIdx).RePostCount = 0
+
+                                        ' Set alarm
+                                        sAlmMsg = RM.Rs("AAH")
+                                        SetNewFileAlarm(iunit, iLpIdx, sAlmMsg)
+
+                                        gAlmActive(iunit, iLpIdx).ABSHigh = True
+                                        gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                        ' ABSAudible only decides whether this alarm sounds;
+                                        ' the alarm is flagged unacknowledged either way.
+                                        If ABHiAud = True Then
+                                            bActPt = False
+                                            gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                        End If
+                                    Else
+                                        ' A standing alarm at state 16 lands in the inner Else
+                                        ' branch on every scan. That branch keeps re-asserting
+                                        ' UnAckAlarm, which was cleared at the top of the
+                                        ' scan.
+                                        If gAlmActive(iunit, iLpIdx).ABHiState > 16 Then
+                                            gAlmActive(iunit, iLpIdx).RePostCount += 1
+                                        Else
+                                            gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                            If ABHiAud = True Then
+                                                bActPt = False
+                                                gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                            End If
+                                        End If
+                                    End If
+                                End If
+                            Else
+                                ' A single in-limit scan clears both the state and the alarm
+                                ' flag; there is no count-down on recovery.
+                                gAlmActive(iunit, iLpIdx).ABHiState = 0      ' Clear state
+                                gAlmActive(iunit, iLpIdx).ABSHigh = False    ' Clear alarm
+                            End If
+                        Else
+                            ' Turning off ABSEnable clears any standing absolute high alarm on
+                            ' the next scan.
+                            gAlmActive(iunit, iLpIdx).ABHiState = 0      ' Clear state
+                            gAlmActive(iunit, iLpIdx).ABSHigh = False    ' Clear alarm
+                        End If
+
+                        ' Test for absolute low alarm
+                        If bAbs = True Then
+                            ' Mirrors the high test, using a strict less-than against
+                            ' ABSLowLimit and its own ABLoState counter.
+                            If lCurrVal < ABlSpoint Then
+                                If gAlmActive(iunit, iLpIdx).ABLoState < 2 Then
+                                    gAlmActive(iunit, iLpIdx).ABLoState += 1
+                                End If
+                                If gAlmActive(iunit, iLpIdx).ABLoState >= 2 Then
+                                    If gAlmActive(iunit, iLpIdx).ABLoState < 16 Or gAlmActive(iunit, iLpIdx).ABLoState > 16 And gAlmActive(iunit, iLpIdx).RePostCount > 300 Then
+                                        ' Update state
+                                        gAlmActive(iunit, iLpIdx).ABLoState = 16
+                                        gAlmActive(iunit, iLpIdx).RePostCount = 0
+
+                                        ' Set alarm
+                                        sAlmMsg = RM.Rs("AAL")
+                                        SetNewFileAlarm(iunit, iLpIdx, sAlmMsg)
+
+                                        gAlmActive(iunit, iLpIdx).ABSLow = True
+                                        gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                        ' The absolute low alarm's sound follows the same
+                                        ' ABSAudible setting as the absolute high alarm.
+                                        If (ABHiAud = True) Then
+                                            bActPt = False
+                                            gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                        End If
+                                    Else
+                                        If gAlmActive(iunit, iLpIdx).ABLoState > 16 Then
+                                            gAlmActive(iunit, iLpIdx).RePostCount += 1
+                                        Else
+                                            gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                            If (ABHiAud = True) Then
+                                                bActPt = False
+                                                gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                            End If
+                                        End If
+                                    End If
+                                End If
+                            Else
+                                gAlmActive(iunit, iLpIdx).ABLoState = 0    ' Clear state
+                                gAlmActive(iunit, iLpIdx).ABSLow = False   ' Clear alarm
+                            End If
+                        Else
+                            gAlmActive(iunit, iLpIdx).ABLoState = 0    ' Clear state
+                            gAlmActive(iunit, iLpIdx).ABSLow = False   ' Clear alarm
+                        End If
+
+                        ' Deviation Alarms
+                        ' Do we want Deviation percent of Absolute alarms?
+                        If lCurrVal >= lSpt Then
+                            ' At or above setpoint the loop cannot be low, so the
+                            ' low-deviation state is cleared before the high test. Exactly at
+                            ' setpoint the deviation is 0, and this branch is the one taken.
+                            gAlmActive(iunit, iLpIdx).DvLoState = 0
+                            gAlmActive(iunit, iLpIdx).DEVLow = False
+                            ' lDevAd is a positive distance above setpoint, so DEVHighLimit
+                            ' acts as a margin rather than a process value. Example: setpoint
+                            ' 37.0, value 37.8, limit 0.5 gives a deviation of 0.8, which
+                            ' exceeds 0.5, so the counter advances. A value of 37.4 gives 0.4
+                            ' and clears the counter.
+                            lDevAd = lCurrVal - lSpt
+                            If bDev = True Then
+                                ' Test for deviation high alarm
+                                If lDevAd > DvHilimit Then
+                                    If gAlmActive(iunit, iLpIdx).DvHiState < 2 Then
+                                        gAlmActive(iunit, iLpIdx).DvHiState += 1
+                                    End If
+                                    If gAlmActive(iunit, iLpIdx).DvHiState >= 2 Then
+                                        ' Same posting rule as the absolute alarms, applied to
+                                        ' DvHiState.
+                                        If gAlmActive(iunit, iLpIdx).DvHiState < 16 Or gAlmActive(iunit, iLpIdx).DvHiState > 16 And gAlmActive(iunit, iLpIdx).RePostCount > 300 Then
+                                            ' Update state
+                                            gAlmActive(iunit, iLpIdx).DvHiState = 16
+                                            gAlmActive(iunit, iLpIdx).RePostCount = 0
+
+                                            ' Set alarm
+                                            sAlmMsg = RM.Rs("ADH")
+                                            SetNewFileAlarm(iunit, iLpIdx, sAlmMsg)
+
+                                            gAlmActive(iunit, iLpIdx).DEVHigh = True
+                                            gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                            ' DEVAudible governs the sound of the deviation
+                                            ' alarms in both directions.
+                                            If AHiAud = True Then
+                                                bActPt = False
+                                                gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                            End If
+                                        Else
+                                            If gAlmActive(iunit, iLpIdx).DvHiState > 16 Then
+                                                gAlmActive(iunit, iLpIdx).RePostCount += 1
+                                            Else
+                                                gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                                If AHiAud = True Then
+                                                    bActPt = False
+                                                    gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                                End If
+                                            End If
+                                        End If
+                                    End If
+                                Else
+                                    gAlmActive(iunit, iLpIdx).DvHiState = 0    ' Clear state
+                                    gAlmActive(iunit, iLpIdx).DEVHigh = False  ' Clear alarm
+                                End If
+                            Else
+                                ' With deviation alarms disabled, this direction's state and
+                                ' flag are cleared on every scan.
+                                gAlmActive(iunit, iLpIdx).DvHiState = 0    ' Clear state
+                                gAlmActive(iunit, iLpIdx).DEVHigh = False  ' Clear alarm
+                            End If
+                        End If
+                        ' This test excludes the branch above, so each scan evaluates exactly
+                        ' one deviation direction and clears the other.
+                        If lSpt > lCurrVal Then
+                            gAlmActive(iunit, iLpIdx).DvHiState = 0
+                            gAlmActive(iunit, iLpIdx).DEVHigh = False
+                            ' This is the distance below setpoint, again positive, so
+                            ' DEVLowLimit is also compared as a positive margin. Example:
+                            ' setpoint 7.00, value 6.80, limit 0.10 gives 0.20, which exceeds
+                            ' the limit.
+                            lDevAd = lSpt - lCurrVal
+                            ' Test for deviation low alarm
+                            If bDev = True Then
+                                If lDevAd > DvLolimit Then
+                                    If gAlmActive(iunit, iLpIdx).DvLoState < 2 Then
+                                        gAlmActive(iunit, iLpIdx).DvLoState += 1
+                                    End If
+                                    If gAlmActive(iunit, iLpIdx).DvLoState >= 2 Then
+                                        ' Same posting rule, applied to DvLoState.
+                                        If gAlmActive(iunit, iLpIdx).DvLoState < 16 Or gAlmActive(iunit, iLpIdx).DvLoState > 16 And gAlmActive(iunit, iLpIdx).RePostCount > 300 Then
+                                            ' Update state
+                                            gAlmActive(iunit, iLpIdx).DvLoState = 16
+                                            gAlmActive(iunit, iLpIdx).RePostCount = 0
+
+                                            ' Set alarm
+                                            sAlmMsg = RM.Rs("ADL")
+                                            SetNewFileAlarm(iunit, iLpIdx, sAlmMsg)
+
+                                            gAlmActive(iunit, iLpIdx).DEVLow = True
+                                            gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                            If AHiAud = True Then
+                                                bActPt = False
+                                                gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                            End If
+                                        Else
+                                            If gAlmActive(iunit, iLpIdx).DvLoState > 16 Then
+                                                gAlmActive(iunit, iLpIdx).RePostCount += 1
+                                            Else
+                                                gAlmActive(iunit, iLpIdx).UnAckAlarm = True
+                                                If AHiAud = True Then
+                                                    bActPt = False
+                                                    gAlmActive(iunit, iLpIdx).AudAlarm = True
+                                                End If
+                                            End If
+                                        End If
+                                    End If
+                                Else
+                                    gAlmActive(iunit, iLpIdx).DvLoState = 0    ' Clear state
+                                    gAlmActive(iunit, iLpIdx).DEVLow = False   ' Clear alarm
+                                End If
+                            Else
+                                gAlmActive(iunit, iLpIdx).DvLoState = 0    ' Clear state
+                                gAlmActive(iunit, iLpIdx).DEVLow = False   ' Clear alarm
+                            End If
+                        End If
+                        ' The shared repost counter is reset only once the loop has no
+                        ' standing alarm of any type.
+                        If gAlmActive(iunit, iLpIdx).ABSHigh = False And gAlmActive(iunit, iLpIdx).ABSLow = False And gAlmActive(iunit, iLpIdx).DEVHigh = False And gAlmActive(iunit, iLpIdx).DEVLow = False And gAlmActive(iunit, iLpIdx).CommFail = False Then
+                            gAlmActive(iunit, iLpIdx).RePostCount = 0
+                        End If
+
+                    End If  ' Active = True
+                    iLpIdx += 1
+                End While
+
+                ' Handle Alarms
+
+                If AlmOverride = -1 Then   ' Force alarms to OFF
+                    ' An AlmOverride of -1 forces audible off and 1 forces it on, whatever the
+                    ' scan found. Any other value lets bActPt decide. The controller's
+                    ' AudibleAlarm property and, on New510 units, the digital output are
+                    ' always set together.
+                    objController(iunit).AudibleAlarm = 0
+
+                    If (objController(iunit).New510) Then
+                        ' The output level is inverted relative to AudibleAlarm: 1 is written
+                        ' with audible off and 0 with audible on, in every branch. The
+                        ' direction is set before each write, and the return values are not
+                        ' checked.
+                        lrc = SusiIOSetDirection(1, 0, Plckdirmask)
+                        lrc = SusiIOWriteEx(1, 1)
+                    End If
+
+                ElseIf AlmOverride = 1 Then   ' Force alarms to ON
+                    objController(iunit).AudibleAlarm = 1
+
+                    If (objController(iunit).New510) Then
+                        lrc = SusiIOSetDirection(1, 0, Plckdirmask)
+                        lrc = SusiIOWriteEx(1, 0)
+                    End If
+
+                Else
+                    ' bActPt is still True only when no loop asked for sound during this scan.
+                    If bActPt = True Then
+                        'Audible alarm off...
+                        objController(iunit).AudibleAlarm = 0
+
+                        If (objController(iunit).New510) Then
+                            isOK = SusiIOSetDirection(1, 0, Plckdirmask)
+                            isOK = SusiIOWriteEx(1, 1)
+                        End If
+
+                    Else ' Audible Alarm
+                        'Audible alarm on...
+                        objController(iunit).AudibleAlarm = 1
+
+                        If (objController(iunit).New510) Then
+                            isOK = SusiIOSetDirection(1, 0, Plckdirmask)
+                            isOK = SusiIOWriteEx(1, 0)
+                        End If
+                    End If
+                End If
+                ' ProcessShutDn runs for all 32 indexes, including inactive loops, and only
+                ' after the audible output has been set.
+                iLpIdx = 0
+                While iLpIdx < 32
+                    ProcessShutDn(iunit, iLpIdx)
+                    iLpIdx += 1
+                End While
+
+            End If
+        Catch ex As Exception
+            ' An exception ends this unit's scan early, so the audible output and the shutdown
+            ' processing may not be reached. The error is shown in a modal box and, when a
+            ' logger exists, also written to the event log.
+            MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-TestAlarm")
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns True when Dir finds a match for sPath. Because Dir takes a pattern, a path
+    ''' containing wildcards returns True if any file matches. The call also restarts any Dir
+    ''' enumeration in progress elsewhere. An exception shows the error and returns False.
+    ''' </summary>
+    Public Function DoesFileExist(ByVal sPath As String) As Boolean
+        DoesFileExist = False
+        Try
+
+            If Dir(sPath) = "" Then
+                Exit Function
+            Else
+                DoesFileExist = True
+            End If
+
+        Catch ex As Exception
+            MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-DoesFileExist")
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns True only when Kill completes. A missing or locked file raises, which shows the
+    ''' error and returns False. Kill also accepts wildcards and then deletes every matching
+    ''' file.
+    ''' </summary>
+    Public Function DeleteFile(ByVal sPath As String) As Boolean
+        DeleteFile = False
+        Try
+
+            Kill(sPath)
+            DeleteFile = True
+        Catch ex As Exception
+            MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-DeleteFile")
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Copies the file, then flushes the destination. Returns True only if both steps finish
+    ''' without throwing, so a failure in the flush returns False even though the copy already
+    ''' exists.
+    ''' </summary>
+    Public Function myFileCopy(ByVal sPath As String, ByVal sDest As String) As Boolean
+        myFileCopy = False
+        Try
+
+            FileCopy(sPath, sDest)
+            FlushFileToDisk(sDest)
+            myFileCopy = True
+        Catch ex As Exception
+            MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-myFileCopy")
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Cuts one loop's section out of a unit's text. Loop numbers below 10 get a leading zero,
+    ''' so loop 3 searches for "[03]" and loop 12 for "[12]". The section ends just before the
+    ''' next "[" after the tag, so a section with no later "[" counts as not found. On failure a
+    ''' message box appears and "" is returned.
+    ''' </summary>
+    Public Function GetLoopSection(ByVal sUnitSection As String, ByVal iLoop As Integer) As String
+        Dim iStart As Integer
+        Dim sLoopString As String
+        Dim iLoopLine As Integer
+        Dim sLoopSection As String = ""
+
+        'sUnitSection - The Unit Section string we want to search.
+        'sLoopString - The Loop Start that we are looking for. The one we are currently on...
+
+        Try
+
+            ' What loop are we on?
+            If iLoop > 9 Then
+                'We know that the string will look like "[10]" or "[21]"...
+                sLoopString = "[" & CStr(iLoop) & "]"
+            Else
+                'We need to add a 0 in front...
+                sLoopString = "[0" & CStr(iLoop) & "]"
+            End If
+
+            ' Where does the Loop Section start?
+            iStart = InStr(sUnitSection, sLoopString)
+
+            ' Make sure it is not 0...
+            If iStart = 0 Then
+                'We should have found something... Send an error Message
+                MsgBox("Invalid Filename!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR - Loop Section Not Found")
+                Exit Function
+            End If
+
+            ' Now what would be the start of another Loop Section...
+            sLoopString = "["
+
+            ' Where does the next Loop Section start?
+            iLoopLine = InStr(iStart + 1, sUnitSection, sLoopString)
+
+            ' Make sure it is not 0...
+            If iLoopLine = 0 Then
+                'We should have found something... Send an error Message
+                MsgBox("Invalid Filename!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR - Loop Section Not Found")
+                Exit Function
+            End If
+
+            ' we will now have our Loop Section string.
+            sLoopSection = Mid(sUnitSection, iStart, (iLoopLine - iStart))
+
+            ' strip the Loop bit.
+            sLoopSection = Mid(sLoopSection, 7)
+        Catch ex As Exception
+            MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-GetLoopSection")
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+        End Try
+        ' Example: a tag at position 10 with the next "[" at 40 gives 30 characters starting
+        ' at the tag. Dropping the first six (the four-character tag and the two characters
+        ' after it) leaves 24. Because Return sits outside the Try, an exception returns
+        ' whatever had been assigned so far, normally "".
+        Return sLoopSection
+    End Function
+
+    ''' <summary>
+    ''' Pushes the unit's settings from UnitIni to its controller object. The GSE scale
+    ''' interface starts with 2 when gSBCType equals the single board string tested, and with 4
+    ''' otherwise. Unlike the other routines here, errors are only logged, never shown.
+    ''' </summary>
+    Public Sub SendUnitIniToDLL(ByVal iUnit As Integer)
+        Try
+
+            objController(iUnit).MainVersion = VERSION
+            objController(iUnit).UnitName = UnitIni(iUnit).UnitName
+
+            If gSBCType = "PCM-9562" Then
+                objController(iUnit).StartGSEScaleIF(2)
+            Else
+                objController(iUnit).StartGSEScaleIF(4)
+            End If
+
+            ' Send rate control info
+            objController(iUnit).MixTotalFlow = UnitIni(iUnit).MixFlow
+            objController(iUnit).GasMixMode = UnitIni(iUnit).GasMixMode
+            objController(iUnit).GasMixCycleTime = UnitIni(iUnit).GasMixCycleTime
+            objController(iUnit).GasMixOffTime = UnitIni(iUnit).GasMixOffTime
+
+            objController(iUnit).ControllerMode = UnitIni(iUnit).ControlMode
+
+            ' An OITLocked of 0 maps to False; every other number maps to True.
+            If UnitIni(iUnit).OITLocked = 0 Then
+                objController(iUnit).OITLocked = False
+            Else
+                objController(iUnit).OITLocked = True
+            End If
+
+            ' SetBioCmd runs last, after every property above has been assigned. An exception
+            ' in any earlier step skips it along with all later assignments.
+            SetBioCmd(iUnit)
+
+        Catch ex As Exception
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Rewrites one "key=value" line inside one loop section of the unit's CFG file. The whole
+    ''' file is read and split into the text before the loop section, the loop section and the
+    ''' text after it. The value is replaced, the parts are rejoined, and the file is written
+    ''' back with Flush passed on to WriteTextFile. If the loop tag, the following "[", the key
+    ''' or its "=" is missing, the routine returns without writing and without a message.
+    ''' </summary>
+    Public Sub SaveDBValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String, ByVal sValue As String, ByVal Flush As Boolean)
+
+        Dim iSectionLineStart As Long
+        Dim iSectionLineEnd As Long
+        Dim iSectionStart As Long
+        Dim iSectionEnd As Long
+        Dim iLoopLineEnd As Long
+
+        Dim sFileLocn As String
+        Dim sLoopString As String
+        Dim sLoopLineEnd As String
+
+        Dim sFile(10) As String
+
+        sLoopLineEnd = vbNewLine
+
+        Try
+            ' We can't update the .ini file here as we do not know which .ini, we
+            ' will do this in the SlowUpdate sub of CMain (where we already know
+            ' the Unit for the Setpoint we are changing)
+
+            If Not (EvLogger Is Nothing) Then
+                ' The value is logged before anything is checked, so the log shows the attempt
+                ' even when nothing is written.
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgProcessFlow, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, "SaveDBValue - " & sSection & " " & sValue & ".")
+            End If
+
+            ' Get access to the Unit .CFG file
+            sFileLocn = "D:\Active\CONTROL" & CStr(iUnit) & ".CFG"
+
+
+            ' Extract the Working File
+            sFile(0) = ReadTextFile(sFileLocn)
+
+            ' We now have the Working File in a string.
+
+            If iLoop > 9 Then
+                'We know that the string will look like "[10]" or "[21]"...
+                sLoopString = "[" & CStr(iLoop) & "]"
+            Else
+                'We need to add a 0 in front...
+                sLoopString = "[0" & CStr(iLoop) & "]"
+            End If
+
+            ' The loop section's end marker is the next "[" after the tag, which is the next
+            ' section header.
+            sLoopLineEnd = "["
+
+            ' Where does this Loop section start?
+            iSectionLineStart = InStr(1, sFile(0), sLoopString, vbTextCompare)
+
+            ' The tag search ignores case and takes the first occurrence anywhere in the file.
+            If iSectionLineStart > 0 Then
+                ' Now, where does this Loop Section end?
+                iLoopLineEnd = InStr(iSectionLineStart + 1, sFile(0), sLoopLineEnd, vbTextCompare)
+
+                ' Make sure it is not 0 or less than the Start...
+                If iLoopLineEnd <= iSectionLineStart Then
+                    Exit Sub
+                End If
+
+                ' Set the Loop Section.
+                sFile(10) = Mid(sFile(0), iSectionLineStart, iLoopLineEnd - iSectionLineStart)
+
+                ' Now get everything before this Loop Section...
+                sFile(1) = Mid(sFile(0), 1, iSectionLineStart - 1)
+
+                ' Now get everything after the Loop Section...
+                sFile(6) = Mid(sFile(0), iLoopLineEnd)
+
+                'Get the Loop Value...
+                sLoopLineEnd = vbNewLine
+
+                ' Now where does the Section Start and End...
+                iSectionStart = InStr(1, sFile(10), sSection, vbTextCompare)
+
+                'Make sure ti is greater than 0...
+                If iSectionStart > 0 Then
+                    ' Where does it end?
+                    iSectionEnd = InStr(iSectionStart, sFile(10), "=", vbTextCompare)
+
+                    ' Make sure we are not before the Start of this Section or not = to it...
+                    If iSectionEnd <= iSectionStart Then
+                        ' The key search takes the first occurrence within the loop section
+                        ' and ignores case. A key whose text also appears earlier in the
+                        ' section, inside another key's name or value, is matched at that
+                        ' earlier spot.
+                        Exit Sub
+                    End If
+
+                    ' Where does the Line end?
+                    iSectionLineEnd = InStr(iSectionEnd + 1, sFile(10), sLoopLineEnd, vbTextCompare)
+
+                    'Make sure we are not before the Start of this Loop...
+                    If iLoopLineEnd <= iSectionEnd Then
+                        Exit Sub
+                    End If
+
+                    ' sFile(2) runs through the "=", and sFile(4) starts at the line break, so
+                    ' only the characters between them are replaced and the break is kept.
+                    ' Example: a line "SP=37.0" followed by a break, with sSection "SP" and
+                    ' sValue "38.5", becomes "SP=38.5" followed by the same break. If no break
+                    ' follows within the section, Mid receives a start of 0 and raises, so
+                    ' nothing is written.
+                    sFile(2) = Mid(sFile(10), 1, iSectionEnd)
+                    ' sFile(3) = value to update
+                    sFile(4) = Mid(sFile(10), iSectionLineEnd)
+
+                    sFile(8) = sFile(2) & sValue & sFile(4)
+                    ' sFile(9) is the full new file text. Only the one value differs from what
+                    ' was read, and sValue is inserted as given.
+                    sFile(9) = sFile(1) & sFile(8) & sFile(6)
+
+                    ' Write the mfile back to disk.
+                    WriteTextFile(sFileLocn, sFile(9), Flush)
+
+                    ' The exit entry is logged only after a write; the early exits above log
+                    ' nothing.
+                    If Not (EvLogger Is Nothing) Then
+                        EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgProcessFlow, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, "Exit SaveDBValue")
+                    End If
+                End If
+
+            End If
+
+        Catch ex As Exception
+            MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-SaveDBValue")
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reads the unit's CFG file on every call, cuts out the loop section with GetLoopSection
+    ''' and passes it to GetString for sSection. If the section is missing, GetLoopSection has
+    ''' already shown a message, and GetString receives "". Unlike SaveDBValue, the key is
+    ''' looked up with the section's first six characters already dropped. An exception shows
+    ''' the error and returns "".
+    ''' </summary>
+    Public Function GetDBValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String) As String
+
+        ' Access the Section information thu the frame work of using the Loop Section 
+        ' Mainly to speed up the access of non-loop specific info.
+
+        ' Extract the information from the Unit Config.
+
+        Dim sFileLocn As String
+        Dim sFileValue As String
+        Dim sLoopSection As String
+
+        GetDBValue = ""
+        sFileLocn = ""
+        sFileValue = ""
+
+        Try
+
+            ' Uses the same path rule as SaveDBValue, so reads and writes for a unit always
+            ' address the same file.
+            sFileLocn = "D:\Active\CONTROL" & CStr(iUnit) & ".CFG"
+
+            ' Extract the Working File
+            sFileValue = ReadTextFile(sFileLocn)
+
+            sLoopSection = GetLoopSection(sFileValue, iLoop)
+
+            ' Now the Sections...
+
+            ' Get the Loop Section status
+            GetDBValue = GetString(sLoopSection, sSection)
+
+        Catch ex As Exception
+            MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-GetDBValue")
+            If Not (EvLogger Is Nothing) Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+            End If
+        End Try
+    End Function
+
+
+End Module

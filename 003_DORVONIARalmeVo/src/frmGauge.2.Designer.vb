@@ -1,0 +1,4 @@
+Partial Class frmGauge
+    Inherits System.Windows.Forms.Form
+
+End Class

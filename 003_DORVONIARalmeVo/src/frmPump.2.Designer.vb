@@ -1,0 +1,5 @@
+Partial Class frmPump
+    Inherits System.Windows.Forms.Form
+
+
+End Class

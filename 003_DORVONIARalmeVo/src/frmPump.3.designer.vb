@@ -1,0 +1,4 @@
+Partial Class frmPump
+    Inherits System.Windows.Forms.Form
+
+End Class

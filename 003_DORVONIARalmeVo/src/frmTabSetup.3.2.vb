@@ -1,0 +1,11 @@
+Imports System.Math
+Imports System.Data.OleDb
+Imports System.Drawing.Color
+
+Partial Public Class frmTabSetup
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+End Class
