@@ -270,9 +270,9 @@ Module Startup
         Dim bDelete As Boolean
         If sFiles.GetLength(0) > 0 Then
             For iCount = 0 To sFiles.GetUpperBound(0)
-                ' sSourcePath must end in a backslash and prefix every returned path. For example,
-                ' "D:\UPDATE\DRIVE_C\" (18 chars) and "D:\UPDATE\DRIVE_C\a.dll" give "a.dll".
-                sFilename = Right(sFiles(iCount), Len(sFiles(iCount)) - Len(sSourcePath))
+                ' The name is the last part of the returned path. For example,
+                ' "D:\UPDATE\DRIVE_C\a.dll" gives "a.dll".
+                sFilename = System.IO.Path.GetFileName(sFiles(iCount))
                 If UCase(sFilename) = "FENNERIO.EXE" Then
                     Dim iNum As Integer = 1
                     Dim sFileTemp As String = "FENNERIO1.EXE"
@@ -308,7 +308,7 @@ Module Startup
             For iCount = 0 To sFiles.GetUpperBound(0)
                 ' Appending a backslash keeps the trailing-backslash rule for the recursive call.
                 ' Target directories are created but never deleted.
-                sDirname = Right(sFiles(iCount), Len(sFiles(iCount)) - Len(sSourcePath)) & "\"
+                sDirname = System.IO.Path.GetFileName(sFiles(iCount)) & "\"
                 If (Not System.IO.Directory.Exists(sDestPath & sDirname)) Then
                     System.IO.Directory.CreateDirectory(sDestPath & sDirname)
                 End If

@@ -1,0 +1,113 @@
+/* Stand-in for the Win32 DLLs that the code declares (Kernel32.dll/kernel32, User32.dll/user32.dll, Advapi32.dll,
+ * Shell32.dll, ewfapi.dll (Enhanced Write Filter) and susi.dll (the board's GPIO driver)), for Mono on Linux.
+ * One library, made available under each of those names on LD_LIBRARY_PATH by stubs/env.sh. Only the functions
+ * the code calls are here. Requests to the system (shell launch, reboot, write-filter, GPIO, display, computer
+ * name, screen saver) print one line on stderr saying what was asked and answer success; the rest does the work:
+ * RtlMoveMemory copies, FlushFileBuffers syncs, GetComputerName and GetDriveTypeA look at this machine and
+ * $WINDRIVES, the private-profile calls read and write the INI file. The registry here holds no keys. */
+#include <stdio.h>
+#include <stdlib.h>
+#include <string.h>
+#include <strings.h>
+#include <unistd.h>
+#include <sys/stat.h>
+
+#define SAY(...) (fprintf(stderr, __VA_ARGS__), fputc('\n', stderr), fflush(stderr))
+static const char *s(const char *p) { return p ? p : ""; }
+
+/* kernel32 */
+int GetCurrentProcess(void) { return -1; }
+int CloseHandle(int h) { (void)h; return 1; }
+int FlushFileBuffers(int fd) { return fsync(fd) == 0; }
+void RtlMoveMemory(void *d, const void *src, long n) { memmove(d, src, (size_t)n); }
+int SetComputerName(const char *name) { SAY("SetComputerName %s", s(name)); return 1; }
+int GetComputerName(char *buf, int *size) {
+    char h[256] = "";
+    gethostname(h, sizeof h - 1);
+    if ((int)strlen(h) >= *size) return 0;
+    strcpy(buf, h); *size = (int)strlen(h); return 1;
+}
+/* "E:\" -> 1 no such drive, 3 fixed (C:, D:), 2 removable (any other letter present under $WINDRIVES) */
+int GetDriveTypeA(const char *root) {
+    char p[4096]; struct stat st; const char *w = getenv("WINDRIVES");
+    if (!root || !root[0] || !w) return 1;
+    char l = root[0] & ~32;
+    snprintf(p, sizeof p, "%s/%c", w, l);
+    if (stat(p, &st) != 0) return 1;
+    return (l == 'C' || l == 'D') ? 3 : 2;
+}
+void *GetModuleHandleW(void *name) { (void)name; return (void *)1; }
+/* Private-profile (INI) files: [section] lines and key=value lines */
+long long GetPrivateProfileStringA(const char *sec, const char *key, const char *def, char *out, long long n, const char *file) {
+    char line[1024], want[256]; int in = 0; FILE *f = fopen(s(file), "r");
+    snprintf(out, (size_t)n, "%s", s(def));
+    snprintf(want, sizeof want, "[%s]", s(sec));
+    while (f && fgets(line, sizeof line, f)) {
+        line[strcspn(line, "\r\n")] = 0;
+        if (line[0] == '[') { in = strcasecmp(line, want) == 0; continue; }
+        char *eq = strchr(line, '=');
+        if (in && eq && (size_t)(eq - line) == strlen(s(key)) && strncasecmp(line, key, eq - line) == 0) { snprintf(out, (size_t)n, "%s", eq + 1); break; }
+    }
+    if (f) fclose(f);
+    return (long long)strlen(out);
+}
+long long WritePrivateProfileStringA(const char *sec, const char *key, const char *val, const char *file) {
+    char line[1024], want[256], *text = calloc(1, 1); size_t len = 0; int in = 0, done = 0; FILE *f = fopen(s(file), "r");
+#define ADD(...) do { char t[1100]; int k = snprintf(t, sizeof t, __VA_ARGS__); text = realloc(text, len + k + 1); memcpy(text + len, t, k + 1); len += k; } while (0)
+    snprintf(want, sizeof want, "[%s]", s(sec));
+    while (f && fgets(line, sizeof line, f)) {
+        line[strcspn(line, "\r\n")] = 0;
+        char *eq = strchr(line, '=');
+        if (line[0] == '[') { if (in && !done) { ADD("%s=%s\r\n", s(key), s(val)); done = 1; } in = strcasecmp(line, want) == 0; }
+        else if (in && !done && eq && (size_t)(eq - line) == strlen(s(key)) && strncasecmp(line, key, eq - line) == 0) { ADD("%s=%s\r\n", s(key), s(val)); done = 1; continue; }
+        ADD("%s\r\n", line);
+    }
+    if (f) fclose(f);
+    if (!done) { if (!in) ADD("%s\r\n", want); ADD("%s=%s\r\n", s(key), s(val)); }
+    f = fopen(s(file), "w");
+    if (f) { fputs(text, f); fclose(f); }
+    free(text);
+    return f != NULL;
+}
+
+/* user32 */
+int ExitWindowsEx(int flags, int reason) { SAY("ExitWindowsEx flags=%d reason=%d (reboot requested)", flags, reason); return 1; }
+int SystemParametersInfo(int action, int param, int pv, int winini) { (void)pv; SAY("SystemParametersInfo action=%d param=%d flags=%d", action, param, winini); return 1; }
+/* DEVMODE: dmPelsWidth at byte 108, dmPelsHeight at 112; the display stands at 800 x 600 */
+int EnumDisplaySettings(int dev, int mode, char *dm) { (void)dev; (void)mode; *(int *)(dm + 108) = 800; *(int *)(dm + 112) = 600; return 1; }
+int ChangeDisplaySettings(char *dm, int flags) { SAY("ChangeDisplaySettings %d x %d flags=%d", *(int *)(dm + 108), *(int *)(dm + 112), flags); return 0; }
+/* The low-level mouse hook is accepted; no global mouse events reach it here. */
+void *SetWindowsHookExW(int id, void *proc, void *mod, int thread) { (void)proc; (void)mod; (void)thread; SAY("SetWindowsHookExW id=%d", id); return (void *)1; }
+int UnhookWindowsHookEx(void *hook) { (void)hook; return 1; }
+int CallNextHookEx(int id, int code, void *w, void *l) { (void)id; (void)code; (void)w; (void)l; return 0; }
+
+/* advapi32: the shutdown privilege is always granted; the registry holds no keys */
+int OpenProcessToken(int proc, int access, int *token) { (void)proc; (void)access; *token = 4; return 1; }
+int LookupPrivilegeValue(const char *sys, const char *name, int luid[2]) { (void)sys; luid[0] = strcmp(s(name), "SeShutdownPrivilege") == 0 ? 19 : 0; luid[1] = 0; return luid[0] != 0; }
+int AdjustTokenPrivileges(int token, int all, void *state, int len, int prev, int rlen) { (void)token; (void)all; (void)state; (void)len; (void)prev; (void)rlen; return 1; }
+int RegOpenKeyEx(int key, const char *sub, int opt, int mask, int *res) { (void)key; (void)sub; (void)opt; (void)mask; *res = 0; return 2; /* ERROR_FILE_NOT_FOUND */ }
+int RegCloseKey(int key) { (void)key; return 0; }
+
+/* shell32: ShellExecute answers above 32 for success */
+int ShellExecute(int wnd, const char *op, const char *file, const char *params, const char *dir, int show) {
+    (void)wnd; SAY("ShellExecute %s %s params \"%s\" in %s show=%d", s(op), s(file), s(params), s(dir), show); return 42;
+}
+
+/* ewfapi: volume names come as null-terminated UTF-16; the protected volume reports EWF_RAM, EWF_ENABLED */
+static int ewf_config[8];
+int EwfMgrOpenProtected(const unsigned short *vol) {
+    char v[64]; int i = 0;
+    for (; vol && vol[i] && i < 63; i++) v[i] = (char)vol[i];
+    v[i] = 0; SAY("EwfMgrOpenProtected %s", v); return 1;
+}
+int EwfMgrClose(int h) { SAY("EwfMgrClose %d", h); return 1; }
+int EwfMgrCommit(int h) { SAY("EwfMgrCommit %d", h); return 1; }
+int EwfMgrEnable(int h) { SAY("EwfMgrEnable %d", h); return 1; }
+int EwfMgrDisable(int h, int commit) { SAY("EwfMgrDisable %d commit=%d", h, commit); return 1; }
+void *EwfMgrGetProtectedVolumeConfig(int h) { (void)h; return ewf_config; }
+
+/* susi: the board's GPIO pins (pin 1 drives the buzzer) */
+int SusiDllInit(void) { return 1; }
+int SusiIOAvailable(void) { return 1; }
+int SusiIOSetDirection(int pin, int dir, int *mask) { SAY("SusiIOSetDirection pin=%d dir=%d", pin, dir); if (mask) *mask = dir ? (*mask | 1 << pin) : (*mask & ~(1 << pin)); return 1; }
+int SusiIOWriteEx(int pin, int out) { SAY("SusiIOWriteEx pin=%d value=%d", pin, out); return 1; }
