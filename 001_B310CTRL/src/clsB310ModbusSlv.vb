@@ -36,7 +36,7 @@ Friend Class clsB310ModbusSlv
     Private WrRegData As Integer
     Private WrRegAddr As Integer
 
-    Private Sub CalcCRC16(ByVal bArray() As Byte, ByVal Len As Integer, ByRef bResult() As Byte)
+    Friend Sub CalcCRC16(ByVal bArray() As Byte, ByVal Len As Integer, ByRef bResult() As Byte)
         Dim uchCRCHi As Byte
         Dim uchCRCLo As Byte
         Dim uIndex As Integer

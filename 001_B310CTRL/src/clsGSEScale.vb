@@ -360,7 +360,7 @@ Public Class clsGSEScale
                     objRS232.Open(mCommPort, mBaud, 8, clsRS232.DataParity.PARITY_NONE, clsRS232.DataStopBit.STOPBIT_1, 256)
                 End If
 
-                If objRS232.IsOpen Then
+                If objRS232 IsNot Nothing AndAlso objRS232.IsOpen Then
                     'Start thread             
                     mCommThrd = New Thread(AddressOf CommThread)
                     mCommThrd.Priority = ThreadPriority.AboveNormal

@@ -380,6 +380,26 @@ Public Class clsSCADAPort
     ''' <summary>
     ''' Passed only to a serial link; with a socket connection or no link the call does nothing.
     ''' </summary>
+    ''' <summary>
+    ''' Raised when a SCADA write changed a setting the application keeps (loop database, control
+    ''' INI, calibration file), so that it can store it for the given unit.
+    ''' </summary>
+    Public Event SaveDBValueRequest(ByVal Unit As Integer, ByVal LoopNum As Integer, ByVal Key As String, ByVal Value As String, ByVal Flush As Boolean)
+    Public Event SaveControlIniValueRequest(ByVal Unit As Integer, ByVal Item As String, ByVal Value As String)
+    Public Event SaveCalibrationValueRequest(ByVal Unit As Integer, ByVal Section As String, ByVal Item As String, ByVal Value As String)
+
+    Friend Sub OnSaveDBValue(ByVal Unit As Integer, ByVal LoopNum As Integer, ByVal Key As String, ByVal Value As String, ByVal Flush As Boolean)
+        RaiseEvent SaveDBValueRequest(Unit, LoopNum, Key, Value, Flush)
+    End Sub
+
+    Friend Sub OnSaveControlIniValue(ByVal Unit As Integer, ByVal Item As String, ByVal Value As String)
+        RaiseEvent SaveControlIniValueRequest(Unit, Item, Value)
+    End Sub
+
+    Friend Sub OnSaveCalibrationValue(ByVal Unit As Integer, ByVal Section As String, ByVal Item As String, ByVal Value As String)
+        RaiseEvent SaveCalibrationValueRequest(Unit, Section, Item, Value)
+    End Sub
+
     Public Sub TriggerModbusError(ByVal Val As Boolean)
         If Not (mSerialSCADAComm Is Nothing) Then
             mSerialSCADAComm.TriggerModbusError(Val)

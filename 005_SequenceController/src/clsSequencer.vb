@@ -27,8 +27,8 @@ Partial Public Class clsSequencer
     ''' </summary>
     Private mPhases() As clsPhase
     ''' <summary>
-    ''' Output devices, indexed from zero here but from one in each phase's Out and OutPct lists, so
-    ''' device N pairs with Out(N + 1).
+    ''' Output devices, indexed from zero here but from one in each phase's OutMode and OutPct lists, so
+    ''' device N pairs with OutMode(N + 1).
     ''' </summary>
     Private mOutputs() As clsOutputCtrl
 
@@ -633,7 +633,7 @@ Partial Public Class clsSequencer
                 Continue For
             End If
 
-            OutStat = UCase(mPhases(mPhaseNum - 1).Out(N + 1))
+            OutStat = UCase(mPhases(mPhaseNum - 1).OutMode(N + 1))
             outPct = mPhases(mPhaseNum - 1).OutPct(N + 1)
 
             Select Case OutStat
@@ -689,7 +689,7 @@ Partial Public Class clsSequencer
         ' Runs only when a TY-5H device exists. Otherwise PwrRlyOutputOn has no effect.
         If pwrRelayOut >= 0 Then
 
-            OutStat = UCase(mPhases(mPhaseNum - 1).Out(pwrRelayOut + 1))
+            OutStat = UCase(mPhases(mPhaseNum - 1).OutMode(pwrRelayOut + 1))
             outPct = mPhases(mPhaseNum - 1).OutPct(pwrRelayOut + 1)
 
             Select Case OutStat
@@ -923,7 +923,7 @@ Partial Public Class clsSequencer
         ' The pattern length follows the current output count, not anything stored in the phase.
         ' Each phase must therefore hold an entry for every device, which AddOutputs maintains.
         For d = 1 To UBound(mOutputs) + 1
-            AddXMLItem(writer, "OutMode" & CStr(d), ph.Out(d))
+            AddXMLItem(writer, "OutMode" & CStr(d), ph.OutMode(d))
             AddXMLItem(writer, "OutPct" & CStr(d), CType(ph.OutPct(d), String))
         Next
         writer.WriteEndElement()
@@ -992,7 +992,7 @@ Partial Public Class clsSequencer
 
     ''' <summary>
     ''' Grows the output table to LastDevNum devices and never shrinks it. New devices are default
-    ''' objects, and every phase is extended so that its Out and OutPct lists keep one entry per
+    ''' objects, and every phase is extended so that its OutMode and OutPct lists keep one entry per
     ''' device. A value at or below the current count does nothing.
     ''' </summary>
     Public Sub AddOutputs(ByVal LastDevNum As Integer)

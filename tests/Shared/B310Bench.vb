@@ -1,0 +1,59 @@
+Imports System.Runtime.CompilerServices
+Imports System.Threading
+
+''' <summary>
+''' A B310 controller line for tests: a socat pty pair in a temporary folder, whose COM1 end the
+''' program's bus opens (from that folder as the working directory) and whose other end the B310
+''' stand-in (stubs/B310Sim) serves. Run the tests with stubs/env.sh sourced.
+''' </summary>
+Public Class B310Bench
+    Implements IDisposable
+
+    Public ReadOnly Folder As String
+    Private ReadOnly mProcs As New List(Of Process)
+
+    Public Sub New(Optional ByVal Units As Integer = 1, Optional ByVal UnitType As Integer = 2)
+        Folder = Path.Combine(Path.GetTempPath(), "b310" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Folder)
+        Start("socat", "pty,raw,echo=0,link=" & Path.Combine(Folder, "COM1") & " pty,raw,echo=0,link=" & Path.Combine(Folder, "SIM"))
+        Dim until As Date = Now.AddSeconds(10)
+        While Not (File.Exists(Path.Combine(Folder, "COM1")) And File.Exists(Path.Combine(Folder, "SIM"))) And Now < until
+            Thread.Sleep(50)
+        End While
+        Dim sim As Process = Start("mono", SimExe() & " controller " & Path.Combine(Folder, "SIM") & " units=" & Units & " type=" & UnitType)
+        sim.StandardOutput.ReadLine()
+    End Sub
+
+    Private Function Start(ByVal Exe As String, ByVal Args As String) As Process
+        Dim psi As New ProcessStartInfo(Exe, Args)
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        Dim p As Process = Process.Start(psi)
+        mProcs.Add(p)
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' The built stand-in under stubs/B310Sim, built first if it is not there yet.
+    ''' </summary>
+    Private Shared Function SimExe(<CallerFilePath> Optional ByVal Here As String = "") As String
+        Dim simDir As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Here), "..", "..", "stubs", "B310Sim"))
+        Dim found As String() = Directory.GetFiles(simDir, "B310Sim.exe", SearchOption.AllDirectories)
+        If found.Length = 0 Then
+            Dim build As Process = Process.Start("dotnet", "build """ & Path.Combine(simDir, "B310Sim.vbproj") & """")
+            build.WaitForExit()
+            found = Directory.GetFiles(simDir, "B310Sim.exe", SearchOption.AllDirectories)
+        End If
+        Return """" & found(0) & """"
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each p As Process In mProcs
+            Try
+                If Not p.HasExited Then p.Kill()
+            Catch
+            End Try
+        Next
+    End Sub
+
+End Class
