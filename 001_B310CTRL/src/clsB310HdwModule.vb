@@ -61,7 +61,20 @@ Public Class clsB310HdwModule
     Public Property ErrorCount As Integer
     Public Property GoodCount As Integer
     Public Property ModuleName As String = ""
-    Public Property ModulePtr As Object
+    Private moModulePtr As Object
+
+    ''' <summary>
+    ''' The module-specific object (such as the level-probe board's); the module itself unless one
+    ''' has been set.
+    ''' </summary>
+    Public Property ModulePtr() As Object
+        Get
+            Return If(moModulePtr, Me)
+        End Get
+        Set(ByVal Value As Object)
+            moModulePtr = Value
+        End Set
+    End Property
     Public Property TMFCByte As Byte
 
     Friend Sub New(ByVal Ctrlr As clsB310Controller, ByVal ModAddr As Integer)

@@ -35,70 +35,109 @@ Public Class clsB310Loop
     End Enum
 
     ''' <summary>
-    ''' Loop types; 5 is the gas loop and 6 the gas-mix flow loop.
+    ''' Loop types. 0..9 are the operator program's LT_ codes (Globals), which also index its
+    ''' default-settings tables; the rest are loop kinds of their own.
     ''' </summary>
     Public Enum LpType As Integer
+        LT_NONE = -1
         LT_TEMP = 0
         LT_AGIT = 1
-        LT_PH = 2
-        LT_FS_PUMP = 3
+        LT_FS_PUMP = 2
+        LT_PH = 3
         LT_DO = 4
         LT_GAS = 5
-        LT_MIX = 6
-        LT_VSPUMP = 7
+        LT_ANALOG = 6
+        LT_SERIAL = 7
         LT_LEVEL = 8
-        LT_ANALOG = 9
-        LT_TMFC = 10
-        LT_GASMIX = 11
-        LT_SERIAL = 12
-        LT_FOAM = 13
+        LT_FOAM = 9
+        LT_VSPUMP = 10
+        LT_MIX = 11
+        LT_TMFC = 12
+        LT_GASMIX = 13
         LT_PRESSURE = 14
         LT_REDOX = 15
         LT_FLOW = 16
         B310_FAHR = 17
+        VarSpdLo = 18
+        ChtLp = 19
+        CALC = 20
+        REALCALC = 21
+        SSPH = 22
+        TMFCTEMP = 23
+        AnalogIn = 24
+        SPDoNotUse = 25
+        LCS = 26
+        INLET_FAN = 27
+        UVLIGHT = 28
+        OverlayLoop = 29
+        PID = 30
+        Prop_Only = 31
+        On_Off = 32
+        Flow_Distrib = 33
+        Man_Chooser = 34
+        Lo_Wins = 35
+        Hi_Wins = 36
+        SP_Prgm = 37
+        Stepper = 38
+        Weight = 39
+        WeightProbe = 40
+        PhaseProbe = 41
+        Frequency = 42
+        Density = 43
+        Density2 = 44
+        DensityNC = 45
+        DiscreteCntr = 46
     End Enum
 
+    ''' <summary>
+    ''' Input types, numbered as the operator program's IT_ codes where it has one (0 none, 2 tach,
+    ''' 6 digital, 7 analog, 8 serial).
+    ''' </summary>
     Public Enum InType As Integer
         NoInpType = 0
         None = 0
         NotUsed = 0
-        Voltage = 1
-        AInput = 1
-        IsUserAnalog = 1
-        CurrentMA = 2
-        intype_input4_20ma = 2
-        DigitalIn = 3
-        DigitalHi = 4
-        RPM = 5
-        Counts = 6
-        RS232String = 7
-        SER = 7
-        DPR9000 = 8
-        ThumbWheel = 9
-        Set_Point = 10
-        SetpointProgram = 10
-        LpNI = 11
-        Volume = 12
-        Pump = 13
+        RPM = 2
+        DigitalIn = 6
+        DigitalHi = 6
+        Voltage = 7
+        AInput = 7
+        IsUserAnalog = 7
+        CurrentMA = 7
+        intype_input4_20ma = 7
+        RS232String = 8
+        SER = 8
+        DPR9000 = 9
+        Counts = 10
+        ThumbWheel = 11
+        Set_Point = 12
+        SetpointProgram = 12
+        LpNI = 13
+        Volume = 14
+        Pump = 15
     End Enum
 
+    ''' <summary>
+    ''' Output types, numbered as the operator program's OT_ codes where it has one (0 none,
+    ''' 2 SPWM, 3 analog volts, 4 analog milliamps).
+    ''' </summary>
     Public Enum OutType As Integer
         OutputTypeNotSet = 0
         None = 0
         Off = 0
-        DAC = 1
-        Current = 2
-        _4_20Ma = 2
-        _4_20MaOCV = 3
-        PWM = 4
-        OnOff = 5
-        VS05 = 6
-        VS420 = 7
-        DPR9000 = 8
-        RS232Str = 9
-        SER = 9
-        Secondary_Loop = 10
-        OTLinCasc = 11
+        PWM = 2
+        DAC = 3
+        VS05 = 3
+        Current = 4
+        _4_20Ma = 4
+        _4_20MaOCV = 4
+        VS420 = 4
+        OnOff = 6
+        DPR9000 = 7
+        RS232Str = 8
+        SER = 8
+        Secondary_Loop = 9
+        OTLinCasc = 10
     End Enum
 
     ''' <summary>
@@ -1193,7 +1232,7 @@ Public Class clsB310Loop
         mfOutPercent = clsB310ControlBus.RegsToSingle(Regs, REG_OUTPERCENT)
         mfSetPoint = clsB310ControlBus.RegsToSingle(Regs, REG_SETPOINT)
         meControlMode = CType(Regs(REG_CONTROLMODE), ContMode)
-        meLoopType = CType(Regs(REG_LOOPTYPE), LpType)
+        meLoopType = CType(If(Regs(REG_LOOPTYPE) > 32767, Regs(REG_LOOPTYPE) - 65536, Regs(REG_LOOPTYPE)), LpType)
     End Sub
 
     ''' <summary>

@@ -634,10 +634,10 @@ Partial Public Class BF510Synoptic
             For lLp = 0 To 28
                 If goLoops(0, lLp).LpName = "OvlAir" Then
                     eMode = goLoops(0, lLp).ControlMode
-                    If eMode = B310CTRL.clsB310Loop.ContMode.BLENDING_MIXTURE Or eMode = B310CTRL.clsB310Loop.ContMode.MIXTURE_OVERLAY Then
+                    If eMode = B310CTRL.clsB310Loop.ContMode.CM_MIX Or eMode = B310CTRL.clsB310Loop.ContMode.CM_4GAS Then
                         ' Mode is on "green"
                         lblOvlMix.BackColor = Color.LimeGreen
-                    ElseIf eMode = B310CTRL.clsB310Loop.ContMode.CASCADE_MIXTURE Then
+                    ElseIf eMode = B310CTRL.clsB310Loop.ContMode.CM_AUTO Then
                         lblOvlMix.BackColor = Color.MediumBlue
                     Else
                         ' Mixture mode is in off

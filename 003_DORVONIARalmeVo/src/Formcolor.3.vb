@@ -13,10 +13,10 @@ Partial Public Class Formcolor
     Private Sub Formcolor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             InitDisplay()
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.Both, "formColor Load")
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.ALL, "formColor Load")
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:FormColor-Load")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public Class Formcolor
 
         ' Privilege levels are compared as integers. Any level numerically greater than OPER ends
         ' the click with no action.
-        If Globals.CurrentPrivilegeLevel > Globals.enumPrivLevel.OPER Then Exit Sub
+        If Globals.CurrentPrivilegeLevel > Globals.PL_OPER Then Exit Sub
 
         ' From here on, any exception is caught and discarded with no message or log entry, unlike
         ' the other handlers in this form.
@@ -195,7 +195,7 @@ Partial Public Class Formcolor
             If Not (myBtn Is Nothing) Then iLoopNum = CType(myBtn.Tag, Integer)
 
             '****** Seck if we need to create or select the loop *******************
-            If ((iLoopNum = 255) And (CurrentPrivilegeLevel > Globals.enumPrivLevel.SUPER)) Then Exit Sub
+            If ((iLoopNum = 255) And (CurrentPrivilegeLevel > Globals.PL_SUPV)) Then Exit Sub
 
             '****** Set a global that we exited a screen so it gets closed
             Globals.CurrentScreen = -1
@@ -252,7 +252,7 @@ Partial Public Class Formcolor
         Catch ex As Exception
             ' After an exception the result stays at its initial False.
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR - FillTable2")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -274,7 +274,7 @@ Partial Public Class Formcolor
             Panel1.Controls(iNew).Controls(iLoopCntr).Tag = Panel1.Controls(iOld).Controls(iLoopCntr).Tag
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR - MoveRecordUp")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -307,7 +307,7 @@ Partial Public Class Formcolor
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR - CmdScrollDown")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -336,7 +336,7 @@ Partial Public Class Formcolor
             FillTable(Globals.UnitNumber)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR - CmdScrollUp")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -347,11 +347,11 @@ Partial Public Class Formcolor
     ''' </summary>
     Private Sub Formcolor_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.Both, "formColor Closing")
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.ALL, "formColor Closing")
             Timer1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR - FormColor-Closing")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -374,18 +374,18 @@ Partial Public Class Formcolor
             If TimerFlag Then Exit Sub
 
             TimerFlag = True
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.Both, "formColor Timer Tick")
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.ALL, "formColor Timer Tick")
 
             ' FillLoops runs before FillTable on each tick. The scroll buttons call only
             ' FillTable.
             FillLoops(Globals.UnitNumber)
             FillTable(Globals.UnitNumber)
 
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.Both, "formColor Timer Tick Exit")
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.ALL, "formColor Timer Tick Exit")
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:Color-Timer")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         End Try
 
         ' The reset is outside the Try, so the flag clears after a caught error as well as after a
@@ -437,7 +437,7 @@ Partial Public Class Formcolor
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:FrmColor-SetAlarmButton")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -452,9 +452,9 @@ Partial Public Class Formcolor
                 Timer1.Enabled = True
                 Timer1.Start()
             End If
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.Both, "formColor Activate")
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.ALL, "formColor Activate")
         Catch ex As Exception
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERRORS, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -494,7 +494,7 @@ Partial Public Class Formcolor
     ''' </summary>
     Private Sub Formcolor_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
         Timer1.Enabled = False
-        If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.Both, "formColor DeActivate")
+        If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.ALL, "formColor DeActivate")
     End Sub
 
     ''' <summary>

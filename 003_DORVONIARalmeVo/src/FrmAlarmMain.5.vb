@@ -2,9 +2,9 @@ Option Strict Off
 Option Explicit On
 
 Imports B310CTRL
-Imports B310CTRL.clsNBSEventLogger
-Imports B310CTRL.clsNBSEventLogger.LogType
-Imports B310CTRL.clsNBSEventLogger.LogTargets
+Imports B310CTRL.clsQUAVOVEXEventLogger
+Imports B310CTRL.clsQUAVOVEXEventLogger.LogType
+Imports B310CTRL.clsQUAVOVEXEventLogger.LogTargets
 
 Partial Public Class FrmAlarmMain
 	Inherits System.Windows.Forms.Form
@@ -35,7 +35,7 @@ Partial Public Class FrmAlarmMain
     Private Sub FrmAlarmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Logging is skipped when no event logger exists.
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(InitProgress, ApplMain, "frmAlarmMain Load")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, FILE, "frmAlarmMain Load")
             Panel1.Visible = True
             Panel2.Visible = True
             Panel3.Visible = True
@@ -249,10 +249,10 @@ Partial Public Class FrmAlarmMain
                 ' Without hardware no row is filled, every row is blanked below, and iNumLps ends
                 ' equal to iLpIdx.
                 If bHasHdw Then
-                    If goLoops(iUnit, iNumLines + iLpIdx).LoopType <> clsB310Loop.LpType.Undefined Then
+                    If goLoops(iUnit, iNumLines + iLpIdx).LoopType <> LT_NONE Then
                         ' A loop excluded here still reaches the count below, so it widens the
                         ' scroll range though no row shows it.
-                        If UnitIni(iUnit).ControlMode = "Fermentation" And goLoops(iUnit, iNumLines + iLpIdx).LoopType = clsB310Loop.LpType.IODIR And goLoops(iUnit, iNumLines + iLpIdx).OutputADevice = 1 Then 'Gui 3.2 dont display SRC loop in Ferm mode - 970
+                        If UnitIni(iUnit).ControlMode = "Fermentation" And goLoops(iUnit, iNumLines + iLpIdx).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(iUnit, iNumLines + iLpIdx).OutputADevice = 1 Then 'Gui 3.2 dont display SRC loop in Ferm mode - 970
                             'Exclude this loop
                         Else                        'Gui 3.2 dont display - 970
                             If j < DISPROWS Then
@@ -404,7 +404,7 @@ Partial Public Class FrmAlarmMain
                 tHisAlarms(0).idx = iHisCount + 1
                 tHisAlarms(0).Description = "Power Restored"
                 ' Both timestamps use the same format string.
-                tHisAlarms(0).TimeOfAlarm = Format(MainForm.RestartTime, "dd MMM yyyy   HH:mm:ss")
+                tHisAlarms(0).TimeOfAlarm = Strings.Format(MainForm.RestartTime, "dd MMM yyyy   HH:mm:ss")
                 tHisAlarms(0).TimeOfAck = Now.ToString("dd MMM yyyy   HH:mm:ss")
                 s = AlarmStructToString(tHisAlarms(0))
                 AddHISData(0, s) 'MAIN

@@ -97,7 +97,7 @@ Partial Public Class FrmAlarmMain
 
         Try
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.DebugLog, clsNBSEventLogger.LogTargets.File, "frmAlarmMain Activated")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarmMain Activated")
 
             FillTable2()
 
@@ -138,11 +138,11 @@ Partial Public Class FrmAlarmMain
 
             TimerFlag = True
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.DebugLog, clsNBSEventLogger.LogTargets.File, "frmAlarmMain Timer Tick")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarmMain Timer Tick")
 
             SetAlarmButton(iUnit)
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.DebugLog, clsNBSEventLogger.LogTargets.File, "frmAlarmMain Timer Tick Exit")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarmMain Timer Tick Exit")
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "ERROR:AlarmMain-Timer")

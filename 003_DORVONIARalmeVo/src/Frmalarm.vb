@@ -15,7 +15,7 @@ Imports B310CTRL.clsQUAVOVEXEventLogger.LogTargets
 ''' deviation limits, and the loops chosen for shutdown, and refreshes from the global loop and
 ''' alarm tables.
 ''' </summary>
-Public Class Frmalarm
+Partial Public Class Frmalarm
 
     Public Sub New()
         MyBase.New()
@@ -73,7 +73,7 @@ Public Class Frmalarm
     End Property
     Private Sub Frmalarm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeNormal, CLng(LogTargetFile), "frmAlarm Load")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Load")
 
             BackColor = clrFormBack
             PositionScreen(Me)
@@ -100,7 +100,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-Load")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -153,7 +153,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-FillControls")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -216,7 +216,7 @@ Public Class Frmalarm
             uTYPE = goLoops(iUnit, iLoop).LoopType
             ' Pumps, inlet fans, UV lights and the loop named "ExhstHtr" get no deviation alarm.
             ' Clearing audible before enable means the enable handler finds it already off.
-            If uTYPE = LpType.PUMP Or uTYPE = LpType.INLET_FAN Or uTYPE = LpType.UVLIGHT Or goLoops(iUnit, iLoop).LpName = "ExhstHtr" Then
+            If uTYPE = B310CTRL.clsB310Loop.LpType.LT_VSPUMP Or uTYPE = B310CTRL.clsB310Loop.LpType.INLET_FAN Or uTYPE = B310CTRL.clsB310Loop.LpType.UVLIGHT Or goLoops(iUnit, iLoop).LpName = "ExhstHtr" Then
                 chkAudibleD.Checked = False
                 chkAudibleD.Enabled = False
                 chkEnableD.Checked = False
@@ -243,7 +243,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-FillData")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -252,7 +252,7 @@ Public Class Frmalarm
             Close()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdClose")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -275,7 +275,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdHistory")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -295,7 +295,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdCurrent")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -321,7 +321,7 @@ Public Class Frmalarm
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdBack")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -369,7 +369,7 @@ Public Class Frmalarm
             End If
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-AlmUpdate")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -380,7 +380,7 @@ Public Class Frmalarm
             Timer1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdClose")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -390,12 +390,12 @@ Public Class Frmalarm
             ' nested ticks away until the running one finishes.
             If TimerFlag Then Exit Sub
             TimerFlag = True
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeNormal, CLng(LogTargetFile), "frmAlarm Timer Tick")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Timer Tick")
             AlmUpdate()
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeNormal, CLng(LogTargetFile), "frmAlarm Timer Tick Exit")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Timer Tick Exit")
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:AlarmSettings-Timer")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         End Try
         TimerFlag = False
     End Sub
@@ -417,7 +417,7 @@ Public Class Frmalarm
             fNum.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-textLowLimitA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -437,7 +437,7 @@ Public Class Frmalarm
             fNum.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -455,7 +455,7 @@ Public Class Frmalarm
             fNum.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextLowLimitD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -473,7 +473,7 @@ Public Class Frmalarm
             fNum.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -482,7 +482,7 @@ Public Class Frmalarm
     ''' refreshes only run while this form is active.
     ''' </summary>
     Private Sub Frmalarm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeNormal, CLng(LogTargetFile), "frmAlarm Activate")
+        If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Activate")
         AlmUpdate()
         Timer1.Enabled = True
     End Sub
@@ -500,7 +500,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckEnableA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -517,7 +517,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckAudibleA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -535,7 +535,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckEnableD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -550,7 +550,7 @@ Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CehckaudibleD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -559,7 +559,7 @@ Public Class Frmalarm
             Timer1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-DeActivate")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogTypeError, CLng(LogTargetFile), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -732,7 +732,7 @@ Public Class Frmalarm
         fNum.SetMasterCtl(Me.txtSetpoint)
         fNum.SetUnitLoop(iUnit, iLoop)
         ' Only pump loops are flagged as pumps for the setpoint pad.
-        If uTYPE = LpType.PUMP Then
+        If uTYPE = B310CTRL.clsB310Loop.LpType.LT_VSPUMP Then
             fNum.IsPump(True)
         Else
             fNum.IsPump(False)
@@ -746,7 +746,7 @@ Public Class Frmalarm
     Public Sub ChangeUnitUpdate(ByVal NewUnit As Integer)
         ' Closes this instance before asking the main form for the alarm screen.
         Me.Close()
-        MainForm.ChangeScreen(ScreenE.frmAlarm)
+        MainForm.ChangeScreen(5)
     End Sub
     Private Sub cmdAck_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAck.Click
         'loop so that only one alarm is being acknowledged at a time;

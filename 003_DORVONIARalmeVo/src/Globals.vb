@@ -10,7 +10,7 @@ Module Globals
     Public objControlBus As B310CTRL.clsB310ControlBus
     Public frmSP As frmSplash
     Public gobjLogger As clsDataLogger
-    Public EvLogger As B310CTRL.clsNBSEventLogger
+    Public EvLogger As B310CTRL.clsQUAVOVEXEventLogger
 
     Public dLastTotalUpdate As Date = "Jan 1, 2000"
 
@@ -264,6 +264,16 @@ Module Globals
     Public Const LT_SERIAL As Integer = 7
     Public Const LT_LEVEL As Integer = 8
     Public Const LT_FOAM As Integer = 9
+
+    ''' <summary>
+    ''' UnitIni(u).UnitType values, as the unit reports them: a BF510 (the new model, which takes the
+    ''' BF51A control definitions) is 2.
+    ''' </summary>
+    Public Enum CUnitTypes As Integer
+        UTYBF310 = 0
+        UTYBF415 = 1
+        UTY51A = 2
+    End Enum
     Public Const OT_NONE As Integer = 0
     Public Const OT_FPWM As Integer = 1
     Public Const OT_SPWM As Integer = 2

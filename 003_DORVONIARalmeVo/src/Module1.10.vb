@@ -4,7 +4,6 @@ Imports VB = Microsoft.VisualBasic
 Imports B310CTRL
 Partial Module Module1
 
-    Public Const KEY_NOTIFY As Integer = 16
 	
     '*********************************************
     'Name: GetFSvalue
@@ -47,15 +46,15 @@ Partial Module Module1
                     ' These four loop types pass their own LoopType value to GetDefGain. Foam and
                     ' Other pass the fixed codes 3 and 4 instead. A PGain or IGain request for any
                     ' other loop type drops through to the file lookup.
-                    Case Is = CLoopTypes.Temperature, CLoopTypes.DO, CLoopTypes.pH, CLoopTypes.Pressure
+                    Case Is = LT_TEMP, LT_DO, LT_PH, B310CTRL.clsB310Loop.LpType.LT_PRESSURE
                         vRet = GetDefGain(UnitIni(iUnit).UnitType, bFerm, iLoopType, UnitIni(iUnit).VesselSize, sSection)
                         GetFSValue = vRet
                         Exit Function
-                    Case Is = CLoopTypes.Foam
+                    Case Is = LT_FOAM
                         vRet = GetDefGain(UnitIni(iUnit).UnitType, bFerm, 3, UnitIni(iUnit).VesselSize, sSection)
                         GetFSValue = vRet
                         Exit Function
-                    Case Is = CLoopTypes.Other
+                    Case Is = LT_ANALOG
                         vRet = GetDefGain(UnitIni(iUnit).UnitType, bFerm, 4, UnitIni(iUnit).VesselSize, sSection)
                         GetFSValue = vRet
                         Exit Function
@@ -85,7 +84,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetDBValue")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -135,7 +134,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetUnitData")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -180,7 +179,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetUnitData")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -250,7 +249,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetUnitData")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -315,7 +314,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-AlarmStringToStruct")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -426,7 +425,7 @@ skipline:
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetFileCurAlarms")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -463,7 +462,7 @@ skipline:
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetNewCurAlarmIndex")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -507,7 +506,7 @@ skipline:
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-PurgeExpiredAlarms")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -612,7 +611,7 @@ skipline:
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetFileHisAlarms")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -646,7 +645,7 @@ skipline:
 
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetNewHisAlarmIndex")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -724,7 +723,7 @@ skipline:
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-RemoveHisRecord")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -753,7 +752,7 @@ skipline:
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-AlarmStructToString")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Error, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try

@@ -17,7 +17,6 @@ Partial Module Module1
     ''' loops into HCThird at once, ChangeTrendSettings copies logger trend settings into a loop and
     ''' saves them, and isProcessRunning detects a second running copy.
     ''' </summary>
-    Public Const TOKEN_ADJUST_PRIVILEGES As Integer = 32
 
     ''' <summary>
     ''' Appends one line to the history file of unit 0 to 3. The writer is opened in append mode, so
@@ -46,8 +45,8 @@ Partial Module Module1
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, KEY_NOTIFY, "ERROR:Module1-AddHISData")
             If Not (EvLogger Is Nothing) Then
                 EvLogger.LogEvent( _
-                clsNBSEventLogger.LogType.NBS_ERROR, _
-                clsNBSEventLogger.LogTargets.FILE, _
+                clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.FILE, _
                 e.Message & e.StackTrace)
             End If
         Finally
@@ -176,8 +175,8 @@ Partial Module Module1
             KEY_NOTIFY, "ERROR:Module1-MoveCurToHis")
             If Not (EvLogger Is Nothing) Then
                 EvLogger.LogEvent( _
-                clsNBSEventLogger.LogType.NBS_ERROR, _
-                clsNBSEventLogger.LogTargets.FILE, _
+                clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.FILE, _
                 e.Message & e.StackTrace)
             End If
         Finally
@@ -201,8 +200,8 @@ Partial Module Module1
             KEY_NOTIFY, "ERROR:Module1-ChgLoopUnits")
             If Not (EvLogger Is Nothing) Then
                 EvLogger.LogEvent( _
-                clsNBSEventLogger.LogType.NBS_ERROR, _
-                clsNBSEventLogger.LogTargets.FILE, _
+                clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.FILE, _
                 e.Message & e.StackTrace)
             End If
         Finally
@@ -250,8 +249,8 @@ Partial Module Module1
                  KEY_NOTIFY, "ERROR:Module1-BuildShutDownMask")
             If Not (EvLogger Is Nothing) Then
                 EvLogger.LogEvent( _
-                clsNBSEventLogger.LogType.NBS_ERROR, _
-                clsNBSEventLogger.LogTargets.FILE, _
+                clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.FILE, _
                 ex.Message & ex.StackTrace)
             End If
         Finally
@@ -281,7 +280,7 @@ Partial Module Module1
         If (bShut = True) And (gIsShutDown(iUnit, iLoop) = False) Then
             gIsShutDown(iUnit, iLoop) = True
             gAlmResumeMode(iUnit, iLoop) = goLoops(iUnit, iLoop).ControlMode()
-            ChangeControlMode(iUnit, iLoop, CInt(B310CTRL.clsB310Loop.ContMode.HCThird))
+            ChangeControlMode(iUnit, iLoop, CInt(B310CTRL.clsB310Loop.ContMode.CM_OFF))
         ElseIf (bShut = False) And (gIsShutDown(iUnit, iLoop) = True) Then
             gIsShutDown(iUnit, iLoop) = False
             ChangeControlMode(iUnit, iLoop, gAlmResumeMode(iUnit, iLoop))
@@ -315,9 +314,9 @@ Partial Module Module1
 
                         ' Skipping loops already in HCThird keeps their saved resume mode from
                         ' being overwritten with HCThird.
-                        If (goLoops(iUnit, CInt(ssvalue)).ControlMode() <> CInt(B310CTRL.clsB310Loop.ContMode.HCThird)) Then
+                        If (goLoops(iUnit, CInt(ssvalue)).ControlMode() <> CInt(B310CTRL.clsB310Loop.ContMode.CM_OFF)) Then
                             gAlmResumeMode(iUnit, CInt(ssvalue)) = goLoops(iUnit, CInt(ssvalue)).ControlMode()
-                            ChangeControlMode(iUnit, CInt(ssvalue), CInt(B310CTRL.clsB310Loop.ContMode.HCThird))
+                            ChangeControlMode(iUnit, CInt(ssvalue), CInt(B310CTRL.clsB310Loop.ContMode.CM_OFF))
                         End If
                     End If
                     ssvalue = ""
@@ -330,8 +329,8 @@ Partial Module Module1
             KEY_NOTIFY, "ERROR:Module1-AlmShutDown")
             If Not (EvLogger Is Nothing) Then
                 EvLogger.LogEvent( _
-                clsNBSEventLogger.LogType.NBS_ERROR, _
-                clsNBSEventLogger.LogTargets.FILE, _
+                clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.FILE, _
                 ex.Message & ex.StackTrace)
             End If
         Finally
@@ -367,7 +366,7 @@ Partial Module Module1
             svalue(0) = CStr(iPosition)
             ' The color is stored as its KnownColor value rather than as the Color itself.
             svalue(1) = CStr(gobjLogger.TrendSettings.DisplayColor(iUnit, iPosition).ToKnownColor)
-            svalue(2) = CStr(gobjLogger.TrendSettings.Item(iUnit, iPosition))
+            svalue(2) = CStr(gobjLogger.TrendSettings.DisplayHigh(iUnit, iPosition))
             svalue(3) = CStr(gobjLogger.TrendSettings.DisplayLow(iUnit, iPosition))
             svalue(4) = CStr(gobjLogger.TrendSettings.SampleRate(iUnit, iPosition))
             ' Only the last of the five writes passes True, matching the single-write calls
@@ -382,8 +381,8 @@ Partial Module Module1
             KEY_NOTIFY, "ERROR:Module1-ChangeTrendSettings")
             If Not (EvLogger Is Nothing) Then
                 EvLogger.LogEvent( _
-                clsNBSEventLogger.LogType.NBS_ERROR, _
-                clsNBSEventLogger.LogTargets.FILE, _
+                clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.FILE, _
                 e.Message & e.StackTrace)
             End If
         Finally

@@ -160,12 +160,12 @@ Partial Module Module1
                 .InputOffset = 0
                 .ZeroStandard = 0
                 .DecimalPlaces = 0
-                .ControlMode = clsB310Loop.ContMode.AutoMan
+                .ControlMode = clsB310Loop.ContMode.CM_AUTO
                 .InputModule = 0
                 .InputDevice = 1
                 .InputType = clsB310Loop.InType.RPM
-                .LoopType = clsB310Loop.LpType.PID
-                .OutputAction = clsB310Loop.Action.Reverse
+                .LoopType = clsB310Loop.LpType.LT_AGIT
+                .OutputAction = clsB310Loop.Action.AC_REVERSE
                 .OutputModuleA = 0
                 .OutputADevice = 0
                 .OutputMult = 100
@@ -194,7 +194,7 @@ Partial Module Module1
                     ' above.
                     If UnitIni(Unit).UnitType = 0 Then
                         .CalSpanGain = 0.017777778
-                    ElseIf UnitIni(Unit).UnitType = UNITDEF_510 Then
+                    ElseIf UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                         ' New510 chooses the span gain and filter. A new 510 uses span 0.024,
                         ' filter band 0 with gain 1, and zero boost values. An older one uses
                         ' filter band 15 with gain 0.1 and keeps the database boost values.
@@ -228,7 +228,7 @@ Partial Module Module1
                     .TrendHigh = 1200
                     If UnitIni(Unit).UnitType = 0 Then
                         .CalSpanGain = 0.12
-                    ElseIf UnitIni(Unit).UnitType = UNITDEF_510 Then
+                    ElseIf UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                         If objController(Unit).New510 Then
                             .CalSpanGain = 0.024
                             .AgitBoostInc = 0
@@ -259,25 +259,25 @@ Partial Module Module1
                 ' These unit-type overrides run after the mode branches, so they win over both. A
                 ' 415 is raised to 1000 RPM in every mode, including cell culture. The cascade
                 ' high limit set here may be reset by the fermentation cascade step near the end.
-                If UnitIni(Unit).UnitType = UNITDEF_415 Then
+                If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Then
                     .SetpointHighLimit = 1000
                     .CascadeHighLimit = 1000
                     .TrendHigh = 1000
                     .ABSHigh = 1000
 
-                ElseIf UnitIni(Unit).UnitType = UNITDEF_510 Then
+                ElseIf UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                     ' A new 510 drives the agitator through two outputs with Forward action: PWM
                     ' on module 0 device 0, and a DAC on device 9 with a 2000 period. An older 510
                     ' keeps Reverse action, and output B is switched off with module and device
                     ' set to -1.
                     If objController(Unit).New510 Then
-                        .OutputAction = clsB310Loop.Action.Forward
+                        .OutputAction = clsB310Loop.Action.AC_DIRECT
                         .OutputModuleB = 0
                         .OutputBDevice = 9
                         .OutputTypeB = clsB310Loop.OutType.DAC
                         .PWMPeriod = 2000
                     Else
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleB = -1
                         .OutputBDevice = -1
                         .OutputTypeB = clsB310Loop.OutType.Off
@@ -330,7 +330,7 @@ Partial Module Module1
                 .DispNum = NextLp + 1
                 .Active = 1
                 .DecimalPlaces = 1
-                .ControlMode = clsB310Loop.ContMode.AutoMan
+                .ControlMode = clsB310Loop.ContMode.CM_AUTO
                 .CalSpanGain = goLoops(Unit, NextLp).CalSpanGain
                 .InputOffset = goLoops(Unit, NextLp).InputOffset
                 .ZeroStandard = goLoops(Unit, NextLp).ZeroStandard
@@ -340,8 +340,8 @@ Partial Module Module1
                 ' Dual-output PID. Output A is on device 2 and output B on device 3 of module 0 by
                 ' default. Unit type 0 adds an auxiliary DAC on module 4 device 0. A 510 moves
                 ' both outputs to module 4.
-                .LoopType = clsB310Loop.LpType.PID2
-                .OutputAction = clsB310Loop.Action.DualPID
+                .LoopType = clsB310Loop.LpType.LT_TEMP
+                .OutputAction = clsB310Loop.Action.AC_2CH_DIRECT
                 .OutputModuleA = 0
                 .OutputADevice = 2
                 .OutputModuleB = 0
@@ -350,7 +350,7 @@ Partial Module Module1
                     .AuxOutputModule = 4
                     .AuxOutputDevice = 0
                     .AuxOutType = clsB310Loop.OutType.DAC
-                ElseIf UnitIni(Unit).UnitType = UNITDEF_510 Then
+                ElseIf UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                     .OutputModuleA = 4
                     .OutputADevice = 0
                     ' On a 510, CoolingMode 0 puts output B on module 4 device 13, and any other
@@ -374,7 +374,7 @@ Partial Module Module1
                 .SetpointHighLimit = 85
                 ' A 510 narrows the setpoint range to 5 to 80 DegC. Other units keep 0 to 85,
                 ' which reaches above the 0 to 80 display and trend range.
-                If UnitIni(Unit).UnitType = UNITDEF_510 Then
+                If UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                     .SetpointLowLimit = 5
                     .SetpointHighLimit = 80
                 End If
@@ -416,13 +416,13 @@ Partial Module Module1
                 .DispNum = NextLp + 1
                 .Active = 1
                 .DecimalPlaces = 1
-                .ControlMode = clsB310Loop.ContMode.AutoMan
+                .ControlMode = clsB310Loop.ContMode.CM_AUTO
                 ' Calibrated and total flow rates are copied from GUI slot 2, so a rebuild carries
                 ' the pump's current values into the new file.
                 .CalFlowRate = goLoops(Unit, 2).PumpCalFlowRate
                 .TotalFlowRate = goLoops(Unit, 2).PumpTotalFlowRate
-                .LoopType = clsB310Loop.LpType.Pump
-                .OutputAction = clsB310Loop.Action.Reverse
+                .LoopType = clsB310Loop.LpType.LT_VSPUMP
+                .OutputAction = clsB310Loop.Action.AC_REVERSE
                 .OutputModuleA = 0
                 .OutputADevice = 4
                 .OutputMult = 100
@@ -458,11 +458,11 @@ Partial Module Module1
                 .DispNum = NextLp + 1
                 .Active = 1
                 .DecimalPlaces = 1
-                .ControlMode = clsB310Loop.ContMode.AutoMan
+                .ControlMode = clsB310Loop.ContMode.CM_AUTO
                 .CalFlowRate = goLoops(Unit, 3).PumpCalFlowRate
                 .TotalFlowRate = goLoops(Unit, 3).PumpTotalFlowRate
-                .LoopType = clsB310Loop.LpType.Pump
-                .OutputAction = clsB310Loop.Action.Reverse
+                .LoopType = clsB310Loop.LpType.LT_VSPUMP
+                .OutputAction = clsB310Loop.Action.AC_REVERSE
                 .OutputModuleA = 0
                 .OutputADevice = 5
                 .OutputMult = 100
@@ -499,11 +499,11 @@ Partial Module Module1
                 .DispNum = NextLp + 1
                 .Active = 1
                 .DecimalPlaces = 1
-                .ControlMode = clsB310Loop.ContMode.AutoMan
+                .ControlMode = clsB310Loop.ContMode.CM_AUTO
                 .CalFlowRate = goLoops(Unit, 4).PumpCalFlowRate
                 .TotalFlowRate = goLoops(Unit, 4).PumpTotalFlowRate
-                .LoopType = clsB310Loop.LpType.Pump
-                .OutputAction = clsB310Loop.Action.Reverse
+                .LoopType = clsB310Loop.LpType.LT_VSPUMP
+                .OutputAction = clsB310Loop.Action.AC_REVERSE
                 .OutputModuleA = 0
                 .OutputADevice = 6
                 .OutputMult = 100
@@ -570,14 +570,14 @@ Partial Module Module1
                         .ZeroStandard = strTmp2
                     End If
 
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .InputModule = 1
                     .InputDevice = 0
                     .InputType = clsB310Loop.InType.Voltage
                     ' pH is a Variable-type loop with setpoint, display and trend ranges of 0 to
                     ' 14, a default setpoint of 7 and a normalising constant of 14.
-                    .LoopType = clsB310Loop.LpType.Variable
-                    .OutputAction = clsB310Loop.Action.DualPID
+                    .LoopType = clsB310Loop.LpType.LT_PH
+                    .OutputAction = clsB310Loop.Action.AC_2CH_DIRECT
                     .NormConst = 14
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 14
@@ -589,8 +589,8 @@ Partial Module Module1
                     .DGain = 0
                     ' Gains use the Variable loop type. pH-2 makes the same call below, so both
                     ' probes get the same defaults for a given unit.
-                    .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.Variable, UnitIni(Unit).VesselSize, "PGain")
-                    .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.Variable, UnitIni(Unit).VesselSize, "IGain")
+                    .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_PH, UnitIni(Unit).VesselSize, "PGain")
+                    .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_PH, UnitIni(Unit).VesselSize, "IGain")
 
                     ' Process Gui Settings.
                     .ABSAudible = goLoops(Unit, NextLp).ABSAudible
@@ -636,18 +636,18 @@ Partial Module Module1
                         .InputOffset = strTmp1
                         .ZeroStandard = strTmp2
                     End If
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .InputModule = 1
                     .InputDevice = 1
                     .InputType = clsB310Loop.InType.CurrentMA
-                    .LoopType = clsB310Loop.LpType.DO
-                    .OutputAction = clsB310Loop.Action.DualPID
+                    .LoopType = clsB310Loop.LpType.LT_DO
+                    .OutputAction = clsB310Loop.Action.AC_2CH_DIRECT
                     .NormConst = 100
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 100
                     ' A 510 allows DO setpoints up to 200 %DO. Display and trend stay at 0 to 100
                     ' for every unit type.
-                    If UnitIni(Unit).UnitType = UNITDEF_510 Then
+                    If UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                         .SetpointHighLimit = 200
                     End If
                     .Setpoint = 0
@@ -656,8 +656,8 @@ Partial Module Module1
                     .TrendLow = 0
                     .TrendHigh = 100
                     .DGain = 0
-                    .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.DO, UnitIni(Unit).VesselSize, "PGain")
-                    .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.DO, UnitIni(Unit).VesselSize, "IGain")
+                    .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_DO, UnitIni(Unit).VesselSize, "PGain")
+                    .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_DO, UnitIni(Unit).VesselSize, "IGain")
 
                     ' Process Gui Settings.
                     .ABSAudible = goLoops(Unit, NextLp).ABSAudible
@@ -675,7 +675,7 @@ Partial Module Module1
 
             '****************************************
             'Exhaust Heater Loop
-            If UnitIni(Unit).UnitType = UNITDEF_415 Or UnitIni(Unit).UnitType = UNITDEF_510 Then
+            If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Or UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                 ' Only 415 and 510 units get the exhaust heater. Its slot is recorded so the
                 ' cascade step at the end can link it to the single-TMFC air flow loop.
                 ExhstHeaterLp = NextLp
@@ -686,16 +686,16 @@ Partial Module Module1
                     .DispNum = NextLp + 1
                     .Active = 1
                     .DecimalPlaces = 1
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     ' Flow-rate fields come from the GUI entry at this loop's own slot. That slot
                     ' moves with the layout: slot 7 when pH-1 and DO-1 exist, otherwise slot 5.
                     .CalFlowRate = goLoops(Unit, NextLp).PumpCalFlowRate
                     .TotalFlowRate = goLoops(Unit, NextLp).PumpTotalFlowRate
-                    .LoopType = clsB310Loop.LpType.Heat
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .LoopType = clsB310Loop.LpType.LT_ANALOG
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     ' A 415 drives the heater from module 4 device 5, and a 510 from module 0
                     ' device 3. Both use a DAC with a 0 to 100 % setpoint.
-                    If UnitIni(Unit).UnitType = UNITDEF_415 Then
+                    If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Then
                         .OutputModuleA = 4
                         .OutputADevice = 5
                     Else
@@ -728,7 +728,7 @@ Partial Module Module1
 
             ' Volume, and pressure when enabled, exist only on a 510 and come directly after the
             ' exhaust heater.
-            If UnitIni(Unit).UnitType = UNITDEF_510 Then
+            If UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                 '****************************************
                 'Volume Loop
                 With loops(NextLp)
@@ -741,10 +741,10 @@ Partial Module Module1
                     .Active = 1
                     .DecimalPlaces = 2
                     .EnableCalibration = 1
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .CalFlowRate = goLoops(Unit, NextLp).PumpCalFlowRate
                     .TotalFlowRate = goLoops(Unit, NextLp).PumpTotalFlowRate
-                    .LoopType = clsB310Loop.LpType.Smart
+                    .LoopType = clsB310Loop.LpType.LT_ANALOG
                     .InputType = clsB310Loop.InType.Volume
                     .SetpointLowLimit = 0
                     .Setpoint = 0
@@ -793,7 +793,7 @@ Partial Module Module1
                         .Units = "PSI"
                         .DispNum = NextLp + 1
                         .Active = 1
-                        .OutputAction = clsB310Loop.Action.Direct
+                        .OutputAction = clsB310Loop.Action.AC_DIRECT
                         ' Gains depend on the TMFC range. Above 15 gives P 2.5 and I 8, and 15 or
                         ' less gives P 8 and I 25. Example: range 20 takes the first pair, range
                         ' 15 the second.
@@ -821,10 +821,10 @@ Partial Module Module1
                             .InputOffset = strTmp1
                             .ZeroStandard = strTmp2
                         End If
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
                         ' Pressure is read and driven through module 5 device 0 as a DPR9000 loop,
                         ' with output A type None.
-                        .LoopType = clsB310Loop.LpType.DPR9000
+                        .LoopType = clsB310Loop.LpType.LT_PRESSURE
                         .InputType = clsB310Loop.InType.DPR9000
                         .OutputTypeA = clsB310Loop.OutType.None
                         .InputModule = 5
@@ -888,14 +888,14 @@ Partial Module Module1
                             .ZeroStandard = strTmp2
                         End If
 
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
                         ' pH-2 reads module 6 input 0 as a voltage, with the same 0 to 14 ranges
                         ' as pH-1. Primary1 is 0 here and 1 on pH-1.
                         .InputModule = 6
                         .InputDevice = 0
                         .InputType = clsB310Loop.InType.Voltage
-                        .LoopType = clsB310Loop.LpType.Variable
-                        .OutputAction = clsB310Loop.Action.DualPID
+                        .LoopType = clsB310Loop.LpType.LT_PH
+                        .OutputAction = clsB310Loop.Action.AC_2CH_DIRECT
                         .NormConst = 14
                         .SetpointLowLimit = 0
                         .SetpointHighLimit = 14
@@ -905,8 +905,8 @@ Partial Module Module1
                         .TrendLow = 0
                         .TrendHigh = 14
                         .DGain = 0
-                        .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.Variable, UnitIni(Unit).VesselSize, "PGain")
-                        .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.Variable, UnitIni(Unit).VesselSize, "IGain")
+                        .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_PH, UnitIni(Unit).VesselSize, "PGain")
+                        .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_PH, UnitIni(Unit).VesselSize, "IGain")
 
                         ' Process Gui Settings.
                         .ABSAudible = goLoops(Unit, NextLp - 2).ABSAudible
@@ -947,14 +947,14 @@ Partial Module Module1
                             .InputOffset = strTmp1
                             .ZeroStandard = strTmp2
                         End If
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
                         .InputModule = 6
                         .InputDevice = 0
                         .InputType = clsB310Loop.InType.Voltage
-                        .LoopType = clsB310Loop.LpType.Redox
-                        .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.Redox, UnitIni(Unit).VesselSize, "PGain")
-                        .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.Redox, UnitIni(Unit).VesselSize, "IGain")
-                        .OutputAction = clsB310Loop.Action.DualPID
+                        .LoopType = clsB310Loop.LpType.LT_REDOX
+                        .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_REDOX, UnitIni(Unit).VesselSize, "PGain")
+                        .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_REDOX, UnitIni(Unit).VesselSize, "IGain")
+                        .OutputAction = clsB310Loop.Action.AC_2CH_DIRECT
                         .NormConst = 1400
                         .SetpointLowLimit = -1200
                         .SetpointHighLimit = 1200
@@ -1004,16 +1004,16 @@ Partial Module Module1
                         .InputOffset = strTmp1
                         .ZeroStandard = strTmp2
                     End If
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .InputModule = 6
                     .InputDevice = 1
                     .InputType = clsB310Loop.InType.CurrentMA
-                    .LoopType = clsB310Loop.LpType.DO
-                    .OutputAction = clsB310Loop.Action.DualPID
+                    .LoopType = clsB310Loop.LpType.LT_DO
+                    .OutputAction = clsB310Loop.Action.AC_2CH_DIRECT
                     .NormConst = 100
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 100
-                    If UnitIni(Unit).UnitType = UNITDEF_510 Then
+                    If UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                         .SetpointHighLimit = 200
                     End If
                     .Setpoint = 0
@@ -1022,8 +1022,8 @@ Partial Module Module1
                     .TrendLow = 0
                     .TrendHigh = 100
                     .DGain = 0
-                    .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.DO, UnitIni(Unit).VesselSize, "PGain")
-                    .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.DO, UnitIni(Unit).VesselSize, "IGain")
+                    .PGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_DO, UnitIni(Unit).VesselSize, "PGain")
+                    .IGain = GetDefGain(UnitIni(Unit).UnitType, Not BasicAirSet, clsB310Loop.LpType.LT_DO, UnitIni(Unit).VesselSize, "IGain")
 
                     ' Process Gui Settings.
                     .ABSAudible = goLoops(Unit, NextLp - 2).ABSAudible
@@ -1057,16 +1057,16 @@ Partial Module Module1
                         .DispNum = NextLp + 1
                         .Active = 1
                         .DecimalPlaces = 1
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.Gas
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_GAS
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 3
                         .OutputADevice = 3
                         .OutputMult = 100
                         .OutputTypeA = clsB310Loop.OutType.DAC
                         ' A 415 in GasMixMode 0 or 1 uses a 10000 period, and every other case
                         ' uses 2000. The same rule is repeated for O2, N2 and CO2.
-                        If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = UNITDEF_415) Then
+                        If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = CUnitTypes.UTYBF415) Then
                             .PWMPeriod = 10000
                         Else
                             .PWMPeriod = 2000
@@ -1094,14 +1094,14 @@ Partial Module Module1
                     .DispNum = NextLp + 1
                     .Active = 1
                     .DecimalPlaces = 1
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
-                    .LoopType = clsB310Loop.LpType.Gas
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                    .LoopType = clsB310Loop.LpType.LT_GAS
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .OutputModuleA = 3
                     .OutputADevice = 2
                     .OutputMult = 100
                     .OutputTypeA = clsB310Loop.OutType.DAC
-                    If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = UNITDEF_415) Then
+                    If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = CUnitTypes.UTYBF415) Then
                         .PWMPeriod = 10000
                     Else
                         .PWMPeriod = 2000
@@ -1129,14 +1129,14 @@ Partial Module Module1
                     .DispNum = NextLp + 1
                     .Active = 1
                     .DecimalPlaces = 1
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
-                    .LoopType = clsB310Loop.LpType.Gas
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                    .LoopType = clsB310Loop.LpType.LT_GAS
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .OutputModuleA = 3
                     .OutputADevice = 1
                     .OutputMult = 100
                     .OutputTypeA = clsB310Loop.OutType.DAC
-                    If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = UNITDEF_415) Then
+                    If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = CUnitTypes.UTYBF415) Then
                         .PWMPeriod = 10000
                     Else
                         .PWMPeriod = 2000
@@ -1167,16 +1167,16 @@ Partial Module Module1
                         .DispNum = NextLp + 1
                         .Active = 1
                         .DecimalPlaces = 1
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.Gas
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_GAS
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 3
                         .OutputADevice = 0
                         ' The CO2 output multiplier is 20 and its setpoint is capped at 20 %.
                         ' Display and trend keep the full 0 to 100 range.
                         .OutputMult = 20
                         .OutputTypeA = clsB310Loop.OutType.DAC
-                        If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = UNITDEF_415) Then
+                        If (UnitIni(Unit).GasMixMode < 2) And (UnitIni(Unit).UnitType = CUnitTypes.UTYBF415) Then
                             .PWMPeriod = 10000
                         Else
                             .PWMPeriod = 2000
@@ -1206,9 +1206,9 @@ Partial Module Module1
                         .DispNum = NextLp + 1
                         .Active = 1
                         .DecimalPlaces = 1
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.Gas
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_GAS
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 3
                         .OutputADevice = 0
                         .OutputMult = 100
@@ -1257,9 +1257,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 4
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 4
                         .OutputMult = 100
@@ -1296,9 +1296,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 4
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 4
                         .OutputMult = 100
@@ -1329,9 +1329,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 4
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 4
                         .OutputMult = 100
@@ -1363,9 +1363,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 4
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 4
                         .OutputMult = 100
@@ -1392,7 +1392,7 @@ Partial Module Module1
                     ' On a 510 with a range above 20 and fewer than four TMFCs, O2 gets a fixed
                     ' range instead of the unit's: 32 when the range is at least 63.9, otherwise
                     ' 15. Example: range 50 gives 15, range 64 gives 32, and range 20 keeps 20.
-                    If ((UnitIni(Unit).UnitType = UNITDEF_510) And (UnitIni(Unit).TMFCRange > 20) And (UnitIni(Unit).NumTMFCs < 4)) Then
+                    If ((UnitIni(Unit).UnitType = CUnitTypes.UTY51A) And (UnitIni(Unit).TMFCRange > 20) And (UnitIni(Unit).NumTMFCs < 4)) Then
                         If UnitIni(Unit).TMFCRange >= 63.9 Then
                             SetGasFloParams(loops(NextLp), 32)
                         Else
@@ -1410,9 +1410,9 @@ Partial Module Module1
                     .InputModule = 5
                     .InputDevice = 5
                     .InputType = clsB310Loop.InType.DPR9000
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
-                    .LoopType = clsB310Loop.LpType.FLOW
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                    .LoopType = clsB310Loop.LpType.LT_FLOW
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .OutputModuleA = 5
                     .OutputADevice = 5
                     .OutputMult = 100
@@ -1444,7 +1444,7 @@ Partial Module Module1
                         ' On a 510 with a range above 20, the CO2 range is fixed at 23.584 or
                         ' 11.055, split at the same 63.9 threshold. Otherwise it is 0.737 times
                         ' the unit range. Example: range 20 gives 14.74.
-                        If (UnitIni(Unit).UnitType = UNITDEF_510) And (UnitIni(Unit).TMFCRange > 20) Then
+                        If (UnitIni(Unit).UnitType = CUnitTypes.UTY51A) And (UnitIni(Unit).TMFCRange > 20) Then
                             If UnitIni(Unit).TMFCRange >= 63.9 Then
                                 SetGasFloParams(loops(NextLp), 23.584)
                             Else
@@ -1466,9 +1466,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 6
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 6
                         ' CO2 and NH3 on the third TMFC use an output multiplier of 20. The
@@ -1491,7 +1491,7 @@ Partial Module Module1
                         .LpName = "NH3Flo (3)"
                         .DispNum = NextLp + 1
                         .Active = 1
-                        If (UnitIni(Unit).UnitType = UNITDEF_510) And (UnitIni(Unit).TMFCRange > 20) Then
+                        If (UnitIni(Unit).UnitType = CUnitTypes.UTY51A) And (UnitIni(Unit).TMFCRange > 20) Then
                             If UnitIni(Unit).TMFCRange >= 63.9 Then
                                 SetGasFloParams(loops(NextLp), 32)
                             Else
@@ -1509,9 +1509,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 6
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 6
                         .OutputMult = 20
@@ -1531,7 +1531,7 @@ Partial Module Module1
                         .LpName = "Gs3Flo (3)"
                         .DispNum = NextLp + 1
                         .Active = 1
-                        If (UnitIni(Unit).UnitType = UNITDEF_510) And (UnitIni(Unit).TMFCRange > 20) Then
+                        If (UnitIni(Unit).UnitType = CUnitTypes.UTY51A) And (UnitIni(Unit).TMFCRange > 20) Then
                             If UnitIni(Unit).TMFCRange >= 63.9 Then
                                 SetGasFloParams(loops(NextLp), 32)
                             Else
@@ -1549,9 +1549,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 6
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 6
                         .OutputMult = 100
@@ -1573,7 +1573,7 @@ Partial Module Module1
                         .LpName = "N2Flo  (3)"
                         .DispNum = NextLp + 1
                         .Active = 1
-                        If (UnitIni(Unit).UnitType = UNITDEF_510) And (UnitIni(Unit).TMFCRange > 20) Then
+                        If (UnitIni(Unit).UnitType = CUnitTypes.UTY51A) And (UnitIni(Unit).TMFCRange > 20) Then
                             If UnitIni(Unit).TMFCRange >= 63.9 Then
                                 SetGasFloParams(loops(NextLp), 32)
                             Else
@@ -1591,9 +1591,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 6
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 6
                         .OutputMult = 100
@@ -1629,9 +1629,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 6
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 6
                         .OutputMult = 100.0#
@@ -1660,9 +1660,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 6
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 6
                         .OutputMult = 100
@@ -1700,9 +1700,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 7
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 7
                         .OutputTypeA = clsB310Loop.OutType.DPR9000
@@ -1732,9 +1732,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 7
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 7
                         .OutputMult = 20
@@ -1764,9 +1764,9 @@ Partial Module Module1
                         .InputModule = 5
                         .InputDevice = 7
                         .InputType = clsB310Loop.InType.DPR9000
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
-                        .LoopType = clsB310Loop.LpType.FLOW
-                        .OutputAction = clsB310Loop.Action.Reverse
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                        .LoopType = clsB310Loop.LpType.LT_FLOW
+                        .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 7
                         .OutputMult = 100
@@ -1815,9 +1815,9 @@ Partial Module Module1
                     .InputModule = 5
                     .InputDevice = 3
                     .InputType = clsB310Loop.InType.DPR9000
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
-                    .LoopType = clsB310Loop.LpType.FLOW
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                    .LoopType = clsB310Loop.LpType.LT_FLOW
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .OutputModuleA = 5
                     .OutputADevice = 3
                     .OutputMult = 100
@@ -1830,7 +1830,7 @@ Partial Module Module1
 
                 End With
                 NextLp = NextLp + 1
-            ElseIf ((UnitIni(Unit).UnitType = UNITDEF_510) And BasicAirSet) And UnitIni(Unit).OvlyMix Then ' 510 only
+            ElseIf ((UnitIni(Unit).UnitType = CUnitTypes.UTY51A) And BasicAirSet) And UnitIni(Unit).OvlyMix Then ' 510 only
                 '****************************************
                 'Overlay Flow Loop
                 With loops(NextLp)
@@ -1878,9 +1878,9 @@ Partial Module Module1
                     .InputModule = 5
                     .InputDevice = 3
                     .InputType = clsB310Loop.InType.DPR9000
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
-                    .LoopType = clsB310Loop.LpType.FLOW
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                    .LoopType = clsB310Loop.LpType.LT_FLOW
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .OutputModuleA = 5
                     .OutputADevice = 3
                     .OutputMult = 100
@@ -1898,7 +1898,7 @@ Partial Module Module1
             ' And binds tighter than Or, so this reads: overlay mixing on a unit that is not a
             ' 510, or overlay mixing under cell culture on any unit. A fermentation 510 therefore
             ' gets no overlay gas loops.
-            If (UnitIni(Unit).OvlyMix > 0) And (UnitIni(Unit).UnitType <> UNITDEF_510) Or (UnitIni(Unit).OvlyMix > 0) And BasicAirSet Then
+            If (UnitIni(Unit).OvlyMix > 0) And (UnitIni(Unit).UnitType <> CUnitTypes.UTY51A) Or (UnitIni(Unit).OvlyMix > 0) And BasicAirSet Then
                 '****************************************
                 'Overlay Air Loop
                 With loops(NextLp)
@@ -1912,17 +1912,17 @@ Partial Module Module1
                     .DecimalPlaces = 1
                     .EnableCalibration = 0
                     .Primary1 = 0
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .InputModule = -1
                     .InputDevice = -1
                     .InputType = clsB310Loop.InType.None
-                    .LoopType = clsB310Loop.LpType.Air
+                    .LoopType = clsB310Loop.LpType.LT_MIX
                     .OutputModuleA = 3
                     .OutputADevice = 4
                     .OutputMult = 100
                     .OutputTypeA = clsB310Loop.OutType.DAC
                     .PWMPeriod = 2000
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .NormConst = 100
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 100
@@ -1945,17 +1945,17 @@ Partial Module Module1
                     .DecimalPlaces = 1
                     .EnableCalibration = 0
                     .Primary1 = 0
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .InputModule = -1
                     .InputDevice = -1
                     .InputType = clsB310Loop.InType.None
-                    .LoopType = clsB310Loop.LpType.Air
+                    .LoopType = clsB310Loop.LpType.LT_MIX
                     .OutputModuleA = 3
                     .OutputADevice = 5
                     .OutputMult = 100
                     .OutputTypeA = clsB310Loop.OutType.DAC
                     .PWMPeriod = 2000
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .NormConst = 100
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 100
@@ -1978,17 +1978,17 @@ Partial Module Module1
                     .DecimalPlaces = 1
                     .EnableCalibration = 0
                     .Primary1 = 0
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .InputModule = -1
                     .InputDevice = -1
                     .InputType = clsB310Loop.InType.None
-                    .LoopType = clsB310Loop.LpType.Air
+                    .LoopType = clsB310Loop.LpType.LT_MIX
                     .OutputModuleA = 3
                     .OutputADevice = 6
                     .OutputMult = 100
                     .OutputTypeA = clsB310Loop.OutType.DAC
                     .PWMPeriod = 2000
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .NormConst = 100
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 100
@@ -2011,17 +2011,17 @@ Partial Module Module1
                     .DecimalPlaces = 1
                     .EnableCalibration = 0
                     .Primary1 = 0
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
                     .InputModule = -1
                     .InputDevice = -1
                     .InputType = clsB310Loop.InType.None
-                    .LoopType = clsB310Loop.LpType.Air
+                    .LoopType = clsB310Loop.LpType.LT_MIX
                     .OutputModuleA = 3
                     .OutputADevice = 7
                     .OutputMult = 100
                     .OutputTypeA = clsB310Loop.OutType.DAC
                     .PWMPeriod = 2000
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .NormConst = 100
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 100
@@ -2051,9 +2051,9 @@ Partial Module Module1
                     .InputModule = 2
                     .InputDevice = 1
                     .InputType = clsB310Loop.InType.DigitalHi
-                    .ControlMode = clsB310Loop.ContMode.AutoMan
-                    .LoopType = clsB310Loop.LpType.Level
-                    .OutputAction = clsB310Loop.Action.Reverse
+                    .ControlMode = clsB310Loop.ContMode.CM_AUTO
+                    .LoopType = clsB310Loop.LpType.LT_LEVEL
+                    .OutputAction = clsB310Loop.Action.AC_REVERSE
                     .SetpointLowLimit = 0
                     .SetpointHighLimit = 100
                 End With
@@ -2112,7 +2112,7 @@ Partial Module Module1
                         .AgitBoostInc = UserLoops(i).AgitBoostInc
                         .AgitBoostStart = UserLoops(i).AgitBoostStart
                         .CalFlowRate = UserLoops(i).CalFlowRate
-                        .ControlMode = clsB310Loop.ContMode.AutoMan
+                        .ControlMode = clsB310Loop.ContMode.CM_AUTO
                         .TotalFlowRate = UserLoops(i).TotalFlowRate
                         .LoopType = UserLoops(i).LoopType
                         .OutputAction = UserLoops(i).OutputAction
@@ -2139,10 +2139,10 @@ Partial Module Module1
             If UnitIni(Unit).NumTMFCs < 2 Then
                 ' The range checks skip loops that were not created, whose index is still -1. Only
                 ' the gas loops of the fewer-than-two-TMFC layout are touched.
-                If (OxyLp >= 0) And (OxyLp < 32) Then loops(OxyLp).ControlMode = clsB310Loop.ContMode.AutoMan
-                If (N2Lp >= 0) And (N2Lp < 32) Then loops(N2Lp).ControlMode = clsB310Loop.ContMode.AutoMan
-                If (Air1Lp >= 0) And (Air1Lp < 32) Then loops(Air1Lp).ControlMode = clsB310Loop.ContMode.AutoMan
-                If (CO2Lp >= 0) And (CO2Lp < 32) Then loops(CO2Lp).ControlMode = clsB310Loop.ContMode.AutoMan
+                If (OxyLp >= 0) And (OxyLp < 32) Then loops(OxyLp).ControlMode = clsB310Loop.ContMode.CM_AUTO
+                If (N2Lp >= 0) And (N2Lp < 32) Then loops(N2Lp).ControlMode = clsB310Loop.ContMode.CM_AUTO
+                If (Air1Lp >= 0) And (Air1Lp < 32) Then loops(Air1Lp).ControlMode = clsB310Loop.ContMode.CM_AUTO
+                If (CO2Lp >= 0) And (CO2Lp < 32) Then loops(CO2Lp).ControlMode = clsB310Loop.ContMode.CM_AUTO
             End If
 
             '****************************************
@@ -2172,7 +2172,7 @@ Partial Module Module1
                     .CascadeFrom = DOLp
                     .CascadeOffset = -100
                     .CascadeLowLimit = 250
-                    If UnitIni(Unit).UnitType = UNITDEF_415 Then
+                    If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Then
                         .CascadeHighLimit = 1000
                     Else
                         .CascadeHighLimit = 1200
@@ -2193,7 +2193,7 @@ Partial Module Module1
                             .CascadeFrom = DOLp
                             .CascadeOffset = -100
                             .CascadeLowLimit = 250
-                            If UnitIni(Unit).UnitType = UNITDEF_415 Then
+                            If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Then
                                 .CascadeHighLimit = 1000
                             Else
                                 .CascadeHighLimit = 1200
@@ -2257,13 +2257,13 @@ Partial Module Module1
             CopyAgitCalToBackup(Unit)
 
             ' Handle Sequence If Necessary
-            If UnitIni(Unit).UnitType = UNITDEF_415 Or UnitIni(Unit).UnitType = UNITDEF_510 Then
+            If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Or UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                 ' For 415 and 510 units, CheckSterSeqFile is called first. strFile is then
                 ' switched to the unit's sequencer XML, the path the activation step passes to the
                 ' sequencer. For other units strFile keeps the configuration path, but no
                 ' sequencer is created.
                 CheckSterSeqFile(Unit, True)
-                If UnitIni(Unit).UnitType = UNITDEF_415 Then
+                If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Then
                     strFile = "D:\Active\415STERCFG" & Unit & ".XML"
                 Else
                     strFile = "D:\Active\510STERCFG" & Unit & ".XML"
@@ -2275,7 +2275,7 @@ Partial Module Module1
             If (ActivateChgs = True) Then
 
                 ' Instantiate Sterilization Sequencer Class
-                If UnitIni(Unit).UnitType = UNITDEF_415 Or UnitIni(Unit).UnitType = UNITDEF_510 Then
+                If UnitIni(Unit).UnitType = CUnitTypes.UTYBF415 Or UnitIni(Unit).UnitType = CUnitTypes.UTY51A Then
                     ' The old sequencer reference is dropped and a new one is built for this
                     ' controller from the XML path set above. It is then attached to the
                     ' controller, so the controller and gobjSeq refer to the same instance.
@@ -2284,7 +2284,7 @@ Partial Module Module1
                     objController(Unit).SeqCtrlr = gobjSeq(Unit)
                     ' Power-up starts only when the new sequencer's phase is not already
                     ' PON_COMPLETE.
-                    If gobjSeq(Unit).CurrentPhase <> SequenceController.enumPhase.PON_COMPLETE Then gobjSeq(Unit).PwrUpStart()
+                    If gobjSeq(Unit).CurrentPhase <> SequenceController.clsSequencer.ContSeqPhase.FIL Then gobjSeq(Unit).PwrUpStart()
                     objController(Unit).BF415VesselLight(1) = False
                 End If
 

@@ -5,11 +5,6 @@ Imports System.Management
 
 Partial Module Module1
 
-    ''' <summary>
-    ''' Not read by any method shown here.
-    ''' </summary>
-    Public Const SPI_SCREENSAVETIMEOUT As Integer = 15&
-    Public Const KEY_NOTIFY As Integer = &H10&
 
     ''' <summary>
     ''' Rebuilds the unit's active config in the default file's line order. Each line is kept from
@@ -135,12 +130,12 @@ Partial Module Module1
         For ii = 0 To 3
             For jj = 0 To 31
                 l_LpType = goLoops(ii, jj).LoopType
-                If l_LpType = B310CTRL.clsB310Loop.LpType.ltAIR_CO2 _
-                    Or l_LpType = B310CTRL.clsB310Loop.LpType.ltAGITATION _
-                    Or l_LpType = B310CTRL.clsB310Loop.LpType.ltLOAD_LEVEL _
-                    Or l_LpType = B310CTRL.clsB310Loop.LpType.ltPH Then
-                    If goLoops(ii, jj).ControlMode = B310CTRL.clsB310Loop.ContMode.cmMaintenance Then
-                        ChangeControlMode(ii, jj, B310CTRL.clsB310Loop.ContMode.cmON)
+                If l_LpType = B310CTRL.clsB310Loop.LpType.LT_GAS _
+                    Or l_LpType = B310CTRL.clsB310Loop.LpType.LT_AGIT _
+                    Or l_LpType = B310CTRL.clsB310Loop.LpType.LT_LEVEL _
+                    Or l_LpType = B310CTRL.clsB310Loop.LpType.LT_PH Then
+                    If goLoops(ii, jj).ControlMode = B310CTRL.clsB310Loop.ContMode.CM_MANUAL Then
+                        ChangeControlMode(ii, jj, B310CTRL.clsB310Loop.ContMode.CM_ON)
                     End If
                 End If
             Next jj
@@ -421,7 +416,7 @@ Partial Module Module1
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-SaveINIValue")
             ' The event log entry is written only when a logger exists.
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.ltERROR, B310CTRL.clsNBSEventLogger.LogTargets.ltCONSOLE, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
             End If
 
         Finally
@@ -746,7 +741,7 @@ Partial Module Module1
                 iType = CInt(strTemp)
 
                 ' Slots named "NONE" (any case) and level-type loops are skipped.
-                If UCase(strName) <> "NONE" AndAlso iType <> B310CTRL.clsB310Loop.LpType.ltLEVEL Then
+                If UCase(strName) <> "NONE" AndAlso iType <> B310CTRL.clsB310Loop.LpType.LT_LEVEL Then
                     strNewVal = GetCalibrationItem(Unit, strName, "CalFlowRate")
                     If Not IsNumeric(strNewVal) Then strNewVal = ".016667"
 
@@ -816,12 +811,12 @@ Partial Module Module1
 
                 'Get current mode of temperature loop
                 For ii = 0 To 31
-                    If goLoops(0, ii).LoopType = B310CTRL.clsB310Loop.LpType.ltTEMPERATURE Then
+                    If goLoops(0, ii).LoopType = B310CTRL.clsB310Loop.LpType.LT_TEMP Then
                         iMode = goLoops(0, ii).ControlMode
                         ' A temperature loop not in HOLD switches the prime off immediately. It
                         ' also clears gPrevTempLpMd, so the next entry to HOLD starts a fresh
                         ' countdown.
-                        If iMode <> B310CTRL.clsB310Loop.ContMode.cmHOLD Then
+                        If iMode <> B310CTRL.clsB310Loop.ContMode.CM_AUTO Then
                             gPrimeCount = 1 'This will trigger circulating prime to be off
                             gPrevTempLpMd = 0
                             Exit For
@@ -904,7 +899,7 @@ Partial Module Module1
         ' Uses the first temperature loop in slots 0 to 31. If there is none, iMode keeps its
         ' default value of zero.
         For ii = 0 To 31
-            If goLoops(0, ii).LoopType = B310CTRL.clsB310Loop.LpType.ltTEMPERATURE Then
+            If goLoops(0, ii).LoopType = B310CTRL.clsB310Loop.LpType.LT_TEMP Then
                 iMode = goLoops(0, ii).ControlMode
                 Exit For
             End If
@@ -912,7 +907,7 @@ Partial Module Module1
 
         objOutput = gobjSeq(0).GetOutDevByName("P-5A")
         If Not objOutput Is Nothing Then
-            If iMode <> B310CTRL.clsB310Loop.ContMode.cmON Then
+            If iMode <> B310CTRL.clsB310Loop.ContMode.CM_ON Then
                 objOutput.MaintMode = 0
             Else : objOutput.MaintMode = 1
             End If

@@ -39,7 +39,7 @@ Partial Module Module1
                 ' Every loop of this unit is marked as having no type before the file is read, and
                 ' this reset stays in place even when a later step aborts the load.
                 For K = 0 To 31
-                    goLoops(iUnit, K).LoopType = clsB310Loop.LpType.ltNone
+                    goLoops(iUnit, K).LoopType = LT_NONE
                 Next K
 
                 FileText = ReadTextFile(sFile)
@@ -432,7 +432,7 @@ Partial Module Module1
                 MsgBox(ex.Message, KEY_NOTIFY, "ERROR - LoadConfigFile")
                 ' Writes to the log only when EvLogger exists. The message and the stack trace are
                 ' joined into one text.
-                If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_MESSAGE, clsQUAVOVEXEventLogger.LogTargets.EV_MSG_LOG_FILE, ex.Message & ex.StackTrace)
+                If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End Try
 
             ' Runs after a completed load or one ended by an exception. It does not run after the
@@ -445,7 +445,7 @@ Partial Module Module1
             ' The outer handler catches failures from the inner handler or from the two calls
             ' above. It shows the stack trace as well as the message.
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-LoadConfigFile2")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_MESSAGE, clsQUAVOVEXEventLogger.LogTargets.EV_MSG_LOG_FILE, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try

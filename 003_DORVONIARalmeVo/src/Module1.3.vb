@@ -5,7 +5,6 @@ Partial Module Module1
 
 #Region "Public Constants"
 
-    Public Const TOKEN_ADJUST_PRIVILEGES As Int32 = &H20
 
 #End Region
 
@@ -13,7 +12,7 @@ Partial Module Module1
 
     ''' <summary>
     ''' Builds the whole configuration text in memory and writes it in one call. The text is a
-    ''' [QUAVOVEX] marker, a [Unit] section from UnitIni and MainIni, thirty-two loop sections taken
+    ''' [CONTROLLER] marker, a [Unit] section from UnitIni and MainIni, thirty-two loop sections taken
     ''' from goLoops and the trend settings, then an [END] marker. The labels written here are the
     ''' ones GetString looks up, and several match the field names the Change methods pass to
     ''' SaveDBValue, so renaming a label affects both reading and updating. Errors are reported by
@@ -30,7 +29,7 @@ Partial Module Module1
             End If
         Catch ex As Exception
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         End Try
 
@@ -51,7 +50,7 @@ Partial Module Module1
                 Exit Sub
             End If
 
-            sCurr = ("[QUAVOVEX]" & vbCrLf)
+            sCurr = ("[CONTROLLER]" & vbCrLf)
             sCurr = sCurr & "[Unit]" & vbCrLf
             sCurr = sCurr & "UnitName=" & UnitIni(iUnit).UnitName & vbCrLf
             sCurr = sCurr & "UnitType=" & CStr(UnitIni(iUnit).UnitType) & vbCrLf
@@ -255,7 +254,7 @@ Partial Module Module1
             ' is written from here.
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-SaveConfigFile")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -328,7 +327,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-GetString")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -355,7 +354,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ReadTextFile")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -378,7 +377,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-WriteTextFile")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -400,7 +399,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgPumpSetPoint")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -419,7 +418,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgPumpSetPoint")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -445,7 +444,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgPumpAsgn")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -474,7 +473,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgSetPoint")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -492,7 +491,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgPumpControlMode")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try
@@ -520,7 +519,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgControlMode")
             If Not EvLogger Is Nothing Then _
-                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, _
+                    EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
                     clsQUAVOVEXEventLogger.LogTargets.File, (ex.Message & ex.StackTrace))
         Finally
         End Try

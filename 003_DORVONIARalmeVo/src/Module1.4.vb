@@ -33,7 +33,7 @@ Partial Module Module1
             ' file when a logger exists, and then swallows the exception. Callers therefore get no
             ' signal that the hardware write or the save failed.
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgLpEnableCalib")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -53,7 +53,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgPGain")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -72,7 +72,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgIGain")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -90,7 +90,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgDGain")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -177,7 +177,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgSetLowLimit")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -288,7 +288,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgSetHighLimit")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -312,7 +312,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-chgDspHighLimit")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -335,7 +335,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgDspLowLimit")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -354,7 +354,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgNormConst")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -373,7 +373,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgFilterBand")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -391,7 +391,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgFilterGain")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -436,7 +436,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgPwmPeriod")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -464,7 +464,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgSensitivity")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -484,7 +484,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgDecimalPlaces")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -509,7 +509,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgMAmp0to20")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -528,7 +528,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgDeadBand")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -614,7 +614,7 @@ Partial Module Module1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgZeroCalib")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.Errer, QUAVOVEXLogTargets.LogFile, ex.Message + ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(QUAVOVEXLogType.ERR, QUAVOVEXLogTargets.FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub

@@ -12,7 +12,6 @@ Imports System.Data.OleDb
 Partial Module Module1
 
 
-    Public Const KEY_NOTIFY As Integer = 16
 
     ''' <summary>
     ''' Applies a new span to one loop, then saves the calibration constants the loop derives from
@@ -101,8 +100,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgSpanCalib")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -134,8 +133,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgPumpCalib")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -161,8 +160,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetPumpCalib")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -184,8 +183,8 @@ Partial Module Module1
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetLoopName")
 
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -210,8 +209,8 @@ Partial Module Module1
             sDevCal(1) = "TotalFlowRate"
             strTable = ""
 
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Debug, _
-                clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Debug, _
+                clsQUAVOVEXEventLogger.LogTargets.File, _
                 "Do Pump Totalizers")
 
             fLastTotalFlowRate = 0.0
@@ -261,19 +260,19 @@ Partial Module Module1
                     SaveDBValue(i, 31, sDevCal(1), CStr(goLoops(i, 31).PumpTotalFlowRate), True)
                 Next
 
-                If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Info, _
-                    clsNBSEventLogger.LogTargets.File, _
+                If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Info, _
+                    clsQUAVOVEXEventLogger.LogTargets.File, _
                     "Save Pump Totalizers")
             End If
 
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Debug, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Debug, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             "End Pump Totalizers")
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-PumpCalcTotalFlowRate")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -298,8 +297,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-GetPumpTotalFlowRate")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -339,8 +338,8 @@ Partial Module Module1
             AutoFormat = sFormatted
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-AutoFormat")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -381,8 +380,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-FromatDecimal")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -411,8 +410,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-SaveIniFile")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -439,8 +438,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgCascMinSet")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -459,8 +458,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgCascMaxSet")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -480,8 +479,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgCascOffset")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -500,8 +499,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgCascGain")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -523,8 +522,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgCascGain")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -554,8 +553,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgCascEnable")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -580,8 +579,8 @@ Partial Module Module1
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChgCascLinear")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         Finally
         End Try
@@ -605,15 +604,15 @@ Partial Module Module1
 
             Dim ilp As Integer
             For ilp = 0 To 31
-                If goLoops(Unit, ilp).LoopType = clsB310Loop.LpType.Agitation Then
+                If goLoops(Unit, ilp).LoopType = clsB310Loop.LpType.LT_AGIT Then
                     goLoops(Unit, ilp).CascadeLinearity = Linearity
                 End If
             Next
 
         Catch e As Exception
             MsgBox(e.Message & vbCrLf & vbCrLf & e.StackTrace, MsgBoxStyle.Critical, "ERROR:Module1-ChangeDOCascadeLinearity")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, _
-            clsNBSEventLogger.LogTargets.File, _
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+            clsQUAVOVEXEventLogger.LogTargets.File, _
             e.Message & e.StackTrace)
         End Try
     End Sub

@@ -84,11 +84,28 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-FillMainIni")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorA310Log, clsQUAVOVEXEventLogger.LogTargets.ErrorA310Log, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Names the model of the unit that answered on the bus as Unit: "BF310", "BF415" or "BF510",
+    ''' or "" while the unit has not answered (or reports another type).
+    ''' </summary>
+    Public Sub DetermineUnitType(ByVal Bus As clsB310ControlBus, ByVal Unit As Integer, ByRef TypeName As String)
+        TypeName = ""
+        If Bus Is Nothing OrElse Bus.Controllers(Unit) Is Nothing Then Exit Sub
+        Select Case Bus.Controllers(Unit).UnitType
+            Case CUnitTypes.UTYBF310
+                TypeName = "BF310"
+            Case CUnitTypes.UTYBF415
+                TypeName = "BF415"
+            Case CUnitTypes.UTY51A
+                TypeName = "BF510"
+        End Select
     End Sub
 
     ''' <summary>
@@ -120,7 +137,7 @@ Partial Module Module1
             If objControlBus IsNot Nothing Then
                 ' After this call tStr holds the type string compared below; unknown types and a
                 ' missing control bus both fall back to the BF310 default.
-                DetermineUnitType(objControlBus, ControlUnit, tStr)
+                DetermineUnitType(objControlBus, i, tStr)
                 If tStr = "BF415" Then
                     gsDefFile = "C:\DORVONIA\Locked\BF415CONTROL.DEF"
                 ElseIf tStr = "BF310" Then
@@ -388,7 +405,7 @@ Partial Module Module1
             ' Errors here are logged but not shown, unlike in FillMainIni; fields assigned before
             ' the failure keep their new values.
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorA310Log, clsQUAVOVEXEventLogger.LogTargets.ErrorA310Log, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 

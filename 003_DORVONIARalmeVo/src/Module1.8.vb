@@ -4,7 +4,6 @@ Imports System.IO
 
 Partial Module Module1
 
-    Public Const KEY_NOTIFY As Int32 = &H10
 
     '============================================================================
     '==============ALARM PROCEDURES===============================================
@@ -221,11 +220,11 @@ Partial Module Module1
                     ' to Off_Line and its configuration file is cleared.
                     If goLoops(iUnit, iLoop).InputType = [clsB310Loop].InType.SER Or goLoops(iUnit, iLoop).OutputTypeA = [clsB310Loop].OutType.SER Then   ' the SerialConfigFile And Only ChangeLoopConfig
                         If File.Exists("C:\DORVONIA\SERIALCFG\" & iValue) Then
-                            goLoops(iUnit, iLoop).LoopType = [clsB310Loop].LpType.Serial
+                            goLoops(iUnit, iLoop).LoopType = [clsB310Loop].LpType.LT_SERIAL
                             goLoops(iUnit, iLoop).SerialConfigFile = "C:\DORVONIA\SERIALCFG\" & iValue
                         End If
                     Else
-                        goLoops(iUnit, iLoop).LoopType = [clsB310Loop].LpType.Off_Line
+                        goLoops(iUnit, iLoop).LoopType = LT_NONE
                         goLoops(iUnit, iLoop).SerialConfigFile = ""
                     End If
                 Else 'Leave this sections alone. Else Control when it's a Preset...

@@ -11,8 +11,6 @@ Partial Module Module1
     ''' alarm. The loop scan itself only covers indexes 0 to 31, so module alarms are filed
     ''' under an index that no loop uses.
     ''' </summary>
-    Public Const TOKEN_ADJUST_PRIVILEGES As Int32 = 32
-    Public Const KEY_NOTIFY As Int32 = 16
 
     '---------------------------------------------------------------------------------------
     ' Procedure : TestAlarm
@@ -131,7 +129,7 @@ Partial Module Module1
                         ' Only loops of type lpGSE get a serial comm check. For every other
                         ' loop type the comm state and CommFail are reset on each scan. A True
                         ' SerialDriverStatus is treated as the fault condition.
-                        If goLoops(iunit, iLpIdx).LoopType = clsB310Loop.LpType.lpGSE Then
+                        If goLoops(iunit, iLpIdx).LoopType = clsB310Loop.LpType.LT_SERIAL Then
                             If goLoops(iunit, iLpIdx).SerialDriverStatus Then
                                 ' Test for serial signal loss. 
                                 ' State 1: Possible signal loss due to corrupted packet.
@@ -491,7 +489,7 @@ Partial Module Module1
             ' logger exists, also written to the event log.
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-TestAlarm")
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         End Try
 
@@ -515,7 +513,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-DoesFileExist")
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         End Try
     End Function
@@ -534,7 +532,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-DeleteFile")
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
 
         End Try
@@ -555,7 +553,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-myFileCopy")
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
 
         End Try
@@ -618,7 +616,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-GetLoopSection")
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         End Try
         ' Example: a tag at position 10 with the next "[" at 40 gives 30 characters starting
@@ -666,9 +664,458 @@ Partial Module Module1
 
         Catch ex As Exception
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Loads one loop's settings from the unit's file into goLoops(iUnit, iLoop). Each value falls
+    ''' back to a default when it is missing or not numeric. An exception stops the load with a
+    ''' message box. Values already assigned stay in place, and later ones keep whatever the loop
+    ''' held before.
+    ''' </summary>
+    Public Sub SendFileDBtoDLL(ByVal iUnit As Integer, ByVal iLoop As Integer)
+        'Sub: SendFileDBtoDLL
+        'Function: Read the control file values into DLL.
+        'Inputs: iUnit-Integer indicating which unit is being loaded.
+        '        iLoop-Integer indicating which loop is being loaded. EX: iLoop 0, TC.
+
+        Dim iInType As Integer      'Input type
+        Dim iLow, iHigh As Integer
+        Dim ib, ic, ie, iDeviceNum As Integer    'Temp variables for Int32. ie temp for Enum
+        Dim iFound, iEndfound As Integer
+        Dim sect(), sFilename, sSearch, sEndSearch As String
+        Try
+
+            ' Only loops up to 15 are loaded.
+            If iLoop > 15 Then Exit Sub
+
+            ib = 0              'Device. ex. Thermocouple A
+            ic = 0              'Module. ex. 4-20 mA Input.
+            iDeviceNum = 0      'Output circuit. ex. Relay
+            ie = 0              'Temp variables for Enum (Cast through "IE".
+            iInType = 0         'Input type. ex. 4-16 MAMPS.
+
+            ' There is one file per unit, for example unit 1 reads D:\Active\CONTROL1.CFG.
+            sFilename = "D:\Active\CONTROL" & CStr(iUnit) & ".CFG"
+            'Read control file
+            Dim s1 As String = ReadTextFile(sFilename)
+
+            'Set up the sections to search
+            Dim sLoopSection As String = GetLoopSection(s1, iLoop)
+
+            'Put the Loopname into the DLL
+            Dim sVal As String = GetString(sLoopSection, "Loopname")
+            goLoops(iUnit, iLoop).LpName = sVal
+
+            '*********************************** INPUT SECTION **********************************************
+            '                                                                                           *
+            '    INPUT SECTION - Assign inputs to the global LoopIni information                        *
+            '                                                                                           *
+            '********************************************************************************************
+            'Set the input device according to user settings
+            'Read from the Active Database.
+            sVal = GetString(sLoopSection, "InputDevice")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ib = CInt(sVal) 'Get the device number. 0 Is 1st input.
+
+            sVal = GetString(sLoopSection, "InputModule")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ic = CInt(sVal) 'Get the Module. ie TC module
+
+            sVal = GetString(sLoopSection, "InputType")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ie = CInt(sVal) 'Get the InputType. ie. Thermocouple.
+
+            ' A type of 0, which is also the default for a missing entry, or 255 skips the
+            ' assignment. In that case this method leaves the loop's input device untouched.
+            If ie = 255 Or ie = 0 Then
+            Else
+                Dim fTemp As Boolean = goLoops(iUnit, iLoop).AssignInputDev(ic, ib, ie)
+            End If
+
+            '*********************************** OUTPUT SECTION **********************************************
+            '                                                                                           *
+            '    OUTPUT SECTION - Assign outputs to the global LoopIni information                      *
+            '                                                                                           *
+            '********************************************************************************************
+            sVal = GetString(sLoopSection, "OutputADevice")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ib = CInt(sVal) 'Get the device. ie relay 1
+
+            sVal = GetString(sLoopSection, "OutputModuleA")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ic = CInt(sVal) 'Get the Module. ie TC module
+
+            sVal = GetString(sLoopSection, "OutputTypeA")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ie = CInt(sVal) 'Get the OutputType. ie. Relay open
+
+            ' Same rule as the input: type 0 or 255 skips assigning output A.
+            If ie = 255 Or ie = 0 Then
+            Else
+                goLoops(iUnit, iLoop).AssignOutputDevA(ic, ib, ie)
+            End If
+
+            sVal = GetString(sLoopSection, "OutputBDevice")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ib = CInt(sVal) 'Get the device. ie relay 1
+
+            sVal = GetString(sLoopSection, "OutputModuleB")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ic = CInt(sVal) 'Get the Module. ie TC module
+
+            sVal = GetString(sLoopSection, "OutputTypeB")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ie = CInt(sVal) 'Get the OutputType. ie. Relay open
+
+            ' Type 0 or 255 skips assigning output B.
+            If ie = 255 Or ie = 0 Then
+            Else
+                goLoops(iUnit, iLoop).AssignOutputDevB(ic, ib, ie)
+            End If
+
+            sVal = GetString(sLoopSection, "AuxOutAction")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).AuxOutAction = CType(CInt(sVal), clsB310Loop.Action)
+
+            sVal = GetString(sLoopSection, "AuxOutputDevice")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ib = CInt(sVal) 'Get the device. ie relay 1
+
+            sVal = GetString(sLoopSection, "AuxOutputModule")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ic = CInt(sVal) 'Get the Module. ie TC module
+
+            sVal = GetString(sLoopSection, "AuxOutType")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ie = CInt(sVal) 'Get the OutputType. ie. Relay open
+
+            ' Type 0 or 255 skips assigning the auxiliary output. The aux action above is still
+            ' applied either way.
+            If ie = 255 Or ie = 0 Then
+            Else
+                goLoops(iUnit, iLoop).AssignAuxOutDev(ic, ib, ie)
+            End If
+
+            '*********************************** CASCADE SECTION ********************************************
+
+            sVal = GetString(sLoopSection, "Units")
+            goLoops(iUnit, iLoop).Units = sVal
+
+            'Get the Cascade from info.
+            sVal = GetString(sLoopSection, "CascadeFrom")
+            ' A missing or non-numeric CascadeFrom becomes -1, not 0 like most other entries.
+            If Not IsNumeric(sVal) Then sVal = "-1"
+            goLoops(iUnit, iLoop).CascadeFrom = CInt(sVal)
+
+            'Get the Cascade Gain values.
+            sVal = GetString(sLoopSection, "CascadeGain")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).CascadeGain = CDbl(sVal)
+
+            'Get the Cascade Linearity value.
+
+            sVal = GetString(sLoopSection, "CascadeLinear")
+            If Not IsNumeric(sVal) Then sVal = "1"
+            ' Only an exact 1 keeps the loop linear. Any other number is not stored; the unit-wide
+            ' DOAgitCascLin value is used instead.
+            If CSng(sVal) = 1.0 Then
+                goLoops(iUnit, iLoop).CascLinear = True
+                goLoops(iUnit, iLoop).CascadeLinearity = 1.0
+            Else
+                goLoops(iUnit, iLoop).CascLinear = False
+                goLoops(iUnit, iLoop).CascadeLinearity = UnitIni(iUnit).DOAgitCascLin
+            End If
+
+            'Get the Cascade high limit.
+            sVal = GetString(sLoopSection, "CascadeHighLimit")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).CascadeHiLim = CDbl(sVal)
+
+            'Get the Cascade low limit.
+            sVal = GetString(sLoopSection, "CascadeLowLimit")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).CascadeLoLim = CDbl(sVal)
+
+            'Get the Cascade offset value.
+            sVal = GetString(sLoopSection, "CascadeOffset")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).CascadeOffset = CDbl(sVal)
+
+            'Get the Cascade enable/disable flag.
+            sVal = GetString(sLoopSection, "CascadeEnable")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ' Flags tested with "> 0" accept any positive number. Those tested with "= 1" below
+            ' accept only 1: mAmp0To20, ABSEnable, ABSAudible, DEVEnable and DEVAudible. A file
+            ' value of 2 therefore enables this flag but not those.
+            If CInt(sVal) > 0 Then
+                goLoops(iUnit, iLoop).CascadeEnable = True
+            Else
+                goLoops(iUnit, iLoop).CascadeEnable = False
+            End If
+
+            '*********************************** CONTROL SECTION **********************************************
+
+            sVal = GetString(sLoopSection, "Deadband")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).DeadBand = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "DGain")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).DGain = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "Dispnum")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ' CInt rounds a fractional entry to a whole number, for example "1.7" gives 2. The
+            ' same applies to every CInt read here.
+            goLoops(iUnit, iLoop).DisplayNumber = CInt(sVal)
+
+            sVal = GetString(sLoopSection, "DisplayLowLimit")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).DisplayLowLimit = CInt(sVal)
+
+            'Get the display high limit.
+            sVal = GetString(sLoopSection, "DisplayHighLimit")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).DisplayHighLimit = CInt(sVal)
+
+            sVal = GetString(sLoopSection, "EnableCalibration")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) > 0 Then
+                goLoops(iUnit, iLoop).EnableCalibration = True
+            Else
+                goLoops(iUnit, iLoop).EnableCalibration = False
+            End If
+
+            sVal = GetString(sLoopSection, "IGain")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).IGain = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "PWMPeriod")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).PWMPeriod = CInt(sVal)
+
+            ' LoopType must be loaded before the sensitivity step below, which branches on it.
+            sVal = GetString(sLoopSection, "LoopType")
+            If Not IsNumeric(sVal) Then
+                goLoops(iUnit, iLoop).LoopType = LT_NONE
+            Else
+                ' CType does not check that the number is a defined LpType member, so an
+                ' out-of-range value is stored as it is.
+                goLoops(iUnit, iLoop).LoopType = CType(CInt(sVal), clsB310Loop.LpType)  'casting integer as enum value
+            End If
+
+
+            sVal = GetString(sLoopSection, "PWMPeriod")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).PWMPeriod = CInt(sVal)
+
+            sVal = GetString(sLoopSection, "ControlMode")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            ' ControlMode and OutputAction must both be set before the setpoint limit block, which
+            ' reads them.
+            goLoops(iUnit, iLoop).ControlMode = CType(CInt(sVal), clsB310Loop.ContMode)
+
+            sVal = GetString(sLoopSection, "NormConst")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).NormConst = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "OnModeScale")
+            If Not IsNumeric(sVal) Then sVal = "100.0"
+            goLoops(iUnit, iLoop).OnModeScale = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "OutputAction")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).OutputAction = CType(CInt(sVal), clsB310Loop.Action)
+
+            sVal = GetString(sLoopSection, "OutputMult")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).OutputMult = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "PGain")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).PGain = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "Primary1")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) > 0 Then
+                goLoops(iUnit, iLoop).Primary = True
+            Else
+                goLoops(iUnit, iLoop).Primary = False
+            End If
+
+            sVal = GetString(sLoopSection, "PumpAsgn")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).PumpAssign = CInt(sVal)
+
+            sVal = GetString(sLoopSection, "FilterBand")
+            ' With Option Strict Off the integer default is turned back into the string "0" before
+            ' CSng reads it.
+            If Not IsNumeric(sVal) Then sVal = CInt(0)
+            goLoops(iUnit, iLoop).FilterBand = CSng(sVal)  'casting to singles
+
+            sVal = GetString(sLoopSection, "FilterGain")
+            If Not IsNumeric(sVal) Then sVal = CDbl(1)
+            goLoops(iUnit, iLoop).FilterGain = CSng(sVal)  'casting to singles
+
+            sVal = GetString(sLoopSection, "AgitBoostStart")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).AgitBoostStart = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "AgitBoostInc")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).AgitBoostInc = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "InputOffset")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).InputOffset = CInt(sVal)
+
+
+            '*********************************** CALIBRATION SECTION **********************************************
+
+            sVal = GetString(sLoopSection, "CalSpanGain")
+            If Not IsNumeric(sVal) Then sVal = "1"
+            goLoops(iUnit, iLoop).CalSpanGain = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "ZeroStandard")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).ZeroStandard = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "Sensitivity")
+            If Not IsNumeric(sVal) Then
+                sVal = "0"
+            End If
+
+            'The sensitivity is kept by the loop for loop type 15, otherwise by the hardware module.
+            If goLoops(iUnit, iLoop).LoopType = CType(15, clsB310Loop.LpType) Then
+                goLoops(iUnit, iLoop).Sensitivity = CSng(sVal)
+            Else
+                Dim oHdwModule As clsB310HdwModule = objController(iUnit).HdwModules(2)
+                If Not oHdwModule Is Nothing Then oHdwModule.ProbeSensitivity(iLoop) = CSng(sVal)
+            End If
+
+            sVal = GetString(sLoopSection, "mAmp0To20")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) = 1 Then
+                goLoops(iUnit, iLoop).mAmp0To20 = True
+            Else
+                goLoops(iUnit, iLoop).mAmp0To20 = False
+            End If
+
+            sVal = GetString(sLoopSection, "CalFlowRate")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).PumpCalFlowRate = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "TotalFlowRate")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).PumpTotalFlowRate = CDbl(sVal)
+
+            '*********************************** START ENABLE SECTION *************************************
+
+            sVal = GetString(sLoopSection, "OnModeScale")
+            If Not IsNumeric(sVal) Then sVal = "100"
+            goLoops(iUnit, iLoop).OnModeScale = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "ABSEnable")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) = 1 Then
+                goLoops(iUnit, iLoop).ABSEnable = True
+            Else
+                goLoops(iUnit, iLoop).ABSEnable = False
+            End If
+
+            sVal = GetString(sLoopSection, "ABSAudible")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) = 1 Then
+                goLoops(iUnit, iLoop).ABSAudible = True
+            Else
+                goLoops(iUnit, iLoop).ABSAudible = False
+            End If
+
+            sVal = GetString(sLoopSection, "DEVLow")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).DEVLowLimit = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "DEVHigh")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).DEVHighLimit = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "DEVEnable")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) = 1 Then
+                goLoops(iUnit, iLoop).DEVEnable = True
+            Else
+                goLoops(iUnit, iLoop).DEVEnable = False
+            End If
+
+            sVal = GetString(sLoopSection, "DEVAudible")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) = 1 Then
+                goLoops(iUnit, iLoop).DEVAudible = True
+            Else
+                goLoops(iUnit, iLoop).DEVAudible = False
+            End If
+
+            sVal = GetString(sLoopSection, "DecimalPlaces")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).DecimalPlaces = CInt(sVal)
+            ' DecimalPlaces is stored in two places, on the loop and in gLoopFormat, and both must
+            ' stay in step.
+            gLoopFormat(iUnit, iLoop) = CInt(sVal)
+
+            sVal = GetString(sLoopSection, "Active")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            If CInt(sVal) > 0 Then
+                goLoops(iUnit, iLoop).Active = True
+            Else
+                goLoops(iUnit, iLoop).Active = False
+            End If
+
+            ' In control mode 2 the file's setpoint limits are not read. Limits are fixed at -100
+            ' to 100 when OutputAction is above 1, otherwise 0 to 100. In other modes a missing
+            ' high limit defaults to 1200.
+            If goLoops(iUnit, iLoop).ControlMode <> 2 Then
+                sVal = GetString(sLoopSection, "SetpointHighLimit")
+                If Not IsNumeric(sVal) Then sVal = "1200"
+                Call ChangeSetHighLimit(iUnit, iLoop, CDbl(sVal))
+
+                sVal = GetString(sLoopSection, "SetpointLowLimit")
+                If Not IsNumeric(sVal) Then sVal = "0"
+                Call ChangeSetLowLimit(iUnit, iLoop, CDbl(sVal))
+            Else
+                If goLoops(iUnit, iLoop).OutputAction > 1 Then
+                    goLoops(iUnit, iLoop).SPHighLimit = 100
+                    goLoops(iUnit, iLoop).SPLowLimit = -100
+                Else
+                    goLoops(iUnit, iLoop).SPHighLimit = 100
+                    goLoops(iUnit, iLoop).SPLowLimit = 0
+                End If
+
+            End If
+
+            ' The setpoint is loaded only after its limits have been set.
+            sVal = GetString(sLoopSection, "Setpoint")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            goLoops(iUnit, iLoop).SetPoint = CDbl(sVal)
+
+            sVal = GetString(sLoopSection, "ABSLow")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            Call ChangeAlarmABSLowLimit(iUnit, iLoop, CDbl(sVal))
+
+            sVal = GetString(sLoopSection, "ABSHigh")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            Call ChangeAlarmABSHighLimit(iUnit, iLoop, CDbl(sVal))
+
+        Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, vbCritical, "ERROR:Module1-SendDBtoDLL")
+            If EvLogger Is Nothing = False Then
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            End If
+        Finally
+        End Try
+
     End Sub
 
     ''' <summary>
@@ -678,7 +1125,7 @@ Partial Module Module1
     ''' back with Flush passed on to WriteTextFile. If the loop tag, the following "[", the key
     ''' or its "=" is missing, the routine returns without writing and without a message.
     ''' </summary>
-    Public Sub SaveDBValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String, ByVal sValue As String, ByVal Flush As Boolean)
+    Public Sub SaveDBValue(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal sSection As String, ByVal sValue As String, Optional ByVal Flush As Boolean = False)
 
         Dim iSectionLineStart As Long
         Dim iSectionLineEnd As Long
@@ -702,7 +1149,7 @@ Partial Module Module1
             If Not (EvLogger Is Nothing) Then
                 ' The value is logged before anything is checked, so the log shows the attempt
                 ' even when nothing is written.
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgProcessFlow, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, "SaveDBValue - " & sSection & " " & sValue & ".")
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "SaveDBValue - " & sSection & " " & sValue & ".")
             End If
 
             ' Get access to the Unit .CFG file
@@ -797,7 +1244,7 @@ Partial Module Module1
                     ' The exit entry is logged only after a write; the early exits above log
                     ' nothing.
                     If Not (EvLogger Is Nothing) Then
-                        EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgProcessFlow, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, "Exit SaveDBValue")
+                        EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "Exit SaveDBValue")
                     End If
                 End If
 
@@ -806,7 +1253,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-SaveDBValue")
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         End Try
     End Sub
@@ -852,7 +1299,7 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Module1-GetDBValue")
             If Not (EvLogger Is Nothing) Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.lgError, clsQUAVOVEXEventLogger.LogTargets.lgCommOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         End Try
     End Function

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports B310CTRL.clsB310Loop
-Imports B310CTRL.clsNBSEventLogger
+Imports B310CTRL.clsQUAVOVEXEventLogger
 Partial Module Module1
     '=====================================================================================================================
     Public Const VERSION As String = "Revision BF510 Rev 02.02.0006"
@@ -82,6 +82,11 @@ Partial Module Module1
 	Public Const REG_DWORD As Integer = 4 '32-bit number
 	Public Const REG_LINK As Integer = 6 'Symbolic Link (Unicode)
 	Public Const REG_MULTI_SZ As Integer = 7 'Multiple Unicode strings
+	
+	'Win32 return and flag values
+	Public Const ERROR_SUCCESS As Integer = 0
+	Public Const ENUM_CURRENT_SETTINGS As Integer = -1
+	Public Const CDS_UPDATEREGISTRY As Integer = 1
 	
 	'Get the Drive Type
 	'Module Drive Types
@@ -307,7 +312,7 @@ Partial Module Module1
             ' The message box is always shown; the file log entry is written only when EvLogger
             ' exists.
             If EvLogger Is Nothing Then Exit Sub
-            EvLogger.LogEvent(LogType.ErrorEvent, LogTargets.File, z.Message & z.StackTrace)
+            EvLogger.LogEvent(LogType.ERR, LogTargets.File, z.Message & z.StackTrace)
         Finally
         End Try
     End Sub
@@ -337,7 +342,7 @@ Partial Module Module1
         Catch z As Exception
             MsgBox(z.Message + vbNewLine + vbNewLine + z.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "ERROR:Module1-PositionDialog")
             If EvLogger Is Nothing Then Exit Sub
-            EvLogger.LogEvent(LogType.ErrorEvent, LogTargets.File, z.Message & z.StackTrace)
+            EvLogger.LogEvent(LogType.ERR, LogTargets.File, z.Message & z.StackTrace)
         Finally
         End Try
     End Sub
@@ -451,7 +456,7 @@ Partial Module Module1
         Catch z As Exception
             MsgBox(z.Message + vbNewLine + vbNewLine + z.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "ERROR:Module1-SendDBtoDLL")
             If EvLogger Is Nothing Then Exit Sub
-            EvLogger.LogEvent(LogType.ErrorEvent, LogTargets.File, z.Message & z.StackTrace)
+            EvLogger.LogEvent(LogType.ERR, LogTargets.File, z.Message & z.StackTrace)
         Finally
         End Try
     End Sub
@@ -477,7 +482,7 @@ Partial Module Module1
         Catch z As Exception
             MsgBox(z.Message + vbNewLine + vbNewLine + z.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical + MsgBoxStyle.DefaultButton1, "ERROR:Module1-LoadIniFile")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.ErrorEvent, LogTargets.File, z.Message & z.StackTrace)
+                EvLogger.LogEvent(LogType.ERR, LogTargets.File, z.Message & z.StackTrace)
             End If
 
             ' Clearing strText makes every failure return an empty string, so callers cannot tell

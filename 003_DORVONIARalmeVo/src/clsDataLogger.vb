@@ -36,7 +36,7 @@ Partial Public Class clsDataLogger
         mLogCount += 1
         ' Wraps to 0 after 30000 ticks. It is only read through LogCount.
         If mLogCount > 30000 Then mLogCount = 0
-        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG_MESSAGE, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EVENT_LOG, "DataLogger TimerElapsed")
+        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, "DataLogger TimerElapsed")
 
         If moLoops Is Nothing Then Exit Sub
 
@@ -57,7 +57,7 @@ Partial Public Class clsDataLogger
                         End If
                     End If
                 Catch ex As Exception
-                    If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERROR_MESSAGE, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EVENT_LOG, ex.Message & ex.StackTrace)
+                    If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
                 End Try
             Next
         Next
@@ -66,17 +66,17 @@ Partial Public Class clsDataLogger
             ' Adds the timer period. Keep this equal to the 5000 ms passed to the Timer.
             miLogSeconds += 5
         Catch ex As Exception
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERROR_MESSAGE, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EVENT_LOG, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
         mMutex.ReleaseMutex()
         mbDataLoggerFlag = False
 
-        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG_MESSAGE, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EVENT_LOG, "DataLogger TimerElapsed Exit")
+        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, "DataLogger TimerElapsed Exit")
     End Sub
 
     Public Sub New(ByRef Loops(,) As B310CTRL.clsB310Loop)
-        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG_MESSAGE, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EVENT_LOG, "New clsDataLogger")
+        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, "New clsDataLogger")
 
         mMutex = New Mutex
         miLogSeconds = 0
@@ -104,6 +104,27 @@ Partial Public Class clsDataLogger
 
         'Create DataLogger Timer
         mDLogTmr = New Timer(TmrCallBack, moTmrState, 5000, 5000)
+    End Sub
+
+    ''' <summary>
+    ''' Gives each loop of the unit its value and setpoint logs and starts the unit's eight trend
+    ''' slots empty (no loop selected), on a 60-minute time axis.
+    ''' </summary>
+    Private Sub InitializeTrendSettings(ByVal Unit As Integer)
+        For LoopNum As Integer = 0 To 31
+            moDataArray(Unit, LoopNum) = New clsDataArray(moLoops)
+            moDataArray(Unit, LoopNum).UnitNumber = Unit
+            moDataArray(Unit, LoopNum).LoopNumber = LoopNum
+            moSPArray(Unit, LoopNum) = New clsDataArray(moLoops)
+            moSPArray(Unit, LoopNum).UnitNumber = Unit
+            moSPArray(Unit, LoopNum).LoopNumber = LoopNum
+        Next
+        For Position As Integer = 0 To 7
+            moSettings.SelectedLoopNumber(Unit, Position) = -1
+            moSettings.DisplayHigh(Unit, Position) = 100
+            moSettings.DisplayLow(Unit, Position) = 0
+        Next
+        moSettings.TimeAxisMins(Unit) = 60
     End Sub
 
     Public Function GetLoggedTime(ByVal Unit As Integer, ByVal LoopNum As Integer) As Long
@@ -272,7 +293,7 @@ Partial Public Class clsDataLogger
                 mMutex.ReleaseMutex()
             Catch ex As Exception
                 mMutex.ReleaseMutex()
-                If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERROR_MESSAGE, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EVENT_LOG, ex.Message & ex.StackTrace)
+                If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End Try
 
             Return TotalSeconds
@@ -285,7 +306,7 @@ Partial Public Class clsDataLogger
                 ' Out-of-range indices throw and are logged, and the caller gets Nothing.
                 Return moLoops(Unit, LpNum)
             Catch ex As Exception
-                If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERROR_MESSAGE, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.EVENT_LOG, ex.Message & ex.StackTrace)
+                If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
                 Return Nothing
             End Try
         End Get

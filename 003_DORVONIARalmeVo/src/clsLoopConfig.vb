@@ -772,7 +772,7 @@ Public Class clsLoopConfig
         mUnits = "None"
         mSetpoint = 0.0
         mActive = 0
-        mAuxOutAction = B310CTRL.clsB310Loop.Action.Retransmit
+        mAuxOutAction = B310CTRL.clsB310Loop.Action.AC_DIRECT
         ' Device, module and cascade-source fields start at -1 rather than 0. A 0 in these fields
         ' therefore marks an explicit choice, not the default.
         mAuxOutputDevice = -1
@@ -789,7 +789,7 @@ Public Class clsLoopConfig
         ' 100.
         mCascadeHighLimit = 100.0
         mCascadeOffset = 0.0
-        mControlMode = B310CTRL.clsB310Loop.ContMode.Off
+        mControlMode = B310CTRL.clsB310Loop.ContMode.CM_OFF
         mDeadband = 0.0
         mDecimalPlaces = 1
         mDisplayLowLimit = 0.0
@@ -803,11 +803,11 @@ Public Class clsLoopConfig
         mInputModule = -1
         mInputOffset = 0
         mInputType = B310CTRL.clsB310Loop.InType.AInput
-        mLoopType = B310CTRL.clsB310Loop.LpType.Undefined
+        mLoopType = LT_NONE
         mmAmp0To20 = 0
         mNormConst = 100.0
         mOnModeScale = 20.0
-        mOutputAction = B310CTRL.clsB310Loop.Action.Retransmit
+        mOutputAction = B310CTRL.clsB310Loop.Action.AC_DIRECT
         mOutputADevice = -1
         mOutputBDevice = -1
         mOutputModuleA = -1
@@ -914,7 +914,7 @@ Public Class clsLoopConfig
         sLpCfg = sLpCfg & "InputType=" & mInputType & vbCrLf
         ' For Serial loops the LoopType key holds the serial config file name instead of the enum
         ' number. A reader must accept either form, and a Nothing file name gives an empty value.
-        If mLoopType = B310CTRL.clsB310Loop.LpType.Serial Then
+        If mLoopType = B310CTRL.clsB310Loop.LpType.LT_SERIAL Then
             sLpCfg = sLpCfg & "LoopType=" & msSerCfgFile & vbCrLf
         Else
             sLpCfg = sLpCfg & "LoopType=" & mLoopType & vbCrLf

@@ -5,7 +5,7 @@ Imports B310CTRL
 ''' picks which Setup routine fills the lists. cmdAdd then writes the chosen settings one call at a
 ''' time.
 ''' </summary>
-Public Class frmAddLoop
+Partial Public Class frmAddLoop
 	Inherits System.Windows.Forms.Form
 
 	Private m_Unit As Integer
@@ -269,7 +269,7 @@ Public Class frmAddLoop
 			' Edit mode and the field values must be set before an option is checked below.
 			' Checking fires a Setup routine, which keeps these values only when m_EditFlag is
 			' True.
-			If Not Typ = clsB310Loop.LpType.NotAssigned Then
+			If Not Typ = LT_NONE Then
 				m_EditFlag = True
 				lblAddLp.Text = RM.Rs("EDLP")
 
@@ -293,7 +293,7 @@ Public Class frmAddLoop
 
 			' Setting Checked raises CheckedChanged, which fills the device lists and selects the
 			' loop's current channels.
-			If Typ = clsB310Loop.LpType.AInLp Then
+			If Typ = clsB310Loop.LpType.LT_ANALOG Then
 				optAnalog.Checked = True
 			ElseIf Typ = clsB310Loop.LpType.ChtLp Then
 				optAuxOut.Checked = True
@@ -306,7 +306,7 @@ Public Class frmAddLoop
 				Else
 					optVS420.Checked = True
 				End If
-			ElseIf Typ = clsB310Loop.LpType.UsrLp Then
+			ElseIf Typ = clsB310Loop.LpType.LT_SERIAL Then
 				' Both input and output RS232 means In/Out, RS232 input alone means Input, and any
 				' other UsrLp loop opens as Output.
 				If goLoops(m_Unit, m_Loop).InputType = clsB310Loop.InType.RS232String And goLoops(m_Unit, m_Loop).OutputTypeA = clsB310Loop.OutType.RS232Str Then
@@ -319,7 +319,7 @@ Public Class frmAddLoop
 			End If
 		Catch ex As Exception
 			If EvLogger IsNot Nothing Then
-				EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorMsg, clsNBSEventLogger.LogTargets.File, "Error in frmAddLoop_Load")
+				EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, "Error in frmAddLoop_Load")
 			End If
 		End Try
 	End Sub
@@ -394,7 +394,7 @@ Public Class frmAddLoop
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AddLp-Keybd")
 			If EvLogger IsNot Nothing Then
-				EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorMsg, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+				EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
 			End If
 		Finally
 		End Try
@@ -464,11 +464,11 @@ Public Class frmAddLoop
 
             ' A serial loop's input and output assignments are cleared while the loop is still
             ' UsrLp, before ChangeLoopType replaces the type.
-            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.UsrLp Then
+            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_SERIAL Then
                 ChangeLoopInputAssignment(m_Unit, m_Loop, 255, 0, 0, False)
                 ChangeLoopOutputAssignment(m_Unit, m_Loop, 0, 255, 0, 0, False)
             End If
-            ChangeLoopType(m_Unit, m_Loop, clsB310Loop.LpType.AInLp, False)
+            ChangeLoopType(m_Unit, m_Loop, clsB310Loop.LpType.LT_ANALOG, False)
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
             If IsNumeric(OutA) Then
@@ -534,7 +534,7 @@ Public Class frmAddLoop
                 frmProg.pbProgress.Value += 1
                 frmProg.Refresh()
             End If
-            ChangeControlMode(m_Unit, m_Loop, clsB310Loop.ControlMode.Computer)
+            ChangeControlMode(m_Unit, m_Loop, CM_AUTO)
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
             ChangeCascFrom(m_Unit, m_Loop, -1)
@@ -655,7 +655,7 @@ Public Class frmAddLoop
             If J > 3 Then J += 1
             ' Same as in the analog branch: serial assignments are cleared before the type
             ' changes.
-            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.UsrLp Then
+            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_SERIAL Then
                 ChangeLoopInputAssignment(m_Unit, m_Loop, clsB310Hardware.HDWModules.NoHdwMod, 0, 0, False)
                 ChangeLoopOutputAssignment(m_Unit, m_Loop, 0, clsB310Hardware.HDWModules.NoHdwMod, 0, 0, False)
             End If
@@ -696,7 +696,7 @@ Public Class frmAddLoop
             ChangeLoopOutputAction(m_Unit, m_Loop, clsB310Loop.OutAct.NoAction)
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
-            ChangeControlMode(m_Unit, m_Loop, clsB310Loop.ControlMode.Computer)
+            ChangeControlMode(m_Unit, m_Loop, CM_AUTO)
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
 
@@ -795,7 +795,7 @@ Public Class frmAddLoop
 			J = CInt(OutA) - 1
 			If J > 3 Then J += 1
 
-			If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.UsrLp Then
+			If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_SERIAL Then
 
 				ChangeLoopInputAssignment(m_Unit, m_Loop, clsB310Hardware.HDWModules.NoHdwMod, 0, 0, False)
 				ChangeLoopOutputAssignment(m_Unit, m_Loop, 0, clsB310Hardware.HDWModules.NoHdwMod, 0, 0, False)
@@ -850,7 +850,7 @@ Public Class frmAddLoop
 			frmProg.pbProgress.Value += 1
 			frmProg.Refresh()
 
-			ChangeControlMode(m_Unit, m_Loop, clsB310Loop.ControlMode.Computer)
+			ChangeControlMode(m_Unit, m_Loop, CM_AUTO)
 			frmProg.pbProgress.Value += 1
 			frmProg.Refresh()
 
@@ -929,7 +929,7 @@ Public Class frmAddLoop
 			' 1 to 3, so label n is device n-1.
 			J = CInt(OutA) - 1
 
-            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.UsrLp Then
+            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_SERIAL Then
                 ChangeLoopInputAssignment(m_Unit, m_Loop, clsB310Hardware.HDWModules.NoHdwMod, 0, 0, False)
                 ChangeLoopOutputAssignment(m_Unit, m_Loop, 0, clsB310Hardware.HDWModules.NoHdwMod, 0, 0, False)
             End If
@@ -982,7 +982,7 @@ Public Class frmAddLoop
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
 
-            ChangeControlMode(m_Unit, m_Loop, clsB310Loop.ControlMode.Computer)
+            ChangeControlMode(m_Unit, m_Loop, CM_AUTO)
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
 
@@ -1073,7 +1073,7 @@ Public Class frmAddLoop
                     For lp = 0 To 31
                         ' Searches all four units and all 32 loops for another serial loop on the
                         ' same bus port. The loop being edited is skipped.
-                        If goLoops(iUnit, lp).LoopType = clsB310Loop.LpType.UsrLp And (m_Unit <> iUnit Or m_Loop <> lp) Then
+                        If goLoops(iUnit, lp).LoopType = clsB310Loop.LpType.LT_SERIAL And (m_Unit <> iUnit Or m_Loop <> lp) Then
                             If goLoops(iUnit, lp).PWMPeriod = PortNum Then
                                 bPortInUse = True
                                 FName = goLoops(iUnit, lp).SerialConfigFile
@@ -1175,7 +1175,7 @@ Public Class frmAddLoop
             ChangeLoopType(m_Unit, m_Loop, ListItems(lstInp.SelectedIndex), False)
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
-            ChangeControlMode(m_Unit, m_Loop, clsB310Loop.ControlMode.Computer)
+            ChangeControlMode(m_Unit, m_Loop, CM_AUTO)
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
             ChangeCascFrom(m_Unit, m_Loop, -1)
@@ -1385,7 +1385,7 @@ Public Class frmAddLoop
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AddLp-Keybd")
 			If EvLogger IsNot Nothing Then
-				EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorMsg, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+				EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
 			End If
 		Finally
 		End Try
@@ -1429,7 +1429,7 @@ Public Class frmAddLoop
 					Else
 						' An assigned device is listed only when it belongs to this loop and the
 						' loop is already analog input. Devices of other loops are hidden.
-						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.AInLp Then
+						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_ANALOG Then
 							If Inp(I).LpAssgn = goLoops(m_Unit, m_Loop).LpNumber Then
 								If I < 4 Then
 									lstInp.Items.Add(RM.Rs("AIN") & " " & CStr(I + 1))
@@ -1460,7 +1460,7 @@ Public Class frmAddLoop
 							lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I))
 						End If
 					Else
-						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.AInLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
+						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_ANALOG Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
 							If Outp(I).LpAssgn = goLoops(m_Unit, m_Loop).LpNumber Then
 								If I < 4 Then
 									lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I + 1))
@@ -1577,7 +1577,7 @@ Public Class frmAddLoop
 							lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I))
 						End If
 					Else
-						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.AInLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
+						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_ANALOG Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
 							If Outp(I).LpAssgn = goLoops(m_Unit, m_Loop).LpNumber Then
 								If I < 4 Then
 									lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I + 1))
@@ -1630,7 +1630,7 @@ Public Class frmAddLoop
 					If Outp(I).LpAssgn = -1 Then
 						lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I + 1))
 					Else
-						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.AInLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
+						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_ANALOG Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
 							If Outp(I).LpAssgn = goLoops(m_Unit, m_Loop).LpNumber Then
 								lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I + 1))
 								lstOut.SelectedItem = (RM.Rs("AOUT") & " " & CStr(I + 1))
@@ -1681,7 +1681,7 @@ Public Class frmAddLoop
 							lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I))
 						End If
 					Else
-						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.AInLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
+						If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_ANALOG Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.ChtLp Or goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.VarSpdLo Then
 							If Outp(I).LpAssgn = goLoops(m_Unit, m_Loop).LpNumber Then
 								If I < 4 Then
 									lstOut.Items.Add(RM.Rs("AOUT") & " " & CStr(I + 1))

@@ -2,14 +2,14 @@ Option Strict Off
 Option Explicit On
 
 Imports System.ComponentModel
-Imports B310CTRL.clsNBSEventLogger
+Imports B310CTRL.clsQUAVOVEXEventLogger
 
 ''' <summary>
 ''' Lists the current alarms of one unit, or of one loop in it, in a fixed grid of twelve rows.
 ''' Operators scroll, select rows, and acknowledge alarms, which moves them to the history. While
 ''' the form is active, Timer1 reloads the list every 10000 ms.
 ''' </summary>
-Public Class frmAlarmCurrent
+Partial Public Class frmAlarmCurrent
     ''' <summary>
     ''' Number of grid rows. It must match the twelve designer rows and the "0 To 11" loops.
     ''' FillInTable also uses it as the character limit for loop names, so changing it changes both.
@@ -128,13 +128,13 @@ Public Class frmAlarmCurrent
 
         Try
 
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Information, LogTargets._Both, "frmAlarmCurrent Load")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.INFO, LogTargets.ALL, "frmAlarmCurrent Load")
             UpdateCurrentAlarms()
             SetupPanel4()
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-Load")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
 
         End Try
@@ -207,7 +207,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-SetPanel1")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -259,7 +259,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-SetupPanel2")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -298,7 +298,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-SetupPanel3")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -325,7 +325,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-SetupPanel4")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -374,7 +374,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-LpAlarmButton")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
 
 
@@ -393,7 +393,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-CmdBack")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
 
 
@@ -473,13 +473,13 @@ Public Class frmAlarmCurrent
 
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:AlarmCurrent-FillDataInner")
-                If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+                If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
             End Try
 
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-FillDataOuter")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         End Try
 
     End Sub
@@ -498,7 +498,7 @@ Public Class frmAlarmCurrent
             ClearTable()
         Catch ex As Exception
             MsgBox(("Clear Table" & vbCrLf & vbCrLf & ex.Message), MsgBoxStyle.Critical, "ERROR")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         End Try
 
         Try
@@ -511,7 +511,7 @@ Public Class frmAlarmCurrent
             End If
         Catch ex As Exception
             MsgBox(("Get I bounds" & vbCrLf & vbCrLf & ex.Message), MsgBoxStyle.Critical, "ERROR")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         End Try
 
 
@@ -565,7 +565,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox(("Fill Table" & vbCrLf & vbCrLf & ex.Message & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         End Try
 
     End Sub
@@ -619,7 +619,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-ClearTable")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -659,7 +659,7 @@ Public Class frmAlarmCurrent
             FillInTable()
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-cmdAcknowledge")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -680,7 +680,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-cmdDown")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -701,7 +701,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-cmdUp")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -754,7 +754,7 @@ Public Class frmAlarmCurrent
             FillInTable()
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-cmdAckAll")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -769,7 +769,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-UpdataCurrentAlarms")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -785,7 +785,7 @@ Public Class frmAlarmCurrent
 
         Catch ex As Exception
             MsgBox((ex.Message & vbCrLf & vbCrLf & ex.StackTrace), MsgBoxStyle.Critical, "ERROR:AlarmCurrent-Closing")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         Finally
             'nop
         End Try
@@ -803,16 +803,16 @@ Public Class frmAlarmCurrent
                 Exit Sub
             End If
             TimerFlag = True
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Information, LogTargets._Both, "frmAlarmCurrent Timer Tick")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.INFO, LogTargets.ALL, "frmAlarmCurrent Timer Tick")
             ' The title uses sLoop from the previous reload. A change of loop shows in the title
             ' one tick after the list.
             SetupPanel4()
             UpdateCurrentAlarms()
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Information, LogTargets._Both, "frmAlarmCurrent Timer Tick Exit")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.INFO, LogTargets.ALL, "frmAlarmCurrent Timer Tick Exit")
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:AlarmCurrent-Timer")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Error, LogTargets._Both, (ex.Message & ex.StackTrace))
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, (ex.Message & ex.StackTrace))
         End Try
         ' Cleared after End Try so that a failed refresh does not block later ticks.
         TimerFlag = False
@@ -823,7 +823,7 @@ Public Class frmAlarmCurrent
     ''' Refreshing runs only while this form is active. Deactivate stops it again.
     ''' </summary>
     Private Sub frmAlarmCurrent_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Activated
-        If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType._Information, LogTargets._Both, "frmAlarmCurrent Activate")
+        If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.INFO, LogTargets.ALL, "frmAlarmCurrent Activate")
         Timer1.Enabled = True
     End Sub
 

@@ -1,4 +1,4 @@
-Public Class frmAlarmHistory
+Partial Public Class frmAlarmHistory
 
     ''' <summary>
     ''' This is the number of row label sets on the form. The GetIndex, GetLpName, GetTime,
@@ -91,7 +91,7 @@ Public Class frmAlarmHistory
     Private Sub frmAlarmCurrent_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.InfoMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarmHistory Load")
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.INFO, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, "frmAlarmHistory Load")
             End If
 
             FillData()
@@ -101,7 +101,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-Load")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -177,7 +177,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-SetupPanel1")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -226,7 +226,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-SetupPanel2")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -250,7 +250,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-SetupPanel3")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -268,7 +268,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-SetupPanel4")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -319,14 +319,14 @@ Public Class frmAlarmHistory
             Catch ex As Exception
                 MsgBox(ex.Message)
                 If (EvLogger Is Nothing) = False Then
-                    EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                    EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
                 End If
             End Try
 
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-FillDataOuter")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -384,7 +384,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-FillInTable")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -426,7 +426,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-cmdPurge")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -464,7 +464,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-ClearTable")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -576,7 +576,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-cmdBack")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -595,7 +595,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-cmdDown")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -611,7 +611,7 @@ Public Class frmAlarmHistory
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AlarmHistory-cmdUP")
             If (EvLogger Is Nothing) = False Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ErrMessage, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try

@@ -21,7 +21,7 @@ Imports B310CTRL.clsGSEScale
 ''' another entry is selected or the form is hidden. Before it is released, menu mode is exited or a
 ''' pending calibration is saved.
 ''' </summary>
-Public Class frmCalib
+Partial Public Class frmCalib
 
     ''' <summary>
     ''' Re-entry guard for Timer1_Tick. MsgBox and modal dialogs keep pumping messages, so the timer
@@ -131,7 +131,7 @@ Public Class frmCalib
     Private Sub frmCalib_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
-            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.FUNCTIONCALL, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Load")
+            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Load")
             Me.BackColor = Globals.clrFormBack
             Call PositionScreen(Me)
 
@@ -139,7 +139,7 @@ Public Class frmCalib
 
             ' &H10 is MsgBoxStyle.Critical, the error icon used by every handler in this form.
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-Load")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -215,7 +215,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-FillCal")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -245,7 +245,7 @@ Public Class frmCalib
                 s1 = goLoops(m_UnitNumber, lp).LpName
                 iLoopType = goLoops(m_UnitNumber, lp).LoopType
                 If bactive And bEnableCalibration And iLoopType <> LpType.CALC And goLoops(m_UnitNumber, lp).InputType <> 0 _
-                  And (iLoopType <> LpType.TMFC Or mbEnCalTMFC) Then
+                  And (iLoopType <> LpType.LT_TMFC Or mbEnCalTMFC) Then
                     ' Assigning Nothing resets every field of the structure, so nothing carries
                     ' over from the previous loop.
                     item = Nothing
@@ -285,7 +285,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-FillControls")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -305,7 +305,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-Resize")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -323,7 +323,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-UnitNumber")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -336,7 +336,7 @@ Public Class frmCalib
             Timer1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-Closing")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -375,14 +375,14 @@ Public Class frmCalib
                     Panel3.Visible = False
 
                     With objController(m_UnitNumber)
-                        With .HdwModules(Hardware.ModAddress.CMI)
+                        With .HdwModules(clsB310Controller.HdwType.Probe)
                             ' If the CMI module is missing, the readings fall back to 0 and 0.0,
                             ' so the display shows DRY and 0.0.
                             If Not .ModulePtr Is Nothing Then
                                 ' The entry number maps to the sensor index, e.g. LPNum 33 reads
                                 ' DigitalIn(1) and ProbeSensitivity(1).
-                                iDI = CType(.ModulePtr, clsCMI).DigitalIn(m_LoopNumber - 32)
-                                fSensitivity = CType(.ModulePtr, clsCMI).ProbeSensitivity(m_LoopNumber - 32)
+                                iDI = CType(.ModulePtr, clsB310HdwModule).DigitalIn(m_LoopNumber - 32)
+                                fSensitivity = CType(.ModulePtr, clsB310HdwModule).ProbeSensitivity(m_LoopNumber - 32)
                             Else
                                 iDI = 0
                                 fSensitivity = 0.0
@@ -391,7 +391,7 @@ Public Class frmCalib
                     End With
 
                     'Screen sensitivity decimal to 1 place.
-                    txtCV.Text = Format(fSensitivity, "##0.0")
+                    txtCV.Text = Strings.Format(fSensitivity, "##0.0")
 
                     ' Any positive digital input reads as WET; 0 or a negative value reads as DRY.
                     If iDI > 0 Then
@@ -423,25 +423,25 @@ Public Class frmCalib
 
                     ' For a WPH loop, lblN2 shows the output percent of the WPHAGIT loop whose
                     ' output device is 1; if several loops match, the last one found wins.
-                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.WPH Then
+                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_PH Then
                         Dim i As Integer
                         For i = 0 To 31
-                            If goLoops(m_UnitNumber, i).LoopType = LpType.WPHAGIT Then
+                            If goLoops(m_UnitNumber, i).LoopType = LpType.LT_GAS Then
                                 If goLoops(m_UnitNumber, i).OutputADevice = 1 Then 'N2
                                     ' Shows one decimal place, e.g. 12.34 appears as "12.3" and
                                     ' 0.04 as "0.0".
-                                    lblN2.Text = Format(goLoops(m_UnitNumber, i).OutPercent, "##0.0")
+                                    lblN2.Text = Strings.Format(goLoops(m_UnitNumber, i).OutPercent, "##0.0")
                                 End If
                             End If
                         Next
                     End If
                     ' Same lookup for AUX_PH loops, using their AUX_PH_AGIT partner.
-                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.AUX_PH Then
+                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_PH Then
                         Dim i As Integer
                         For i = 0 To 31
-                            If goLoops(m_UnitNumber, i).LoopType = LpType.AUX_PH_AGIT Then
+                            If goLoops(m_UnitNumber, i).LoopType = LpType.LT_GAS Then
                                 If goLoops(m_UnitNumber, i).OutputADevice = 1 Then 'N2
-                                    lblN2.Text = Format(goLoops(m_UnitNumber, i).OutPercent, "##0.0")
+                                    lblN2.Text = Strings.Format(goLoops(m_UnitNumber, i).OutPercent, "##0.0")
                                 End If
                             End If
                         Next
@@ -453,7 +453,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-Update")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -483,7 +483,7 @@ Public Class frmCalib
             ' The scale panel is managed only for unit 0 with a real loop selected, and only once
             ' mobjScale exists (after zero, span, setup or defaults).
             If m_UnitNumber = 0 And m_LoopNumber >= 0 And m_LoopNumber < 32 Then
-                If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.TEMPGSE Then
+                If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_SERIAL Then
                     If Not mobjScale Is Nothing Then
                         Select Case mobjScale.Status
                             ' In menu mode the scale's own display text is mirrored into
@@ -510,18 +510,18 @@ Public Class frmCalib
                 End If
             End If
 
-            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.FUNCTIONCALL, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Timer Tick")
+            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Timer Tick")
 
             ' CalUpdate runs after the panel switch, so its visibility changes for the loop have
             ' the last word on this tick.
             CalUpdate()
-            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.FUNCTIONCALL, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Timer Tick Exit")
+            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Timer Tick Exit")
 
 
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-Timer1")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
         ' Cleared after the Try block so an exception can't leave the guard stuck on and stop all
@@ -540,7 +540,7 @@ Public Class frmCalib
 
             ' ZeroGSEScale asks the operator to confirm, then zeroes the scale and unlocks span
             ' entry.
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.TEMPGSE Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_SERIAL Then
                 ZeroGSEScale()
             End If
 
@@ -560,7 +560,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-cmdZero")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -635,7 +635,7 @@ Public Class frmCalib
 
         Try
 
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.TEMPGSE Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_SERIAL Then
                 SpanGSEScale()
                 Exit Sub
             ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.SSPH Then
@@ -663,7 +663,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-cmdSpan")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -694,7 +694,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-textZero")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -721,7 +721,7 @@ Public Class frmCalib
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-textSpan")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -761,7 +761,7 @@ Public Class frmCalib
             If m_LoopNumber < 32 Then
                 ' The N2 buttons appear only for WPH or AUX_PH loops on units with fewer than two
                 ' TMFCs.
-                If (goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.WPH Or goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.AUX_PH) And UnitIni(m_UnitNumber).NumTMFCs < 2 Then
+                If (goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_PH Or goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_PH) And UnitIni(m_UnitNumber).NumTMFCs < 2 Then
                     cmdN2ON.BackColor = clrInnerButtonBack
                     cmdN2ON.ForeColor = clrInnerButtonFore
                     ' The Off button always starts highlighted here, whatever the N2 loops are
@@ -795,9 +795,9 @@ Public Class frmCalib
 
                 ' For scale loops the zero button gates span entry, and raw counts and the zero
                 ' text box are hidden because the scale takes no typed zero value.
-                If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.TEMPGSE Then
+                If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_SERIAL Then
                     ' Outside maintenance mode only an Administrator may zero the scale.
-                    If CurrentPrivilegeLevel = UserRoles.Administrator Then
+                    If CurrentPrivilegeLevel = PL_ADMIN Then
                         cmdZero.Enabled = True
                     Else
                         cmdZero.Enabled = False
@@ -865,7 +865,7 @@ Public Class frmCalib
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-ListboxSelect")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -887,7 +887,7 @@ Public Class frmCalib
     ''' reflects loop changes made on other screens.
     ''' </summary>
     Private Sub frmCalib_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.FUNCTIONCALL, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Activate")
+        EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Activate")
         m_LoopNumber = 255
 
         lblLoop.Text = ""
@@ -938,7 +938,7 @@ Public Class frmCalib
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-textZero")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -957,8 +957,8 @@ Public Class frmCalib
 
         Dim lp As Integer
         For lp = 0 To 31
-            If goLoops(m_UnitNumber, lp).LoopType = LpType.WPHAGIT Then
-                ChangeControlMode(m_UnitNumber, lp, clsB310Loop.ControlMode.ModeOff)
+            If goLoops(m_UnitNumber, lp).LoopType = LpType.LT_GAS Then
+                ChangeControlMode(m_UnitNumber, lp, CM_OFF)
                 If goLoops(m_UnitNumber, lp).OutputADevice = 1 Then
                     ChangeSetPoint(m_UnitNumber, lp, 0#)
                 End If
@@ -981,12 +981,12 @@ Public Class frmCalib
 
         Dim lp As Integer
         For lp = 0 To 31
-            If goLoops(m_UnitNumber, lp).LoopType = LpType.WPHAGIT Then
+            If goLoops(m_UnitNumber, lp).LoopType = LpType.LT_GAS Then
                 If goLoops(m_UnitNumber, lp).OutputADevice = 1 Then
-                    ChangeControlMode(m_UnitNumber, lp, clsB310Loop.ControlMode.ModeOpenLoop)
+                    ChangeControlMode(m_UnitNumber, lp, CM_MANUAL)
                     ChangeSetPoint(m_UnitNumber, lp, 100.0#)
                 Else
-                    ChangeControlMode(m_UnitNumber, lp, clsB310Loop.ControlMode.ModeOff)
+                    ChangeControlMode(m_UnitNumber, lp, CM_OFF)
                 End If
             End If
         Next lp
@@ -999,7 +999,7 @@ Public Class frmCalib
     Public Sub ChangeUnitUpdate(ByVal NewUnit As Integer) ' Called when the unit is changed in the update call
         If objController(NewUnit).OITLocked Then
             Me.Close()
-            Globals.MainForm.ChangeScreen(UserForms.RunScreen)
+            Globals.MainForm.ChangeScreen(0)
         Else
 
             ' Rebuild the list for the new unit and go back to no selection, so no loop number
@@ -1067,10 +1067,10 @@ Public Class frmCalib
     ''' </summary>
     Private Sub ShowPanel4()
         'WPH probe settings
-        txtIMax.Text = Format(CSng(goLoops(m_UnitNumber, m_LoopNumber).AgitBoostInc / 100), "#0.00")
-        txtIMin.Text = Format(CSng(goLoops(m_UnitNumber, m_LoopNumber).AgitBoostStart / 100), "#0.00")
-        txtdpH.Text = Format(CSng(goLoops(m_UnitNumber, m_LoopNumber).Sensitivity / 100), "#0.00")
-        txtpH0.Text = Format(goLoops(m_UnitNumber, m_LoopNumber).InputOffset / 100.0F, "#0.00")
+        txtIMax.Text = Strings.Format(CSng(goLoops(m_UnitNumber, m_LoopNumber).AgitBoostInc / 100), "#0.00")
+        txtIMin.Text = Strings.Format(CSng(goLoops(m_UnitNumber, m_LoopNumber).AgitBoostStart / 100), "#0.00")
+        txtdpH.Text = Strings.Format(CSng(goLoops(m_UnitNumber, m_LoopNumber).Sensitivity / 100), "#0.00")
+        txtpH0.Text = Strings.Format(goLoops(m_UnitNumber, m_LoopNumber).InputOffset / 100.0F, "#0.00")
         ' Panel4 is drawn over the ListBox area, hiding the loop list until Close is pressed.
         Panel4.Visible = True
     End Sub
@@ -1105,7 +1105,7 @@ Public Class frmCalib
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-textIMax")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -1131,7 +1131,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-textIMin")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -1157,7 +1157,7 @@ Public Class frmCalib
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-textdpH")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -1182,7 +1182,7 @@ Public Class frmCalib
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, &H10, "ERROR:Calib-textpH0")
-            EvLogger?.LogEvent(LogType.EXCEPTION, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 

@@ -32,7 +32,7 @@ Partial Public Class frmCasc1
     Private Sub frmCasc1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i As Integer
         Try
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Screen, clsQUAVOVEXEventLogger.LogTargets.Disk, "frmCasc1 Load")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCasc1 Load")
             BackColor = clrFormBack
 
             '' check workingunit here
@@ -56,7 +56,7 @@ Partial Public Class frmCasc1
             Next
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Cascade-Load")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.Disk, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -157,7 +157,7 @@ Partial Public Class frmCasc1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Cascade-SaveCasc")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.Disk, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -196,7 +196,7 @@ Partial Public Class frmCasc1
             lblTo.Text = RM.Rs("CASTO")
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Cascade-FillControls")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.Disk, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -274,7 +274,7 @@ Partial Public Class frmCasc1
             AllCasc(MAXSET) = udt1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Cascade-FillAllCasc1")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.Disk, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -294,7 +294,7 @@ Partial Public Class frmCasc1
             For i = 0 To MINOUT
                 ' Remote_OA qualifies except for the loop named "ExhstHtr", and Stepper only when
                 ' its input is a setpoint program.
-                If AllCasc(i).LoopType = CInt(clsB310Loop.LpType.PID) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Prop_Only) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Flow_Distrib) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Man_Chooser) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Lo_Wins) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Hi_Wins) Or (AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Remote_OA) And Not AllCasc(i).LoopName = "ExhstHtr") Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.SP_Prgm) Or (AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Stepper) And AllCasc(i).InpType = clsB310Loop.InType.SetpointProgram) Then
+                If AllCasc(i).LoopType = CInt(clsB310Loop.LpType.PID) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Prop_Only) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Flow_Distrib) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Man_Chooser) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Lo_Wins) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Hi_Wins) Or (AllCasc(i).LoopType = CInt(clsB310Loop.LpType.LT_ANALOG) And Not AllCasc(i).LoopName = "ExhstHtr") Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.SP_Prgm) Or (AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Stepper) And AllCasc(i).InpType = clsB310Loop.InType.SetpointProgram) Then
                     udt = New SimpleLpItems
                     udt.LoopNumber = AllCasc(i).LoopNumber
                     udt.LoopName = AllCasc(i).LoopName
@@ -308,7 +308,7 @@ Partial Public Class frmCasc1
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Cascade-FillLpFrom")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.Disk, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -470,7 +470,7 @@ Partial Public Class frmCasc1
             End Select
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Cascade-FillRow")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.Disk, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try

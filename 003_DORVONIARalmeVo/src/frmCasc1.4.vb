@@ -50,7 +50,7 @@ Partial Public Class frmCasc1
             ' NONE is always index 0 in every box; RemoveItem and SetSelIdx rely on this to clear
             ' a slot.
             cboLp.LoopNumber = MAXSET
-            cboLp.LoopName() = RM.Rs("NONE")
+            cboLp.LoopName = RM.Rs("NONE")
             cboLp.CboIdx = Selected
             cboLp1.Items.Add(cboLp)
             cboLp2.Items.Add(cboLp)
@@ -65,25 +65,25 @@ Partial Public Class frmCasc1
                 ' matches iLpFrom, or its type has no case below, the lists hold only NONE.
                 If AllCasc(i).LoopNumber = iLpFrom Then
                     Select Case AllCasc(i).LoopType
-                        Case LOOPCLASS.Weight, LOOPCLASS.WeightProbe, LOOPCLASS.PhaseProbe
+                        Case LpType.Weight, LpType.WeightProbe, LpType.PhaseProbe
                             j = 0
                             ' In this branch, Analog targets qualify outside Fermentation mode, or
                             ' in it only when output A is not an analog output. Flow targets need
                             ' a 4-20 mA output type, and DiscreteCntr targets need OnOff.
                             Do While j <= MINOUT
                                 'Fill with loops that accept a weight/probe cascade
-                                If AllCasc(j).LoopType = LOOPCLASS.Temperature _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Pressure _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Frequency _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.Flow And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Density _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.Analog And (Not (UnitIni(WrkgUnit).ControlMode = "Fermentation") Or Not (AllCasc(j).OutDevA = TYPEIO.AnalogOut))) _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
+                                If AllCasc(j).LoopType = LpType.LT_TEMP _
+                                  Or AllCasc(j).LoopType = LpType.LT_PRESSURE _
+                                  Or AllCasc(j).LoopType = LpType.Frequency _
+                                  Or (AllCasc(j).LoopType = LpType.LT_FLOW And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
+                                  Or AllCasc(j).LoopType = LpType.Density _
+                                  Or (AllCasc(j).LoopType = LpType.LT_ANALOG And (Not (UnitIni(WrkgUnit).ControlMode = "Fermentation") Or Not (AllCasc(j).OutAType = OutType.DAC))) _
+                                  Or (AllCasc(j).LoopType = LpType.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
                                     ' A target is offered when it has no cascade yet or is already
                                     ' cascaded from this source, so existing links stay
                                     ' selectable. The source entry itself (i = j) is never
                                     ' offered.
-                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = PIDSTATE.NONE Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
+                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = -1 Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
                                         Dim itm2 As SimpleLpItems = New SimpleLpItems
                                         itm2.LoopNumber = AllCasc(j).LoopNumber
                                         itm2.LoopName = AllCasc(j).LoopName
@@ -99,22 +99,22 @@ Partial Public Class frmCasc1
                                 End If
                                 j += 1
                             Loop
-                        Case LOOPCLASS.Ph, LOOPCLASS.DensityNC
+                        Case LpType.LT_PH, LpType.DensityNC
                             j = 0
                             Do While j <= MINOUT
                                 ' In this branch, Analog targets qualify with a digital output A
                                 ' or outside Fermentation mode. Agitation and Level targets are
                                 ' accepted only in this branch.
-                                If AllCasc(j).LoopType = LOOPCLASS.Agitation _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.Analog And AllCasc(j).OutDevA = TYPEIO.DigitalOut) _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.Analog And (Not (UnitIni(WrkgUnit).ControlMode = "Fermentation"))) _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Frequency _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Temperature _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Level _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.Flow And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Pressure _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
-                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = PIDSTATE.NONE Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
+                                If AllCasc(j).LoopType = LpType.LT_AGIT _
+                                  Or (AllCasc(j).LoopType = LpType.LT_ANALOG And AllCasc(j).OutAType = OutType.OnOff) _
+                                  Or (AllCasc(j).LoopType = LpType.LT_ANALOG And (Not (UnitIni(WrkgUnit).ControlMode = "Fermentation"))) _
+                                  Or AllCasc(j).LoopType = LpType.Frequency _
+                                  Or AllCasc(j).LoopType = LpType.LT_TEMP _
+                                  Or AllCasc(j).LoopType = LpType.LT_LEVEL _
+                                  Or (AllCasc(j).LoopType = LpType.LT_FLOW And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
+                                  Or AllCasc(j).LoopType = LpType.LT_PRESSURE _
+                                  Or (AllCasc(j).LoopType = LpType.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
+                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = -1 Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
                                         Dim itm3 As SimpleLpItems = New SimpleLpItems
                                         itm3.LoopNumber = AllCasc(j).LoopNumber
                                         itm3.LoopName = AllCasc(j).LoopName
@@ -130,14 +130,14 @@ Partial Public Class frmCasc1
                                 End If
                                 j += 1
                             Loop
-                        Case LOOPCLASS.DissolvedO2, LOOPCLASS.Density2
+                        Case LpType.LT_DO, LpType.Density2
                             j = 0
                             Do While j <= MINOUT
-                                If AllCasc(j).LoopType = LOOPCLASS.Temperature _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Pressure _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.Flow And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
-                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = PIDSTATE.NONE Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
+                                If AllCasc(j).LoopType = LpType.LT_TEMP _
+                                  Or AllCasc(j).LoopType = LpType.LT_PRESSURE _
+                                  Or (AllCasc(j).LoopType = LpType.LT_FLOW And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
+                                  Or (AllCasc(j).LoopType = LpType.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
+                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = -1 Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
                                         Dim itm4 As SimpleLpItems = New SimpleLpItems
                                         itm4.LoopNumber = AllCasc(j).LoopNumber
                                         itm4.LoopName = AllCasc(j).LoopName
@@ -154,17 +154,17 @@ Partial Public Class frmCasc1
                                 j += 1
                             Loop
                         ' In this branch, every Analog loop qualifies regardless of control mode.
-                        Case LOOPCLASS.DiscreteCntr, LOOPCLASS.Flow
+                        Case LpType.DiscreteCntr, LpType.LT_FLOW
                             j = 0
                             Do While j <= MINOUT
-                                If AllCasc(j).LoopType = LOOPCLASS.Temperature _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Pressure _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Frequency _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.Flow And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Density _
-                                  Or AllCasc(j).LoopType = LOOPCLASS.Analog _
-                                  Or (AllCasc(j).LoopType = LOOPCLASS.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
-                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = PIDSTATE.NONE Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
+                                If AllCasc(j).LoopType = LpType.LT_TEMP _
+                                  Or AllCasc(j).LoopType = LpType.LT_PRESSURE _
+                                  Or AllCasc(j).LoopType = LpType.Frequency _
+                                  Or (AllCasc(j).LoopType = LpType.LT_FLOW And (AllCasc(j).OutAType = OutType._4_20Ma Or AllCasc(j).OutAType = OutType._4_20MaOCV)) _
+                                  Or AllCasc(j).LoopType = LpType.Density _
+                                  Or AllCasc(j).LoopType = LpType.LT_ANALOG _
+                                  Or (AllCasc(j).LoopType = LpType.DiscreteCntr And AllCasc(j).OutAType = OutType.OnOff) Then
+                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = -1 Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
                                         Dim itm5 As SimpleLpItems = New SimpleLpItems
                                         itm5.LoopNumber = AllCasc(j).LoopNumber
                                         itm5.LoopName = AllCasc(j).LoopName
@@ -181,12 +181,12 @@ Partial Public Class frmCasc1
                                 j += 1
                             Loop
                         ' A frequency source accepts only Flow targets, with any output type.
-                        Case LOOPCLASS.Frequency
+                        Case LpType.Frequency
                             j = 0
                             Do While j <= MINOUT
                                 'Fill with loops that accept a frequency cascade
-                                If AllCasc(j).LoopType = LOOPCLASS.Flow Then
-                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = PIDSTATE.NONE Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
+                                If AllCasc(j).LoopType = LpType.LT_FLOW Then
+                                    If (goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = -1 Or goLoops(WrkgUnit, AllCasc(j).LoopNumber).CascadeFrom = iLpFrom) And Not (i = j) Then
                                         Dim itm6 As SimpleLpItems = New SimpleLpItems
                                         itm6.LoopNumber = AllCasc(j).LoopNumber
                                         itm6.LoopName = AllCasc(j).LoopName
@@ -212,7 +212,7 @@ Partial Public Class frmCasc1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-FillLp1")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_LOG, clsQUAVOVEXEventLogger.LogTargets.FILELOG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -289,7 +289,7 @@ Partial Public Class frmCasc1
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-SetSelIdx")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_LOG, clsQUAVOVEXEventLogger.LogTargets.FILELOG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -326,7 +326,7 @@ Partial Public Class frmCasc1
             Next
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cboLPFromSelect")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_LOG, clsQUAVOVEXEventLogger.LogTargets.FILELOG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -457,7 +457,7 @@ Partial Public Class frmCasc1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-CallNumber")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_LOG, clsQUAVOVEXEventLogger.LogTargets.FILELOG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -500,7 +500,7 @@ Partial Public Class frmCasc1
             Next
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-SetButton")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_LOG, clsQUAVOVEXEventLogger.LogTargets.FILELOG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -616,7 +616,7 @@ Partial Public Class frmCasc1
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-RemoveItem")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR_LOG, clsQUAVOVEXEventLogger.LogTargets.FILELOG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub

@@ -91,7 +91,7 @@ Inherits System.Windows.Forms.Form
             ' A failure partway through leaves the boxes already handled updated; nothing is
             ' rolled back.
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-AddItem")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -145,7 +145,7 @@ Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cboLp1Select")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -184,7 +184,7 @@ Inherits System.Windows.Forms.Form
             Call FillRow(5)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cboLp5Select")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -223,7 +223,7 @@ Inherits System.Windows.Forms.Form
             Call FillRow(3)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cboLp3Select")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -262,7 +262,7 @@ Inherits System.Windows.Forms.Form
             Call FillRow(4)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cboLp4Select")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -301,7 +301,7 @@ Inherits System.Windows.Forms.Form
             Call FillRow(2)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cboLp2Select")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -317,7 +317,7 @@ Inherits System.Windows.Forms.Form
             bCascDirty(0) = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdActive1")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -333,7 +333,7 @@ Inherits System.Windows.Forms.Form
             bCascDirty(1) = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdActive2")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -347,7 +347,7 @@ Inherits System.Windows.Forms.Form
             bCascDirty(2) = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdActive3")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -361,7 +361,7 @@ Inherits System.Windows.Forms.Form
             bCascDirty(3) = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdActive4")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -375,7 +375,7 @@ Inherits System.Windows.Forms.Form
             bCascDirty(4) = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdActive5")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -403,7 +403,7 @@ Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextMinSet1Chg")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -416,7 +416,7 @@ Inherits System.Windows.Forms.Form
             Call CallNumber(txtMinSet1, 1, MINSET)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdMinSet2Click")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -439,7 +439,7 @@ Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextMinSet2Chg")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -462,7 +462,7 @@ Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextMinSet3Chg")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -485,7 +485,7 @@ Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextMinSet4Chg")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -507,7 +507,7 @@ Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextMinSet5Chg")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -519,7 +519,7 @@ Inherits System.Windows.Forms.Form
             Call CallNumber(txtMinSet2, 2, MINSET)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdMinSet2Click")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -530,7 +530,7 @@ Inherits System.Windows.Forms.Form
             Call CallNumber(txtMinSet3, 3, MINSET)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdMinSet3Click")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -541,7 +541,7 @@ Inherits System.Windows.Forms.Form
             Call CallNumber(txtMinSet4, 4, MINSET)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdMinSet4Click")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -552,7 +552,7 @@ Inherits System.Windows.Forms.Form
             Call CallNumber(txtMinSet5, 5, MINSET)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-cmdMinSet5Click")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -576,7 +576,7 @@ Inherits System.Windows.Forms.Form
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextMinOut1Chg")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -589,7 +589,7 @@ Inherits System.Windows.Forms.Form
             Call CallNumber(txtMinOut1, 1, MINOUT)
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextMinOut1Clk")
-            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorType, clsNBSEventLogger.LogTargets.Local_Logfile, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then Call EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try

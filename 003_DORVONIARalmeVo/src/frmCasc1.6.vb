@@ -54,8 +54,8 @@ Partial Public Class frmCasc1
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut2Chg")
             ' Logging is skipped without notice when Globals.EvLogger is Nothing.
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -69,8 +69,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut2Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -93,8 +93,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut3Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -107,8 +107,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut3Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -131,8 +131,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut4Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -142,8 +142,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut4Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -166,8 +166,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut5Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -177,8 +177,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMinOut5Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                 clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                 clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -204,8 +204,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet1Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -218,8 +218,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet1Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -242,8 +242,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet2Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -253,8 +253,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet2Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -277,8 +277,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet3Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -288,8 +288,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet3Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -313,8 +313,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet4Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -324,8 +324,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet4Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -348,8 +348,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet5Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -359,8 +359,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxSet5Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -383,8 +383,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut1Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -397,8 +397,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut1Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -420,8 +420,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut2Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -431,8 +431,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut2Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -454,8 +454,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut3Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -465,8 +465,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut3Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -489,8 +489,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut4Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -503,8 +503,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut4Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -525,8 +525,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut5Chg")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -536,8 +536,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-TextMaxOut5Clk")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -548,8 +548,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-PanelLeave1")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -559,8 +559,8 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, _
             "ERROR:Cascade-PanelLeave3")
-            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ApplicationError, _
-                clsQUAVOVEXEventLogger.LogTargets.BothLogs, ex.Message & ex.StackTrace)
+            If Not Globals.EvLogger Is Nothing Then Globals.EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, _
+                clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub

@@ -59,7 +59,7 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-PanelLeave4")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.FileOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -73,7 +73,7 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-PanelLeave2")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.FileOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -88,7 +88,7 @@ Partial Public Class frmCasc1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-PanelLeave5")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.FileOnly, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 

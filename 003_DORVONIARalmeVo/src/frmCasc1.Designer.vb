@@ -66,9 +66,6 @@ Partial Class frmCasc1
     Friend WithEvents Panel4 As System.Windows.Forms.Panel
 
     Private Const MINSET As Integer = 30
-    Private Const MINOUT As Integer = 31
-    Private Const MAXSET As Integer = 32
-    Private Const MAXOUT As Integer = 33
 
     Private clrCmdBack As Object = Globals.clrInnerButtonBack
     Private clrCmdFore As Object = Globals.clrInnerButtonFore

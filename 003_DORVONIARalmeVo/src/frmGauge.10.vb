@@ -56,7 +56,7 @@ Partial Public Class frmGauge
             ' EvLogger may be Nothing, so logging is skipped rather than raising a second
             ' exception inside the Catch.
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, clsNBSEventLogger.LogTargets.Owner, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -84,10 +84,10 @@ Partial Public Class frmGauge
 
         ' Temperature, pH, DO and RPM loops are not given fixed gains here. They are rebuilt
         ' through frmAddLoop for this unit and loop instead.
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.TemperatureCtrl Or _
-            goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.pHCtrl Or _
-            goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.DOCtrl Or _
-            goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.RPMCtrl Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_TEMP Or _
+            goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_PH Or _
+            goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_DO Or _
+            goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_AGIT Then
             ' Unit and LoopNum must be set before ShowDialog so the dialog works on this loop.
             Dim NewLoop As New frmAddLoop
             NewLoop.Visible = False 'note after this, the loop form show's itself (tricky)
@@ -105,8 +105,8 @@ Partial Public Class frmGauge
 
             ' The gauge is redrawn only when the loop still has a type and is not RPMCtrl.
             ' Otherwise the display stays as the dialog left it.
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> clsB310Loop.LpType.uninitialized And _
-                goLoops(m_UnitNumber, m_LoopNumber).LoopType <> clsB310Loop.LpType.RPMCtrl Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LT_NONE And _
+                goLoops(m_UnitNumber, m_LoopNumber).LoopType <> clsB310Loop.LpType.LT_AGIT Then
                 MainForm.ChangeScreenDisp(RM.Rs("GAUGE"))
                 ShowCtlButtons(goLoops(m_UnitNumber, m_LoopNumber).LoopType)
                 ShowAddDelButton()
@@ -118,7 +118,7 @@ Partial Public Class frmGauge
             'the reason why we can't set the PID values to factory like a Pgain to 1.25 is cause they are going to different units.  For now the unit is 100.  But in the future
             'this may not be the case.   If units are the same for all loops.  Then just set to factory values.
 
-        ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.TMFC Then 'TMFC
+        ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_TMFC Then 'TMFC
             ' The TMFC gain pair depends on the unit's TMFCRange, and the test is strict. A range
             ' of 20 gives P 2.5 and I 8, while a range of exactly 15 gives P 8 and I 25.
             If UnitIni(m_UnitNumber).TMFCRange > 15 Then
@@ -266,7 +266,7 @@ Partial Public Class frmGauge
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Gauge-TextPWMClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, clsNBSEventLogger.LogTargets.Owner, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -307,10 +307,10 @@ Partial Public Class frmGauge
     ''' </summary>
     Private Sub OverrideGasLps()
         Dim objMgr As clsB310HdwModule
-        ' objMgr is assigned only when this unit has a controller. Its GASMX_DESIG module is the
+        ' objMgr is assigned only when this unit has a controller. Its gas-mix module is the
         ' one overridden.
         If objController(m_UnitNumber) IsNot Nothing Then
-            objMgr = objController(m_UnitNumber).HdwModules(NBS_MODULE_DESIGNATOR.GASMX_DESIG)
+            objMgr = objController(m_UnitNumber).HdwModules(3)    'gas solenoid module, the gas loops' OutputModuleA
         End If
 
         ' With every box unchecked, the overrides on channels 0 to 3 are released instead of being
@@ -362,7 +362,7 @@ Partial Public Class frmGauge
         Dim i As Integer
         ' The other three gas boxes are cleared first, so on a GasMix loop the four boxes act like
         ' option buttons.
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.GasMix Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_GAS Then
             chkO2.Checked = False
             chkN2.Checked = False
             chkCO2.Checked = False
@@ -375,7 +375,7 @@ Partial Public Class frmGauge
             ' it.
             chkAir.Checked = True
             UnitIni(m_UnitNumber).GasMixMode = 1
-            ShowCtlButtons(clsB310Loop.LpType.GasMix)
+            ShowCtlButtons(clsB310Loop.LpType.LT_GAS)
             SetGasMixMode()
             Exit Sub
         End If
@@ -424,7 +424,7 @@ Partial Public Class frmGauge
         'if the gas mix mode changes or it is in the on mode, look for an existing loop.  If found, only allow one LPAir there
         Dim GasLoop As Integer = -1
         Dim i As Integer
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.GasMix Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_GAS Then
             chkAir.Checked = False
             chkO2.Checked = False
             chkN2.Checked = False
@@ -434,7 +434,7 @@ Partial Public Class frmGauge
             chkCO2.Checked = True
             UnitIni(m_UnitNumber).GasMixMode = 5
             SaveControlIniValue(m_UnitNumber, "GasMixMode", "5")
-            ShowCtlButtons(clsB310Loop.LpType.GasMix)
+            ShowCtlButtons(clsB310Loop.LpType.LT_GAS)
             SetGasMixMode()
             Exit Sub
         End If
@@ -481,7 +481,7 @@ Partial Public Class frmGauge
         'if the gas mix mode changes or it is in the on mode, look for an existing loop.  If found, only allow one LPAir there
         Dim GasLoop As Integer = -1
         Dim i As Integer
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.GasMix Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_GAS Then
             chkAir.Checked = False
             chkO2.Checked = False
             chkCO2.Checked = False
@@ -491,7 +491,7 @@ Partial Public Class frmGauge
             chkN2.Checked = True
             UnitIni(m_UnitNumber).GasMixMode = 4
             SaveControlIniValue(m_UnitNumber, "GasMixMode", "4")
-            ShowCtlButtons(clsB310Loop.LpType.GasMix)
+            ShowCtlButtons(clsB310Loop.LpType.LT_GAS)
             SetGasMixMode()
             Exit Sub
         End If
@@ -537,7 +537,7 @@ Partial Public Class frmGauge
         'if the gas mix mode changes or it is in the on mode, look for an existing loop.  If found, only allow one LPAir there
         Dim GasLoop As Integer = -1
         Dim i As Integer
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.GasMix Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_GAS Then
             chkAir.Checked = False
             chkN2.Checked = False
             chkCO2.Checked = False
@@ -549,7 +549,7 @@ Partial Public Class frmGauge
             ' runs after both are updated.
             UnitIni(m_UnitNumber).GasMixMode = 3
             SaveControlIniValue(m_UnitNumber, "GasMixMode", "3")
-            ShowCtlButtons(clsB310Loop.LpType.GasMix)
+            ShowCtlButtons(clsB310Loop.LpType.LT_GAS)
             SetGasMixMode()
             Exit Sub
         End If
@@ -619,7 +619,7 @@ Partial Public Class frmGauge
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Gauge-txtFB_Click")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.Exception, clsNBSEventLogger.LogTargets.Owner, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 

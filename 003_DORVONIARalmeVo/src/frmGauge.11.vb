@@ -33,7 +33,7 @@ Partial Public Class frmGauge
             ' Shows the message and stack trace to the operator, then writes them to the file log,
             ' but only if EvLogger exists.
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Gauge-txtFG_Click")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -88,7 +88,7 @@ Partial Public Class frmGauge
             ' Same handling as the filter-gain handler: a message box, then a file log entry when
             ' EvLogger exists.
             MsgBox(expError.Message & vbNewLine & vbNewLine & expError.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:AddLp-Keybd")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, expError.Message & expError.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, expError.Message & expError.StackTrace)
         Finally
         End Try
     End Sub
@@ -147,7 +147,7 @@ Partial Public Class frmGauge
 
         Catch expError As Exception
             MsgBox(expError.Message & vbNewLine & vbNewLine & expError.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:AddLp-Keybd")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Errors, clsNBSEventLogger.LogTargets.File, expError.Message & expError.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, expError.Message & expError.StackTrace)
         Finally
         End Try
     End Sub
@@ -237,14 +237,14 @@ Partial Public Class frmGauge
         ' Gas overrides are reapplied only when the unit is in "Fermentation" mode and this loop
         ' is a DO_Transfer loop; VB's And evaluates both sides, so goLoops is read even in other
         ' modes.
-        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.DO_Transfer Then
+        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_DO Then
             OverrideGasLps()
         End If
     End Sub
 
     Private Sub chkN2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkN2.CheckedChanged
         ' Same condition as chkO2: any gas checkbox change reapplies all the overrides.
-        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.DO_Transfer Then
+        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_DO Then
             OverrideGasLps()
 
         End If
@@ -252,7 +252,7 @@ Partial Public Class frmGauge
 
     Private Sub chkCO2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkCO2.CheckedChanged
         ' Same condition as chkO2.
-        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.DO_Transfer Then
+        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_DO Then
             OverrideGasLps()
 
         End If
@@ -260,7 +260,7 @@ Partial Public Class frmGauge
 
     Private Sub chkAir_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAir.CheckedChanged
         ' Same condition as chkO2.
-        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.DO_Transfer Then
+        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_DO Then
             OverrideGasLps()
 
         End If

@@ -38,7 +38,7 @@ Partial Public Class frmGauge
         Dim strLow As String
         Try
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.LtOpEvent, clsNBSEventLogger.LogTargets.LtDatabase, "frmGauge Load")
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.DATABASE, "frmGauge Load")
             End If
             ' Limits come back from GetDBValue as strings and are shown as they are, with no
             ' number formatting.
@@ -50,7 +50,7 @@ Partial Public Class frmGauge
             ' For LpI2CSege loops the database limits are replaced by a fixed 0.0 to 100.0
             ' range and the captions become Low Range and High Range; these captions are
             ' literal English, not looked up through RM.Rs like the others.
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LpI2CSege Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_ANALOG Then
                 strLow = CStr(0)
                 lblCVLowLim.Text = "0.0"
                 strHigh = CStr(100)
@@ -77,7 +77,7 @@ Partial Public Class frmGauge
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Gauge-Load")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsNBSEventLogger.LogType.LtCriticalOrInformationError, clsNBSEventLogger.LogTargets.LtDatabase, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try
@@ -132,7 +132,7 @@ Partial Public Class frmGauge
             cmdAlarmSettings.ForeColor = clrCmdFore
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:SetupControls")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.LtCriticalOrInformationError, clsNBSEventLogger.LogTargets.LtDatabase, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -180,7 +180,7 @@ Partial Public Class frmGauge
             Panel3.Visible = False
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Gauge-Load")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.LtCriticalOrInformationError, clsNBSEventLogger.LogTargets.LtDatabase, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -214,7 +214,7 @@ Partial Public Class frmGauge
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:ShowADDDelBtn")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.LtCriticalOrInformationError, clsNBSEventLogger.LogTargets.LtDatabase, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -228,7 +228,7 @@ Partial Public Class frmGauge
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Gauge-BackBtn")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.LtCriticalOrInformationError, clsNBSEventLogger.LogTargets.LtDatabase, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -285,7 +285,7 @@ Partial Public Class frmGauge
             g.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Gauge-UpdateBar")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.LtCriticalOrInformationError, clsNBSEventLogger.LogTargets.LtDatabase, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -334,7 +334,7 @@ Partial Public Class frmGauge
             ' As everywhere on this form, an error here opens a modal message box and is
             ' logged, so each failing call holds the operator until the box is dismissed.
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Gauge-UpdateBar1")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.LtCriticalOrInformationError, clsNBSEventLogger.LogTargets.LtDatabase, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub

@@ -81,28 +81,28 @@ Partial Public Class frmGauge
                 ' Leaving manual for mode 1 restores the database limits and seeds the set
                 ' point from CurrValue. The new auto set point therefore equals what the loop
                 ' reads at that moment.
-                If iMode = 1 And iOldMode = CONTMODE_Manual Then
+                If iMode = 1 And iOldMode = CM_MANUAL Then
                     goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit = CType(dHighLim, Single)
                     goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = CType(dLowLim, Single)
                     ' CurrValue is taken after the limits are restored, and the set point is
                     ' written last.
                     dSetpt = goLoops(m_UnitNumber, m_LoopNumber).CurrValue
                     goLoops(m_UnitNumber, m_LoopNumber).SetPoint = CType(dSetpt, Single)
-                ElseIf iOldMode = CONTMODE_Auto And iMode = 2 Then
+                ElseIf iOldMode = CM_AUTO And iMode = 2 Then
                     ' Entering manual from auto, on loops other than manual, external-output
                     ' and OHHAL loops, turns the set point into a percent output in a 0 to 100
                     ' range. It is seeded with the present OutPercent, e.g. an output at 37 %
                     ' gives a manual set point of 37.
-                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.EXT_OUTPUT_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.OHHAL_LOOP Then
+                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_GASMIX And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_SERIAL Then
                         goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit = 100
                         goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = 0
                         dSetpt = goLoops(m_UnitNumber, m_LoopNumber).OutPercent
                         goLoops(m_UnitNumber, m_LoopNumber).SetPoint = CType(dSetpt, Single)
                     End If
-                ElseIf iOldMode = CONTMODE_Off And iMode = 2 Then
+                ElseIf iOldMode = CM_OFF And iMode = 2 Then
                     ' Going from off to manual changes limits only on pump loops. They start
                     ' at set point 0 within 0 to 100.
-                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.PUMP_LOOP Then
+                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_AGIT Then
                         goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit = 100
                         goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = 0
                         goLoops(m_UnitNumber, m_LoopNumber).SetPoint = 0
@@ -113,7 +113,7 @@ Partial Public Class frmGauge
                 ' mode is manual again. In that case the case 2 branch below may then
                 ' overwrite them with percent limits. For mode 1 this repeats the assignment
                 ' made above.
-                If iOldMode = CONTMODE_Manual Then
+                If iOldMode = CM_MANUAL Then
                     goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit = CType(dHighLim, Single)
                     goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = CType(dLowLim, Single)
 
@@ -126,24 +126,24 @@ Partial Public Class frmGauge
                     Case 0
                         ' Nothing is sent if the loop is already off; only the button is
                         ' repainted.
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_Off Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_OFF Then
                             ' For a gas-flow loop, OFF is sent to every gas-flow loop in the
                             ' unit and to any loop named exactly "GasFlo", scanning indexes 0
                             ' to 31.
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 ' Example: gas-flow loops at indexes 3 and 4 and a "GasFlo"
-                                ' loop at 5; pressing OFF on loop 3 sends CONTMODE_Off to 3, 4
+                                ' loop at 5; pressing OFF on loop 3 sends CM_OFF to 3, 4
                                 ' and 5. A loop that matches both tests is sent Off twice.
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Off)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_OFF)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Off)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_OFF)
                                     End If
                                 Next
-                            ElseIf IsMixLoop() And iOldMode = CONTMODE_FlowMix Then
+                            ElseIf IsMixLoop() And iOldMode = CM_MIX Then
                                 ' A mix loop that was in flow mix is not passed to
                                 ' ChangeControlMode here; only ChangeMixLpsMode(0) is called.
                                 ChangeMixLpsMode(0)
@@ -155,8 +155,8 @@ Partial Public Class frmGauge
                         cmdOFF.BackColor = Color.Red
                     Case 1, 11
                         'If setting mode to Free, first check to see if mix loop mode is flow mix; if so, set it to off
-                        If iMode = 11 And goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_Free Then
-                            If IsMixLoop() And iOldMode = CONTMODE_FlowMix Then
+                        If iMode = 11 And goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_ON Then
+                            If IsMixLoop() And iOldMode = CM_MIX Then
                                 ChangeMixLpsMode(0)
                             End If
                             ChangeControlMode(m_UnitNumber, m_LoopNumber, iMode)
@@ -167,17 +167,17 @@ Partial Public Class frmGauge
                         cmdAuto.BackColor = Color.LimeGreen : cmdAuto.ForeColor = Color.White
                     Case 2
                         ' Works like OFF across the gas loops, but gas-flow loops go to manual
-                        ' while "GasFlo" loops go to CONTMODE_Free. A loop that is both ends
+                        ' while "GasFlo" loops go to CM_ON. A loop that is both ends
                         ' up Free, because its second call comes last.
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_Manual Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_MANUAL Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Manual)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_MANUAL)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
@@ -189,7 +189,7 @@ Partial Public Class frmGauge
                         ' external-output and OHHAL loops only have their existing limits
                         ' clamped into that range, and MANUAL_LOOP limits are left alone.
                         ' Nothing changes unless bHasHdw is set.
-                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.GAS_FLOW_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.EXT_OUTPUT_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.OHHAL_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_GAS And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_GASMIX And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_SERIAL Then
                             If bHasHdw Then
                                 ' Example: OutputAction 2 gives -100 to 100; OutputAction 0 or
                                 ' 1 gives 0 to 100.
@@ -201,7 +201,7 @@ Partial Public Class frmGauge
                                     goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = 0
                                 End If
                             End If
-                        ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP Then
+                        ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP Then
                             If bHasHdw Then
                                 If iOutputType > 1 Then
                                     ' Clamp example: limits 0 to 500 become 0 to 100, and 20
@@ -229,7 +229,7 @@ Partial Public Class frmGauge
                         ' Non-manual loops now hold a percent set point, so the units label
                         ' shows percent. MANUAL_LOOP loops keep the loop's own units label set
                         ' above.
-                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP Then
                             lblSetptUnits.Text = "( % )"
                         End If
 
@@ -253,17 +253,17 @@ Partial Public Class frmGauge
                         cmdWetOff.BackColor = Color.LimeGreen : cmdWetOff.ForeColor = Color.White
                     Case 6
                         ' Mode 6 spreads across the gas loops like manual, moving gas-flow
-                        ' loops to CONTMODE_O2enrich and "GasFlo" loops to Free. Unlike modes
+                        ' loops to CM_O2_ENRH and "GasFlo" loops to Free. Unlike modes
                         ' 7 to 16, it leaves their set points as they are.
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_O2enrich Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_O2_ENRH Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_O2enrich)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_O2_ENRH)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
@@ -273,18 +273,18 @@ Partial Public Class frmGauge
 
                         cmdO2Enrh.BackColor = Color.LimeGreen : cmdO2Enrh.ForeColor = Color.White
                     Case 7
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_4gas Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_4GAS Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_4gas)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_4GAS)
                                         ' Each gas-flow loop's set point is zeroed right after
                                         ' its mode change, so the new gas mode starts from 0.
                                         ChangeSetPoint(m_UnitNumber, iLpIdx, 0)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
@@ -294,41 +294,41 @@ Partial Public Class frmGauge
 
                         cmd4Gas.BackColor = Color.LimeGreen : cmd4Gas.ForeColor = Color.White
                     Case 8
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_Sparge Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_SPARGE Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
                                         ' The sparge mode given to each gas-flow loop depends
-                                        ' on the unit's GasMixMode: 5 gives CONTMODE_Sparge, 1
-                                        ' gives CONTMODE_ADA and 4 gives CONTMODE_Sparge2.
+                                        ' on the unit's GasMixMode: 5 gives CM_SPARGE, 1
+                                        ' gives mode 18 and 4 gives mode 17.
                                         ' With any other value the mode is not changed, but
                                         ' the set point is still zeroed.
                                         If UnitIni(m_UnitNumber).GasMixMode = 5 Then
-                                            ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Sparge)
+                                            ChangeControlMode(m_UnitNumber, iLpIdx, CM_SPARGE)
                                         ElseIf UnitIni(m_UnitNumber).GasMixMode = 1 Then
-                                            ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_ADA)
+                                            ChangeControlMode(m_UnitNumber, iLpIdx, 18)
                                         ElseIf UnitIni(m_UnitNumber).GasMixMode = 4 Then
-                                            ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Sparge2)
+                                            ChangeControlMode(m_UnitNumber, iLpIdx, 17)
                                         End If
                                         ChangeSetPoint(m_UnitNumber, iLpIdx, 0)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
                                 ' When this loop is not gas-flow, sparge goes through
                                 ' ChangeMixLpsMode rather than to this loop alone. This
                                 ' happens whatever IsMixLoop would return.
-                                ChangeMixLpsMode(CONTMODE_Sparge)
+                                ChangeMixLpsMode(CM_SPARGE)
                             End If
 
                         End If
 
                         ' The mix-flow box is shown for any MIX_FLOW_LOOP in sparge, even when
                         ' the mode was already sparge and nothing was switched.
-                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.MIX_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_MIX Then
                             lblMixFlow.Visible = True
                             txtMixFlow.Visible = True
                         End If
@@ -339,16 +339,16 @@ Partial Public Class frmGauge
                         ' Modes 9, 10, 14 and 16 follow the mode 7 pattern with their own mode
                         ' constants: switch every gas-flow loop, zero its set point and free
                         ' "GasFlo" loops. All of them highlight the 4-gas button.
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_PrecO2 Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_NOA Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_PrecO2)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_NOA)
                                         ChangeSetPoint(m_UnitNumber, iLpIdx, 0)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
@@ -357,16 +357,16 @@ Partial Public Class frmGauge
                         End If
                         cmd4Gas.BackColor = Color.LimeGreen : cmd4Gas.ForeColor = Color.White
                     Case 10
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_PostO2 Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_COA Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_PostO2)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_COA)
                                         ChangeSetPoint(m_UnitNumber, iLpIdx, 0)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
@@ -376,16 +376,16 @@ Partial Public Class frmGauge
 
                         cmd4Gas.BackColor = Color.LimeGreen : cmd4Gas.ForeColor = Color.White
                     Case 14
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_CO2Inj Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_NH3OA Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_CO2Inj)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_NH3OA)
                                         ChangeSetPoint(m_UnitNumber, iLpIdx, 0)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
@@ -395,16 +395,16 @@ Partial Public Class frmGauge
 
                         cmd4Gas.BackColor = Color.LimeGreen : cmd4Gas.ForeColor = Color.White
                     Case 16
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_mixCO2 Then
-                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.GAS_FLOW_LOOP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_O2N2 Then
+                            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                                 Dim iLpIdx As Integer
                                 For iLpIdx = 0 To 31
-                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.GAS_FLOW_LOOP Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_mixCO2)
+                                    If goLoops(m_UnitNumber, iLpIdx).LoopType = LpType.LT_GAS Then
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_O2N2)
                                         ChangeSetPoint(m_UnitNumber, iLpIdx, 0)
                                     End If
                                     If goLoops(m_UnitNumber, iLpIdx).LpName = "GasFlo" Then
-                                        ChangeControlMode(m_UnitNumber, iLpIdx, CONTMODE_Free)
+                                        ChangeControlMode(m_UnitNumber, iLpIdx, CM_ON)
                                     End If
                                 Next
                             Else
@@ -421,8 +421,8 @@ Partial Public Class frmGauge
                         txtMixFlow.Visible = True
                         ' The mix loops are switched only when this loop is not already in
                         ' flow mix, so pressing it again only repaints the screen.
-                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CONTMODE_FlowMix Then
-                            ChangeMixLpsMode(CONTMODE_FlowMix)
+                        If goLoops(m_UnitNumber, m_LoopNumber).ControlMode <> CM_MIX Then
+                            ChangeMixLpsMode(CM_MIX)
                         End If
                 End Select
 
@@ -436,7 +436,7 @@ Partial Public Class frmGauge
             ' Shows both the message and the stack trace in a critical message box. The same
             ' text goes to the file log only when EvLogger exists.
             MsgBox(exc.Message & ControlChars.NewLine & ControlChars.NewLine & exc.StackTrace, CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, MsgBoxStyle), "ERROR:Gauge-ChangeCtlMode")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.LogError, CType(clsQUAVOVEXEventLogger.LogTargets.LogToFile, clsQUAVOVEXEventLogger.LogTargets), exc.Message & exc.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, CType(clsQUAVOVEXEventLogger.LogTargets.FILE, clsQUAVOVEXEventLogger.LogTargets), exc.Message & exc.StackTrace)
         Finally
 
         End Try
@@ -450,7 +450,7 @@ Partial Public Class frmGauge
     Public Function IsMixLoop() As Boolean
         ' Fermentation units and loops that are not MIX_FLOW_LOOP are never mix loops. VB's Or
         ' evaluates both sides, so goLoops is indexed even for a Fermentation unit.
-        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" Or goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MIX_FLOW_LOOP Then
+        If UnitIni(m_UnitNumber).ControlMode = "Fermentation" Or goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_MIX Then
             Return False
         End If
         ' Input device 3 is never a mix loop under any gas mix mode.
@@ -499,7 +499,7 @@ Partial Public Class frmGauge
     Public Function GetMixLoopGas(ByVal iUnit As Integer, ByVal iLoop As Integer) As Integer
         ' -1 is the only no-gas result. This test and the input-device-3 test below match the
         ' first two tests in IsMixLoop, but here they apply to the given unit and loop.
-        If UnitIni(iUnit).ControlMode = "Fermentation" Or goLoops(iUnit, iLoop).LoopType <> LpType.MIX_FLOW_LOOP Then
+        If UnitIni(iUnit).ControlMode = "Fermentation" Or goLoops(iUnit, iLoop).LoopType <> LpType.LT_MIX Then
             Return -1
         End If
         ' Read once here, and every mapping below keys off this value.
@@ -594,6 +594,57 @@ Partial Public Class frmGauge
         ' mode 3 with one TMFC.
         Return -1
     End Function
+
+	''' <summary>
+	''' Only loops on input module 5 are changed. GasMixMode values other than 1, 3, 4 and 5 change
+	''' nothing.
+	''' </summary>
+	Public Sub ChangeMixLpsMode(ByVal CMode As Integer)
+		Select Case Globals.UnitIni(m_UnitNumber).GasMixMode
+			Case 3
+				For iLp As Integer = 0 To 31
+					If Globals.UnitIni(m_UnitNumber).NumTMFCs = 2 Then
+						If Globals.goLoops(m_UnitNumber, iLp).InputModule = 5 Then
+							If Globals.goLoops(m_UnitNumber, iLp).InputDevice = 4 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 5 Then Module1.ChangeControlMode(m_UnitNumber, iLp, CMode)
+						End If
+					Else
+						' NumTMFCs of any value other than 2, including 0 or 1, uses devices 5 and
+						' 6.
+						If Globals.goLoops(m_UnitNumber, iLp).InputModule = 5 Then
+							If Globals.goLoops(m_UnitNumber, iLp).InputDevice = 5 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 6 Then Module1.ChangeControlMode(m_UnitNumber, iLp, CMode)
+						End If
+					End If
+				Next
+			Case 4
+				For iLp As Integer = 0 To 31
+					If Globals.goLoops(m_UnitNumber, iLp).InputModule = 5 Then
+						If Globals.goLoops(m_UnitNumber, iLp).InputDevice = 4 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 5 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 6 Then Module1.ChangeControlMode(m_UnitNumber, iLp, CMode)
+					End If
+				Next
+			Case 5
+				For iLp As Integer = 0 To 31
+					If Globals.goLoops(m_UnitNumber, iLp).InputModule = 5 Then
+						' Every device from 4 upward is switched.
+						If Globals.goLoops(m_UnitNumber, iLp).InputDevice >= 4 Then Module1.ChangeControlMode(m_UnitNumber, iLp, CMode)
+					End If
+				Next
+			Case 1
+				' NumTMFCs values other than 3 or 4 change nothing.
+				If Globals.UnitIni(m_UnitNumber).NumTMFCs = 4 Then
+					For iLp As Integer = 0 To 31
+						If Globals.goLoops(m_UnitNumber, iLp).InputModule = 5 Then
+							If Globals.goLoops(m_UnitNumber, iLp).InputDevice = 4 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 5 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 7 Then Module1.ChangeControlMode(m_UnitNumber, iLp, CMode)
+						End If
+					Next
+				ElseIf Globals.UnitIni(m_UnitNumber).NumTMFCs = 3 Then
+					For iLp As Integer = 0 To 31
+						If Globals.goLoops(m_UnitNumber, iLp).InputModule = 5 Then
+							If Globals.goLoops(m_UnitNumber, iLp).InputDevice = 4 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 5 Or Globals.goLoops(m_UnitNumber, iLp).InputDevice = 6 Then Module1.ChangeControlMode(m_UnitNumber, iLp, CMode)
+						End If
+					Next
+				End If
+		End Select
+	End Sub
 
 #End Region
 

@@ -463,7 +463,7 @@ Partial Public Class frmGauge
             ' Manual mode on any loop type except lpSN2 shows output-percentage limits in the
             ' setpoint labels instead of the loop's display range. Both sides of the And are
             ' always evaluated, because And does not short-circuit.
-            If iCtlMode = 2 And goLoops(Me.m_UnitNumber, Me.m_LoopNumber).LoopType <> clsB310Loop.LpType.lpSN2 Then
+            If iCtlMode = 2 And goLoops(Me.m_UnitNumber, Me.m_LoopNumber).LoopType <> clsB310Loop.LpType.LT_VSPUMP Then
                 ' An iOutAction above 2 selects a two-sided range of -100 to 100. Values of 2 or
                 ' below give 0 to 100. For example, an iOutAction of 3 takes this branch, and 2
                 ' takes the Else.
@@ -507,7 +507,7 @@ Partial Public Class frmGauge
             ' An lpSN2 loop in any mode other than 1 copies the setpoint labels just set. Mode 11
             ' counts as "other than 1" here. In mode 1, lpSN2 falls through to the same iOutAction
             ' rule as every other loop type.
-            If goLoops(Me.m_UnitNumber, Me.m_LoopNumber).LoopType = clsB310Loop.LpType.lpSN2 And iCtlMode <> 1 Then
+            If goLoops(Me.m_UnitNumber, Me.m_LoopNumber).LoopType = clsB310Loop.LpType.LT_VSPUMP And iCtlMode <> 1 Then
                 Me.lblOutLowLim.Text = Me.lblSetLowLim.Text
                 Me.lblOutHighLim.Text = Me.lblSetHighLim.Text
             ElseIf iOutAction > 2 Then
@@ -561,7 +561,7 @@ Partial Public Class frmGauge
                 ' The "%" unit is chosen only when all three input values show no physical input
                 ' and the loop is not lpSN2. Any real module or device number, or any nonzero
                 ' input type, shows sUnits instead.
-                If iIpType = 0 And iIpMod = -1 And iIpDev = -1 And goLoops(Me.m_UnitNumber, Me.m_LoopNumber).LoopType <> clsB310Loop.LpType.lpSN2 Then
+                If iIpType = 0 And iIpMod = -1 And iIpDev = -1 And goLoops(Me.m_UnitNumber, Me.m_LoopNumber).LoopType <> clsB310Loop.LpType.LT_VSPUMP Then
                     Me.lblUnits.Text = "%"
                 Else
                     Me.lblUnits.Text = sUnits
@@ -569,7 +569,7 @@ Partial Public Class frmGauge
 
                 errLoc = 12
                 'this is for the current readbacks
-                If iLpType = clsB310Loop.LpType.lpIFLOW Then
+                If iLpType = 111 Then
                     ' This check uses the iLpType field, not the LoopType read from goLoops in the
                     ' checks above.
                     errLoc = 13
@@ -662,7 +662,7 @@ Partial Public Class frmGauge
             If EvLogger IsNot Nothing Then
                 ' The message and stack trace are joined with no separator and sent to both log
                 ' targets as an error entry.
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.Both, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
             End If
             ' The form closes only after the user dismisses the message box, because MsgBox blocks
             ' until then. Any error therefore ends this gauge window rather than letting it keep

@@ -20,7 +20,7 @@ Partial Public Class frmGauge
 		Catch ex As Exception
 			
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Gauge-Closing")
-			If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.Error, LogTargets.FileOnly, ex.Message + ex.StackTrace)
+			If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.ERR, LogTargets.FILE, ex.Message + ex.StackTrace)
 			
 		Finally
 			
@@ -37,7 +37,7 @@ Partial Public Class frmGauge
 		Catch ex As Exception
 			
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Gauge-UpdateForm")
-			If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.Error, LogTargets.FileOnly, ex.Message + ex.StackTrace)
+			If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.ERR, LogTargets.FILE, ex.Message + ex.StackTrace)
 			
 		Finally
 			
@@ -426,7 +426,7 @@ Partial Public Class frmGauge
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Gauge-ShowCtlButtons")
-            If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.Error, LogTargets.FileOnly, ex.Message + ex.StackTrace)
+            If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.ERR, LogTargets.FILE, ex.Message + ex.StackTrace)
 
         Finally
 
@@ -444,14 +444,14 @@ Partial Public Class frmGauge
             chkN2.Checked = False
             chkCO2.Checked = False
 
-            If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = ContMode.QUAVOVEX_O2_Enrichment Then Exit Sub
+            If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_O2_ENRH Then Exit Sub
 
-            ChangeCtlMode(ContMode.QUAVOVEX_O2_Enrichment)
+            ChangeCtlMode(CM_O2_ENRH)
 
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Gauge-cmdO2Enrh")
-            If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.Error, LogTargets.FileOnly, ex.Message + ex.StackTrace)
+            If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.ERR, LogTargets.FILE, ex.Message + ex.StackTrace)
 
         Finally
 
@@ -474,7 +474,7 @@ Partial Public Class frmGauge
                 lblOffTime.Text = RM.Rs("CCOF")
                 txtCyTime.Text = UnitIni(m_UnitNumber).GasMixCycleTime - UnitIni(m_UnitNumber).GasMixOffTime
                 txtOffTime.Text = UnitIni(m_UnitNumber).GasMixOffTime
-            ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.Gas_Flow Then 
+            ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then 
                 chkAir.Checked = False
                 chkO2.Checked = False
                 chkN2.Checked = False
@@ -483,30 +483,30 @@ Partial Public Class frmGauge
 
             If (UnitIni(m_UnitNumber).GasMixMode = 5) Then
                 'mix 4
-                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = ContMode.QUAVOVEX4_Gas Then Exit Sub
-                ChangeCtlMode(ContMode.QUAVOVEX4_Gas)
+                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_4GAS Then Exit Sub
+                ChangeCtlMode(CM_4GAS)
             ElseIf (UnitIni(m_UnitNumber).GasMixMode = 4) Then 
                 'mix 1
-                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = ContMode.QUAVOVEX3TGS_Mix1 Then Exit Sub
-                ChangeCtlMode(ContMode.QUAVOVEX3TGS_Mix1)
+                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_NOA Then Exit Sub
+                ChangeCtlMode(CM_NOA)
             ElseIf (UnitIni(m_UnitNumber).GasMixMode = 3) Then 
                 'mix 2
-                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = ContMode.QUAVOVEX2TGS_Mix2 Then Exit Sub
-                ChangeCtlMode(ContMode.QUAVOVEX2TGS_Mix2)
+                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_O2N2 Then Exit Sub
+                ChangeCtlMode(CM_O2N2)
             ElseIf (UnitIni(m_UnitNumber).GasMixMode = 1) Then 
                 'mix 3
-                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = ContMode.QUAVOVEX3TGS_Mix3 Then Exit Sub
-                ChangeCtlMode(ContMode.QUAVOVEX3TGS_Mix3)
+                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_COA Then Exit Sub
+                ChangeCtlMode(CM_COA)
             ElseIf (UnitIni(m_UnitNumber).GasMixMode = 2) Then 
                 'mix final
-                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = ContMode.QUAVOVEX2TGS_Mix3 Then Exit Sub
-                ChangeCtlMode(ContMode.QUAVOVEX2TGS_Mix3)
+                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_NH3OA Then Exit Sub
+                ChangeCtlMode(CM_NH3OA)
             End If
 
         Catch ex As Exception
 
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:Gauge-cmd4Gas")
-            If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.Error, LogTargets.FileOnly, ex.Message + ex.StackTrace)
+            If (Not EvLogger Is Nothing) Then EvLogger.LogEvent(LogType.ERR, LogTargets.FILE, ex.Message + ex.StackTrace)
 
         Finally
 

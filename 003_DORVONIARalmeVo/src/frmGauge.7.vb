@@ -11,17 +11,17 @@ Partial Public Class frmGauge
     ''' </summary>
     Private Sub cmdSparge_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSparge.Click
         Try
-            If goLoops.Item(m_UnitNumber, m_LoopNumber).ControlMode = clsB310Loop.ContMode.Accumulate Then
+            If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_SPARGE Then
                 Return
             End If
-            ChangeCtlMode(clsB310Loop.ContMode.Accumulate)
+            ChangeCtlMode(CM_SPARGE)
         Catch ex As Exception
             ' The message box blocks until it is dismissed, and then the same text is logged to
             ' file; EvLogger is checked for Nothing so a missing logger cannot raise a second
             ' exception inside the handler.
             MsgBox(ex.Message + vbCrLf + vbCrLf + ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Gauge-cmdSparge")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.logERROR, clsQUAVOVEXEventLogger.LogTargets.logFILE, ex.Message + ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message + ex.StackTrace)
             End If
 
         Finally
@@ -48,22 +48,22 @@ Partial Public Class frmGauge
     ''' Copies the loop's live values into the form's fields along one of three paths: hardware and
     ''' an active unit read everything from goLoops; hardware with an inactive unit zeroes only the
     ''' live numbers; no hardware also clears name, units, action and type. Because And does not
-    ''' short-circuit, objController.Item(m_UnitNumber) is evaluated even when bHasHdw is False.
+    ''' short-circuit, objController(m_UnitNumber) is evaluated even when bHasHdw is False.
     ''' </summary>
     Private Sub FillLpValues()
         'retrieve values from global loop data:
-        If bHasHdw And objController.Item(m_UnitNumber).Active Then
-            fPV = goLoops.Item(m_UnitNumber, m_LoopNumber).CurrValue
-            fOut = goLoops.Item(m_UnitNumber, m_LoopNumber).OutPercent
-            fSet = goLoops.Item(m_UnitNumber, m_LoopNumber).SetPoint
-            iCtlMode = goLoops.Item(m_UnitNumber, m_LoopNumber).ControlMode
-            sName = goLoops.Item(m_UnitNumber, m_LoopNumber).LpName
-            sUnits = goLoops.Item(m_UnitNumber, m_LoopNumber).Units
-            iOutAction = goLoops.Item(m_UnitNumber, m_LoopNumber).OutputAction
-            iLpType = goLoops.Item(m_UnitNumber, m_LoopNumber).LoopType
+        If bHasHdw And objController(m_UnitNumber).Active Then
+            fPV = goLoops(m_UnitNumber, m_LoopNumber).CurrValue
+            fOut = goLoops(m_UnitNumber, m_LoopNumber).OutPercent
+            fSet = goLoops(m_UnitNumber, m_LoopNumber).SetPoint
+            iCtlMode = goLoops(m_UnitNumber, m_LoopNumber).ControlMode
+            sName = goLoops(m_UnitNumber, m_LoopNumber).LpName
+            sUnits = goLoops(m_UnitNumber, m_LoopNumber).Units
+            iOutAction = goLoops(m_UnitNumber, m_LoopNumber).OutputAction
+            iLpType = goLoops(m_UnitNumber, m_LoopNumber).LoopType
 
-            fDspHighLim = goLoops.Item(m_UnitNumber, m_LoopNumber).SPHighLimit
-            fDspLowLim = goLoops.Item(m_UnitNumber, m_LoopNumber).SPLowLimit
+            fDspHighLim = goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit
+            fDspLowLim = goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit
         Else
             ' Both offline paths zero the process value, output, setpoint and mode, so nothing
             ' stale is shown as live.
@@ -85,7 +85,7 @@ Partial Public Class frmGauge
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf + vbCrLf + ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Gauge-FillLpType")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.logERROR, clsQUAVOVEXEventLogger.LogTargets.logFILE, ex.Message + ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message + ex.StackTrace)
             End If
 
         Finally
@@ -117,7 +117,7 @@ Partial Public Class frmGauge
             lblspc = 2
             'assign values for textboxes and command sparge displays
 
-            lpt = goLoops.Item(m_UnitNumber, m_LoopNumber).LoopType
+            lpt = goLoops(m_UnitNumber, m_LoopNumber).LoopType
             'position the base form gains panel in the correct postion to hold everything
             '---ALWAYS SHOWS for PID loops
             opnlGains.Left = Me.Width - 280
@@ -153,7 +153,7 @@ Partial Public Class frmGauge
             cmdFactory.BackColor = clrCmdBack
 
             'position the gain factor textboxes and labels and buttons
-            If (lpt = 12 Or lpt = 10) Or ((goLoops.Item(m_UnitNumber, m_LoopNumber).InputType = clsB310Loop.InType.LpNI) And Not (goLoops.Item(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc)) Then
+            If (lpt = 12 Or lpt = 10) Or ((goLoops(m_UnitNumber, m_LoopNumber).InputType = clsB310Loop.InType.LpNI) And Not (goLoops(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc)) Then
                 ' The branches are tested in order and the first match wins: types 12 and 10, or
                 ' an LpNI input without a linear-cascade output, hide all three gain fields. A
                 ' type 11 loop with an LpNI input and non-cascade output therefore lands here, not
@@ -166,7 +166,7 @@ Partial Public Class frmGauge
                 txtNormal.Visible = False
                 'position buttons
                 cmdFactory.Text = RM.Rs("USET")
-            ElseIf (lpt = 11 And (Not (goLoops.Item(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc))) Or lpt = 7 Then
+            ElseIf (lpt = 11 And (Not (goLoops(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc))) Or lpt = 7 Then
                 'three gain factors and two buttons
                 lblProportional.Visible = True
                 ' Type 7 loops, and type 11 loops without a linear-cascade output, show
@@ -177,7 +177,7 @@ Partial Public Class frmGauge
                 lblNormal.Visible = True
                 txtNormal.Visible = True
                 cmdFactory.Text = RM.Rs("USET")
-            ElseIf lpt = 11 And goLoops.Item(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc Then
+            ElseIf lpt = 11 And goLoops(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc Then
                 ' Only this branch changes cmdFactory.Visible; every other branch leaves it as it
                 ' was.
                 cmdFactory.Visible = False
@@ -320,7 +320,7 @@ Partial Public Class frmGauge
             ' Without hardware lpt stays at 255, which matches none of 6, 9, 5 or 11, so the final
             ' Else shows the gains panel.
             If bHasHdw Then 'array on Hdw is zero based.
-                lpt = goLoops.Item(m_UnitNumber, m_LoopNumber).LoopType
+                lpt = goLoops(m_UnitNumber, m_LoopNumber).LoopType
 
             End If
 
@@ -329,7 +329,7 @@ Partial Public Class frmGauge
                 ' The mix panel appears only when this is a mix loop in Strian mode. All four
                 ' boxes are disabled first, so that FillMixLps then enables only the gases it
                 ' finds a loop for.
-                If IsMixLoop() And (goLoops.Item(m_UnitNumber, m_LoopNumber).ControlMode = clsB310Loop.ContMode.Strian) Then
+                If IsMixLoop() And (goLoops(m_UnitNumber, m_LoopNumber).ControlMode = CM_MIX) Then
                     'display the button panel for mix loops.
                     pnlMixSelect.Visible = True
                     chkAir.Text = RM.Rs("AIR")
@@ -391,7 +391,7 @@ Partial Public Class frmGauge
                 End If
                 ' Whichever sub-branch ran, type 5 loops never show the gains panel.
                 opnlGains.Visible = False
-            ElseIf lpt = 11 And goLoops.Item(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc Then
+            ElseIf lpt = 11 And goLoops(m_UnitNumber, m_LoopNumber).OutputTypeA = clsB310Loop.OutType.OTLinCasc Then
                 'CASCADED LINEARITY DISPLAY THING
                 opnlGains.Visible = False
                 pnlMixSelect.Visible = False
@@ -406,7 +406,7 @@ Partial Public Class frmGauge
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf + vbCrLf + ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Gauge-ShowGains")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.logERROR, clsQUAVOVEXEventLogger.LogTargets.logFILE, ex.Message + ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message + ex.StackTrace)
             End If
 
         Finally
@@ -433,11 +433,11 @@ Partial Public Class frmGauge
         fCascLin = 1
         ilpt = -1
         If bHasHdw Then
-            iPg = goLoops.Item(m_UnitNumber, m_LoopNumber).PGain
-            iIg = goLoops.Item(m_UnitNumber, m_LoopNumber).IGain
-            iNr = goLoops.Item(m_UnitNumber, m_LoopNumber).NormConst
-            iDb = goLoops.Item(m_UnitNumber, m_LoopNumber).DeadBand
-            ilpt = goLoops.Item(m_UnitNumber, m_LoopNumber).LoopType
+            iPg = goLoops(m_UnitNumber, m_LoopNumber).PGain
+            iIg = goLoops(m_UnitNumber, m_LoopNumber).IGain
+            iNr = goLoops(m_UnitNumber, m_LoopNumber).NormConst
+            iDb = goLoops(m_UnitNumber, m_LoopNumber).DeadBand
+            ilpt = goLoops(m_UnitNumber, m_LoopNumber).LoopType
             ' The cascade factor comes from the unit's settings, not from the loop itself.
             fCascLin = UnitIni(m_UnitNumber).DOAgitCascLin
         End If
@@ -449,10 +449,10 @@ Partial Public Class frmGauge
         txtNormal.Text = Format(iNr, "###0.00")
 
         '********** Cascaded Agitation
-        If goLoops.Item(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LTDOAgit Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_AGIT Then
             ' Not binds tighter than And, so this reads (Not CascLinear) And (MaintModeTimer > 0).
             ' When it fails, the cascade controls keep whatever visibility they had.
-            If Not goLoops.Item(m_UnitNumber, m_LoopNumber).CascLinear And MaintModeTimer > 0 Then
+            If Not goLoops(m_UnitNumber, m_LoopNumber).CascLinear And MaintModeTimer > 0 Then
                 lblCascLin.Visible = True
                 cmbCascLin.Visible = True
                 ' The factor picks an item by exact comparison: 0.8 gives index 0, exactly 1.0
@@ -505,32 +505,32 @@ Partial Public Class frmGauge
         For iloop = 0 To 31
             iGasnum = GetMixLoopGas(m_UnitNumber, iloop)
             If iGasnum >= 0 Then
-                icurmode = goLoops.Item(m_UnitNumber, iloop).ControlMode
+                icurmode = goLoops(m_UnitNumber, iloop).ControlMode
                 Select Case iGasnum
                     Case 0 'CO2 loop.
                         chkCO2.Enabled = True
-                        If icurmode = clsB310Loop.ContMode.Strian Then
+                        If icurmode = CM_MIX Then
                             chkCO2.Checked = True
                         Else
                             chkCO2.Checked = False
                         End If
                     Case 1 'N2 loop.
                         chkN2.Enabled = True
-                        If icurmode = clsB310Loop.ContMode.Strian Then
+                        If icurmode = CM_MIX Then
                             chkN2.Checked = True
                         Else
                             chkN2.Checked = False
                         End If
                     Case 2 'O2 loop.
                         chkO2.Enabled = True
-                        If icurmode = clsB310Loop.ContMode.Strian Then
+                        If icurmode = CM_MIX Then
                             chkO2.Checked = True
                         Else
                             chkO2.Checked = False
                         End If
                     Case 3 'air
                         chkAir.Enabled = True
-                        If icurmode = clsB310Loop.ContMode.Strian Then
+                        If icurmode = CM_MIX Then
                             chkAir.Checked = True
                         Else
                             chkAir.Checked = False

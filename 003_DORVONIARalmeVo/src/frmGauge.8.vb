@@ -118,7 +118,7 @@ Partial Public Class frmGauge
 
             ' Setpoint loops replace the resource text with fixed captions; this must come after
             ' the RM.Rs assignments above or those would overwrite it.
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.lpSetpoint Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_ANALOG Then
                 lblSetLow.Text = "Low Range"
                 lblSetHigh.Text = "High Range"
             End If
@@ -144,12 +144,19 @@ Partial Public Class frmGauge
 		Catch excep As System.Exception
 			MsgBox(excep.Message & vbCrLf & vbCrLf & excep.StackTrace, MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-ShowLimits")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.Error_Message, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
             End If
 		Finally
 		End Try
 	End Sub
 
+	''' <summary>
+	''' Output A device numbers of a gas mix loop: the solenoid, the gas and the aux device (the
+	''' same devices 0, 2 and 3 the other gauge version tests).
+	''' </summary>
+	Private Const SOleenDev As Integer = 0
+	Private Const SGasDev As Integer = 2
+	Private Const SAuxDev As Integer = 3
 	''' <summary>
 	''' White marks a limit or setpoint box as editable and LightGray as not. All three start white
 	''' and are greyed per loop type and mode, and in some cases the loop's set limits are also
@@ -164,9 +171,9 @@ Partial Public Class frmGauge
         ' Example: a gas mix loop not in cmModule mode whose output A is neither SOleenDev nor
         ' SGasDev under "Fermentation" ends with all three boxes grey, the low limit 0 and the
         ' high limit 100.
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.lpGasMix Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
             controlmode = goLoops(m_UnitNumber, m_LoopNumber).ControlMode
-            If controlmode <> cmModule Then
+            If controlmode <> CM_MANUAL Then
                 txtSetHigh.BackColor = Color.LightGray
                 txtSetLow.BackColor = Color.LightGray
                 txtSetpoint.BackColor = Color.LightGray
@@ -183,10 +190,10 @@ Partial Public Class frmGauge
             End If
             ' Runs after the greying above, so in cmQUAVOVEX mode the setpoint box turns white
             ' again unless output A is SAuxDev.
-            If controlmode = cmQUAVOVEX And goLoops(m_UnitNumber, m_LoopNumber).OutputADevice <> SAuxDev Then txtSetpoint.BackColor = Color.White
+            If controlmode = CM_4GAS And goLoops(m_UnitNumber, m_LoopNumber).OutputADevice <> SAuxDev Then txtSetpoint.BackColor = Color.White
             ' In "Fermentation" with cmModule the low box is greyed but its limit is not changed;
             ' only the SAuxDev case with GasMixMode 0 forces both limits.
-            If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And controlmode = cmModule Then
+            If UnitIni(m_UnitNumber).ControlMode = "Fermentation" And controlmode = CM_MANUAL Then
                 txtSetLow.BackColor = Color.LightGray
                 'if dead any gas = 0 then disable setpoint high edit
                 If goLoops(m_UnitNumber, m_LoopNumber).OutputADevice = SAuxDev And UnitIni(m_UnitNumber).GasMixMode = 0 Then
@@ -198,14 +205,14 @@ Partial Public Class frmGauge
             End If
         End If
         ' For setpoint loops the setpoint box is always grey, whatever happened above.
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.lpSetpoint Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_ANALOG Then
             txtSetpoint.BackColor = Color.LightGray
         End If
         ' For mixed gas loops in cmMix or cmCircRun the setpoint is greyed, and the high limit too
         ' when GetMixLoopGas returns a positive value; zero or negative leaves it white.
-        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.lpMixedGas Then
+        If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_MIX Then
             controlmode = goLoops(m_UnitNumber, m_LoopNumber).ControlMode
-            If controlmode = cmMix Or controlmode = cmCircRun Then
+            If controlmode = CM_MIX Or controlmode = CM_SPARGE Then
                 txtSetpoint.BackColor = Color.LightGray
                 Dim gas As Integer
                 gas = GetMixLoopGas(m_UnitNumber, m_LoopNumber)
@@ -257,10 +264,10 @@ Partial Public Class frmGauge
             type = goLoops(m_UnitNumber, m_LoopNumber).OutputTypeA
             ' Checks fall through in order: if A is not PWM try B, then aux; e.g. A analog and B
             ' PWM gives VlvPWM and aux is never read.
-            If type <> VlvPWM Then type = goLoops(m_UnitNumber, m_LoopNumber).OutputTypeB
-            If type <> VlvPWM Then type = goLoops(m_UnitNumber, m_LoopNumber).AuxOutType
+            If type <> OutType.PWM Then type = goLoops(m_UnitNumber, m_LoopNumber).OutputTypeB
+            If type <> OutType.PWM Then type = goLoops(m_UnitNumber, m_LoopNumber).AuxOutType
             ' Either condition alone hides the panel, and Exit Sub skips the layout below.
-            If type <> VlvPWM Or MaintModeTimer = 0 Then
+            If type <> OutType.PWM Or MaintModeTimer = 0 Then
                 opnlPWM.Visible = False
                 Exit Sub
             End If
@@ -297,7 +304,7 @@ Partial Public Class frmGauge
     Private Sub FillPWM()
         If bHasHdw Then
             Dim period As Double
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.lpGasMix Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_GAS Then
                 period = objController(m_UnitNumber).GasMixPeriod
             Else
                 period = goLoops(m_UnitNumber, m_LoopNumber).PWMPeriod
@@ -313,7 +320,7 @@ Partial Public Class frmGauge
 
             ' Total mix flow is filled only for mixed gas loops, formatted through FormatDecimal;
             ' for other loop types txtMixFlow is left untouched.
-            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.lpMixedGas Then
+            If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_MIX Then
                 txtMixFlow.Text = FormatDecimal(m_UnitNumber, m_LoopNumber, objController(m_UnitNumber).MixTotalFlow)
             End If
         End If
@@ -402,7 +409,7 @@ Partial Public Class frmGauge
         Catch excep As System.Exception
             MsgBox(excep.Message & vbCrLf & vbCrLf & excep.StackTrace, MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "ERROR:Hardware-cmdDec0")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.Error_Message, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
             End If
         Finally
         End Try
@@ -419,7 +426,7 @@ Partial Public Class frmGauge
         Catch excep As System.Exception
             MsgBox(excep.Message & vbCrLf & vbCrLf & excep.StackTrace, MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "ERROR:Hardware-cmdDec1")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.Error_Message, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
             End If
         Finally
         End Try
@@ -436,7 +443,7 @@ Partial Public Class frmGauge
         Catch excep As System.Exception
             MsgBox(excep.Message & vbCrLf & vbCrLf & excep.StackTrace, MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "ERROR:Hardware-cmdDec2")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.Error_Message, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
             End If
         Finally
         End Try
@@ -453,7 +460,7 @@ Partial Public Class frmGauge
         Catch excep As System.Exception
             MsgBox(excep.Message & vbCrLf & vbCrLf & excep.StackTrace, MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "ERROR:Hardware-cmdDec3")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.Error_Message, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.All, excep.Message & excep.StackTrace)
             End If
         Finally
         End Try

@@ -50,7 +50,7 @@ Partial Public Class frmGauge
 			' the stack trace, then a log entry to both file and event log when EvLogger exists.
 			' The exception is not rethrown, so the form stays open.
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Hardware-FillDecPlaces")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 			
 		End Try
@@ -83,7 +83,7 @@ Partial Public Class frmGauge
 			numform.ShowDialog()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-TextPWMClick")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -119,7 +119,7 @@ Partial Public Class frmGauge
 			End If
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-NormalClick")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -154,7 +154,7 @@ Partial Public Class frmGauge
 			numform.ShowDialog()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-Hardware")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -183,7 +183,7 @@ Partial Public Class frmGauge
 			numform.ShowDialog()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-Integral Click")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -213,7 +213,7 @@ Partial Public Class frmGauge
 			numform.ShowDialog()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-txtProportional-Click")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -245,7 +245,7 @@ Partial Public Class frmGauge
 			numform.ShowDialog()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-SetLowClick")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -331,7 +331,7 @@ Partial Public Class frmGauge
 			
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-SetHighClick")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -359,7 +359,7 @@ Partial Public Class frmGauge
 			numform.ShowDialog()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-DispHighClick")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -388,7 +388,7 @@ Partial Public Class frmGauge
 			numform.ShowDialog()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-DspLowClick")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -502,7 +502,7 @@ Partial Public Class frmGauge
 			UpdateBar(pnlOut, iPercent)
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-UpdateBarGraphs")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 			
 		End Try
@@ -519,7 +519,7 @@ Partial Public Class frmGauge
 			ChangeCtlMode(5)
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-cmdOFF")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -531,7 +531,7 @@ Partial Public Class frmGauge
 			ChangeCtlMode(4)
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-cmdOFF")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -543,7 +543,7 @@ Partial Public Class frmGauge
 			ChangeCtlMode(3)
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-cmdOFF")
-			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, ex.Message & ex.StackTrace)
+			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 		
@@ -557,7 +557,7 @@ Partial Public Class frmGauge
 	''' whenever the operator returns to this window.
 	''' </summary>
 	Private Sub frmGauge_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
-		If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Information, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.EventLogger, "frmGauge Activate")
+		If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, "frmGauge Activate")
 		Timer1.Enabled = True
 		Timer1.Start()
 	End Sub

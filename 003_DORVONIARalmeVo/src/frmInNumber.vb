@@ -57,7 +57,7 @@ Public Class frmInNumber
             m_FirstTime = 0
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "INNUMBER_Load")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -123,7 +123,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-FillLabel")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -187,7 +187,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-FillSPButtons")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -240,7 +240,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-FillButtons")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -314,7 +314,7 @@ Public Class frmInNumber
                             ' control then shows "5". m_Control.Text is overwritten only when the
                             ' value is clamped.
                             iNewIntervalValue = CDbl(lblVal.Text) * 1000
-                            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.eCO2Solenoid Then
+                            If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_GAS Then
                                 '5 - 60
                                 If iNewIntervalValue < 5000 Then
                                     iNewIntervalValue = 5000
@@ -462,7 +462,7 @@ Public Class frmInNumber
             End Select
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "INNUMBER_Button")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -493,7 +493,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-LoadNumberFile")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -511,7 +511,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-SetMasterCtl")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -529,7 +529,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-SetExistingValue")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -544,7 +544,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-SetUnitLoop")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -557,7 +557,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-SetChangeItem")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -568,7 +568,7 @@ Public Class frmInNumber
             m_bIsPump = bValue
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-IsPump")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -588,7 +588,7 @@ Public Class frmInNumber
             m_HighLim = iHigh
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-SetLimits")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -620,7 +620,7 @@ Public Class frmInNumber
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-TestLimits")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -636,7 +636,7 @@ Public Class frmInNumber
             m_CascMax = iMax
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 16, "ERROR:InNumber-SetLimits")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.FolderAndFileOut, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try

@@ -55,6 +55,12 @@ Public Class frmMain
     Private VesselLightTimer As Integer = 0
 
     ''' <summary>
+    ''' What the start loader reads once the form has closed (LoadPrograms): non-zero asks it to
+    ''' commit the write filter and reboot; 0, the default, is a plain exit.
+    ''' </summary>
+    Public ExitCode As Integer = 0
+
+    ''' <summary>
     ''' Brings the panel from power-up to a configured state before the form is shown. It checks the
     ''' data partition, loads the main settings and language, and ensures a single instance. It then
     ''' opens the control bus, waits for hardware, and prepares alarm files, settings and shutdown
@@ -143,9 +149,9 @@ Public Class frmMain
 
             ' The filter level is set right after creation. Every logging call in this class
             ' checks EvLogger for Nothing first.
-            EvLogger = New clsNBSEventLogger("D:\Active\EventLog.log", "ZenbrookCTRL event log")
-            EvLogger.FilterLevel = clsNBSEventLogger.LogType.None
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Informational, clsNBSEventLogger.LogTargets.FileSystem, "frmMain Created")
+            EvLogger = New clsQUAVOVEXEventLogger("D:\Active\EventLog.log", "ZenbrookCTRL event log")
+            EvLogger.FilterLevel = clsQUAVOVEXEventLogger.LogType.None
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmMain Created")
 
             ' Any existing bus object is disposed before a new one is created.
             If objControlBus IsNot Nothing Then
@@ -270,11 +276,11 @@ Public Class frmMain
                 Next iLoop
             Next iUnit
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Informational, clsNBSEventLogger.LogTargets.FileSystem, "frmMain Controls Setup")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmMain Controls Setup")
 
         Catch ex As Exception
             MsgBox("Error in frmMain.New: " & ex.ToString())
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -549,7 +555,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-ChangeScreen")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -566,7 +572,7 @@ Public Class frmMain
             P2LabelErrMsg.ForeColor = Color.Red
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-ChangeErrorMsg")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -615,7 +621,7 @@ Public Class frmMain
             ' moves it to the first active unit.
             UnitNumber = 0
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Informational, clsNBSEventLogger.LogTargets.FileSystem, "frmMain Load")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmMain Load")
 
             j = Screen.PrimaryScreen.Bounds.Height
             k = Screen.PrimaryScreen.Bounds.Width
@@ -688,7 +694,7 @@ Public Class frmMain
 
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR-Main Form Load")
-                If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+                If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End Try
 
 
@@ -752,7 +758,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-Load")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -792,7 +798,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-SetPanel1")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -822,7 +828,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-SetPanel2")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -882,7 +888,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-SetPanel3")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -961,7 +967,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-ConfigureMainButtons")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -1010,7 +1016,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-SetPanel5")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -1021,7 +1027,7 @@ Public Class frmMain
             P1LabelForm.Text = stemp
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-ChgScreenDisp")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -1038,7 +1044,7 @@ Public Class frmMain
             P2LabelTime.Text = stemp3
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-GetTime")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -1059,7 +1065,7 @@ Public Class frmMain
             j = 0
             i = 0
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Informational, clsNBSEventLogger.LogTargets.FileSystem, "frmMain Closing")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmMain Closing")
 
             If Timer1.Enabled Then Timer1.Enabled = False
 
@@ -1100,7 +1106,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & iSection & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-Closing")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -1183,7 +1189,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-ChangeUnit")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -1229,7 +1235,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-Button1")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -1481,7 +1487,7 @@ Public Class frmMain
         Catch ex As Exception
             Timer1.Enabled = False
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-MainUpdate1")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -1551,7 +1557,7 @@ Public Class frmMain
             End If
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-ChangeOperatingMode")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -1596,7 +1602,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox("Pat Send wrong data type")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -1618,7 +1624,7 @@ Public Class frmMain
             Next i
         Catch ex As Exception
             MsgBox("Testing Controller Failed")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
 
@@ -1641,7 +1647,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message)
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -1694,7 +1700,7 @@ Public Class frmMain
 
             TimerFlag = True
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Informational, clsNBSEventLogger.LogTargets.FileSystem, "frmMain Timer Tick")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmMain Timer Tick")
 
             GetTime()
 
@@ -1732,11 +1738,11 @@ Public Class frmMain
                 MainUpdate1()
             End If
 
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Informational, clsNBSEventLogger.LogTargets.FileSystem, "frmMain Timer Tick Exit")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmMain Timer Tick Exit")
 
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR:MainMDI-Timer1")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -1817,7 +1823,7 @@ Public Class frmMain
         'Activated is called each time a Form becomes active.  It is called after  
         'the GotFocus event.  The GotFocus event does not work here, when  
         'the form mdi is clicked or selected.
-        If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Informational, clsNBSEventLogger.LogTargets.FileSystem, "frmMain Activated")
+        If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmMain Activated")
 
     End Sub
     Private Sub btnSystem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -2430,7 +2436,7 @@ Public Class frmMain
             If ilp = 255 Then Exit Sub
 
             Select Case goLoops(UnitNumber, ilp).LoopType
-                Case clsB310Loop.LpType.OverlayLoop
+                Case clsB310Loop.LpType.LT_MIX
                     Dim frmOvr As New frmOvrly
                     frmOvr.MdiParent = MainForm
                     frmOvr.Visible = False
@@ -2457,7 +2463,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "INNUMBER_Button")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
 
@@ -2485,7 +2491,7 @@ Public Class frmMain
             End If
             If iLp <> 255 Then
                 Select Case goLoops(UnitNumber, iLp).LoopType
-                    Case clsB310Loop.LpType.OverlayLoop
+                    Case clsB310Loop.LpType.LT_MIX
                         Dim frmOvr As New frmOvrly
                         frmOvr.MdiParent = MainForm
                         frmOvr.Visible = False
@@ -2494,7 +2500,7 @@ Public Class frmMain
                         frmOvr.Show()
                         CurrentForm = frmOvr
                         MainForm.ChangeScreenDisp(RM.Rs("OVLS"))
-                    Case clsB310Loop.LpType.PumpManualSpLoop, clsB310Loop.LpType.PumpVelocityCntrlLoop
+                    Case clsB310Loop.LpType.LT_VSPUMP, clsB310Loop.LpType.LT_FS_PUMP
                         MainForm.picScrLbl.Image = MainForm.btnPumps.Image
                         MainForm.ChangeScreen(4)
                     Case Else
@@ -2518,7 +2524,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "INNUMBER_Button")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -2546,7 +2552,7 @@ Public Class frmMain
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "INNUMBER_Button")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.ErrorInfo, clsNBSEventLogger.LogTargets.FileSystem, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
 
     End Sub

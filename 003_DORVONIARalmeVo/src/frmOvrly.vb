@@ -4,7 +4,7 @@ Option Explicit On
 ''' Overlay gas screen for one unit and a group of four consecutive loops starting at LoopNum.
 ''' UnitNum and LoopNum must be set before the form loads, since Load reads the loops.
 ''' </summary>
-Public Class frmOvrly
+Partial Public Class frmOvrly
 #Region "Windows Form Designer generated code "
     Public Sub New()
         MyBase.New()
@@ -147,8 +147,8 @@ Public Class frmOvrly
         ' loop's mode is changed here.
         If lval = "Fermentation" Then
             cmd4Gas.Visible = False
-            If goLoops(m_Unit, m_Loop).ControlMode = B310CTRL.clsB310Loop.ContMode.conm4Gas Then
-                ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmOff)
+            If goLoops(m_Unit, m_Loop).ControlMode = B310CTRL.clsB310Loop.ContMode.CM_4GAS Then
+                ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_OFF)
             End If
         Else
             cmd4Gas.Visible = True
@@ -157,7 +157,7 @@ Public Class frmOvrly
         ' The air loop's mode stands for the whole group, since the buttons switch all four loops
         ' together. Green marks the active mode and red marks off.
         Select Case goLoops(m_Unit, m_Loop).ControlMode
-            Case B310CTRL.clsB310Loop.ContMode.conmOff
+            Case B310CTRL.clsB310Loop.ContMode.CM_OFF
                 cmdOff.BackColor = Color.Red
                 cmdManual.BackColor = Color.Blue
                 cmdWash.BackColor = Color.Blue
@@ -168,7 +168,7 @@ Public Class frmOvrly
                 txtO2.BackColor = Color.LightGray
                 txtN2.BackColor = Color.LightGray
                 txtCO2.BackColor = Color.LightGray
-            Case B310CTRL.clsB310Loop.ContMode.conm4Gas
+            Case B310CTRL.clsB310Loop.ContMode.CM_4GAS
                 cmdOff.BackColor = Color.Blue
                 cmdManual.BackColor = Color.Blue
                 cmdWash.BackColor = Color.Blue
@@ -178,7 +178,7 @@ Public Class frmOvrly
                 txtO2.BackColor = Color.LightGray
                 txtN2.BackColor = Color.LightGray
                 txtCO2.BackColor = Color.LightGray
-            Case B310CTRL.clsB310Loop.ContMode.conmAuto
+            Case B310CTRL.clsB310Loop.ContMode.CM_AUTO
                 cmdOff.BackColor = Color.Blue
                 cmdManual.BackColor = Color.LimeGreen
                 cmdWash.BackColor = Color.Blue
@@ -190,7 +190,7 @@ Public Class frmOvrly
                 txtN2.BackColor = Color.White
                 txtCO2.BackColor = Color.White
 
-            Case B310CTRL.clsB310Loop.ContMode.conmParged
+            Case B310CTRL.clsB310Loop.ContMode.CM_WET_ON
                 cmdOff.BackColor = Color.Blue
                 cmdManual.BackColor = Color.Blue
                 cmdWash.BackColor = Color.LimeGreen
@@ -204,7 +204,7 @@ Public Class frmOvrly
                 txtO2.BackColor = Color.LightGray
                 txtN2.BackColor = Color.LightGray
                 txtCO2.BackColor = Color.LightGray
-            Case B310CTRL.clsB310Loop.ContMode.conmLevel2W
+            Case B310CTRL.clsB310Loop.ContMode.CM_LVL2_DRY
                 cmdOff.BackColor = Color.Blue
                 cmdManual.BackColor = Color.Blue
                 cmdWash.BackColor = Color.LimeGreen
@@ -215,7 +215,7 @@ Public Class frmOvrly
                 txtO2.BackColor = Color.LightGray
                 txtN2.BackColor = Color.LightGray
                 txtCO2.BackColor = Color.LightGray
-            Case B310CTRL.clsB310Loop.ContMode.conmLevel3W
+            Case B310CTRL.clsB310Loop.ContMode.CM_LVL3_WET
                 cmdOff.BackColor = Color.Blue
                 cmdManual.BackColor = Color.Blue
                 cmdWash.BackColor = Color.LimeGreen
@@ -226,7 +226,7 @@ Public Class frmOvrly
                 txtO2.BackColor = Color.LightGray
                 txtN2.BackColor = Color.LightGray
                 txtCO2.BackColor = Color.LightGray
-            Case B310CTRL.clsB310Loop.ContMode.conmSpof
+            Case B310CTRL.clsB310Loop.ContMode.CM_WET_OFF
                 cmdOff.BackColor = Color.Blue
                 cmdManual.BackColor = Color.Blue
                 cmdWash.BackColor = Color.LimeGreen
@@ -246,23 +246,23 @@ Public Class frmOvrly
     ''' </summary>
     Private Sub cmd4Gas_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmd4Gas.Click
         ' turn on all gas control
-        ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conm4Gas)
-        ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conm4Gas)
-        ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conm4Gas)
-        ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conm4Gas)
+        ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_4GAS)
+        ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_4GAS)
+        ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_4GAS)
+        ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_4GAS)
         SetCtrlButtons()
     End Sub
 
     ''' <summary>
-    ''' The Manual button sets conmAuto on all four loops, the mode in which the gas setpoints can
+    ''' The Manual button sets CM_AUTO on all four loops, the mode in which the gas setpoints can
     ''' be edited.
     ''' </summary>
     Private Sub cmdManual_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdManual.Click
         ' turn on all gas ctrl in manual mode
-        ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmAuto)
-        ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conmAuto)
-        ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conmAuto)
-        ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conmAuto)
+        ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_AUTO)
+        ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_AUTO)
+        ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_AUTO)
+        ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_AUTO)
         SetCtrlButtons()
         ' set the ai setpoint to the rest of the percentage and make
         'gas flow.
@@ -274,10 +274,10 @@ Public Class frmOvrly
 
     End Sub
     Private Sub cmdOff_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOff.Click
-        ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmOff)
-        ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conmOff)
-        ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conmOff)
-        ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conmOff)
+        ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_OFF)
+        ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_OFF)
+        ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_OFF)
+        ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_OFF)
         SetCtrlButtons()
         FillTextBoxes()
 
@@ -291,7 +291,7 @@ Public Class frmOvrly
 
         ' Setpoints can be edited only in auto mode, checked on the air loop; in other modes the
         ' click does nothing. The new value is read back from txtCO2 after the dialog closes.
-        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.conmAuto Then Exit Sub
+        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.CM_AUTO Then Exit Sub
 
         frm.Visible = False
         frm.SetMasterCtl(txtCO2)
@@ -331,7 +331,7 @@ Public Class frmOvrly
         frm = New frmInNumber()
 
         ' Same auto-only rule and clamping as CO2, with N2 limited to what O2 and CO2 leave.
-        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.conmAuto Then Exit Sub
+        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.CM_AUTO Then Exit Sub
 
         frm.Visible = False
         frm.SetMasterCtl(txtN2)
@@ -369,7 +369,7 @@ Public Class frmOvrly
         frm = New frmInNumber()
 
         ' Same auto-only rule and clamping as CO2, with O2 limited to what N2 and CO2 leave.
-        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.conmAuto Then Exit Sub
+        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.CM_AUTO Then Exit Sub
 
         frm.Visible = False
         frm.SetMasterCtl(txtO2)
@@ -478,12 +478,12 @@ Public Class frmOvrly
 
         ' Purge is entered only from a non-wash mode, so pressing Wash again keeps the wash
         ' sub-mode already picked in the combo.
-        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.conmParged And goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.conmLevel2W And goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.conmLevel3W And goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.conmSpof Then
+        If goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.CM_WET_ON And goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.CM_LVL2_DRY And goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.CM_LVL3_WET And goLoops(m_Unit, m_Loop).ControlMode <> B310CTRL.clsB310Loop.ContMode.CM_WET_OFF Then
             ' turn on all gas ctrl in purge mode
-            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmParged)
-            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conmParged)
-            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conmParged)
-            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conmParged)
+            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
+            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
+            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
+            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
         End If
         SetCtrlButtons()
 
@@ -498,25 +498,25 @@ Public Class frmOvrly
         lgasindex = cmbWshAssgn.SelectedIndex
 
         If lgasindex = 3 Then
-            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmSpof)
-            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conmSpof)
-            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conmSpof)
-            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conmSpof)
+            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_WET_OFF)
+            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_WET_OFF)
+            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_WET_OFF)
+            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_WET_OFF)
         ElseIf lgasindex = 2 Then
-            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmLevel3W)
-            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conmLevel3W)
-            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conmLevel3W)
-            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conmLevel3W)
+            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_LVL3_WET)
+            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_LVL3_WET)
+            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_LVL3_WET)
+            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_LVL3_WET)
         ElseIf lgasindex = 1 Then
-            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmLevel2W)
-            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conmLevel2W)
-            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conmLevel2W)
-            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conmLevel2W)
+            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_LVL2_DRY)
+            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_LVL2_DRY)
+            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_LVL2_DRY)
+            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_LVL2_DRY)
         Else
-            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.conmParged)
-            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.conmParged)
-            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.conmParged)
-            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.conmParged)
+            ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
+            ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
+            ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
+            ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_WET_ON)
         End If
 
 

@@ -88,7 +88,7 @@ Partial Public Class frmPump
             ' the alarm log only when EvLogger has been created.
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdStart")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(DORVONIA.B310CTRL.clsNBSEventLogger.LogType.ErrorConditions, DORVONIA.B310CTRL.clsNBSEventLogger.LogTargets.AlarmLog, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -128,7 +128,7 @@ Partial Public Class frmPump
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdCancel")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(DORVONIA.B310CTRL.clsNBSEventLogger.LogType.ErrorConditions, DORVONIA.B310CTRL.clsNBSEventLogger.LogTargets.AlarmLog, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -242,7 +242,7 @@ Partial Public Class frmPump
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdSet")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(DORVONIA.B310CTRL.clsNBSEventLogger.LogType.ErrorConditions, DORVONIA.B310CTRL.clsNBSEventLogger.LogTargets.AlarmLog, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
 
@@ -300,8 +300,8 @@ Partial Public Class frmPump
                     Case 0 'Pump not assigned
                         PumpData(iDisplay).PumpAsgn = 0
                         'If pump was in process control, set its control mode again
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
-                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl)
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
+                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_MANUAL)
                         End If
                         cmdNone1.BackColor = CType(clrCmdSelBack, System.Drawing.Color)
                         cmdNone1.ForeColor = CType(clrcmdSelFore, System.Drawing.Color)
@@ -310,7 +310,7 @@ Partial Public Class frmPump
                         ' has offset 0, a range of 0 to 100, linear mode, and gain -1 for acid. If
                         ' no loop matches, no cascade is set but the acid role is still recorded.
                         For i As Integer = 0 To 31
-                            If goLoops(m_UnitNumber, i).LoopType = DORVONIA.B310CTRL.clsB310Loop.LpType.pH _
+                            If goLoops(m_UnitNumber, i).LoopType = B310CTRL.clsB310Loop.LpType.LT_PH _
                             AndAlso goLoops(m_UnitNumber, i).Primary = True Then
                                 Call ChangeCascFrom(m_UnitNumber, iLoopNumber, i)
                                 Call ChangeCascOffset(m_UnitNumber, iLoopNumber, 0)
@@ -324,14 +324,14 @@ Partial Public Class frmPump
                         Next
                         PumpData(iDisplay).PumpAsgn = 1
                         'If pump was in process control, set its control mode again
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
-                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl)
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
+                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_MANUAL)
                         End If
                         cmdAcid1.BackColor = CType(clrCmdSelBack, System.Drawing.Color)
                         cmdAcid1.ForeColor = CType(clrcmdSelFore, System.Drawing.Color)
                     Case 2 'Base pump
                         For i As Integer = 0 To 31
-                            If goLoops(m_UnitNumber, i).LoopType = DORVONIA.B310CTRL.clsB310Loop.LpType.pH _
+                            If goLoops(m_UnitNumber, i).LoopType = B310CTRL.clsB310Loop.LpType.LT_PH _
                             AndAlso goLoops(m_UnitNumber, i).Primary = True Then
                                 Call ChangeCascFrom(m_UnitNumber, iLoopNumber, i)
                                 Call ChangeCascOffset(m_UnitNumber, iLoopNumber, 0)
@@ -348,8 +348,8 @@ Partial Public Class frmPump
                         Next
                         PumpData(iDisplay).PumpAsgn = 2
                         'If pump was in process control, set its control mode again
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
-                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl)
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
+                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_MANUAL)
                         End If
                         cmdBase1.BackColor = CType(clrCmdSelBack, System.Drawing.Color)
                         cmdBase1.ForeColor = CType(clrcmdSelFore, System.Drawing.Color)
@@ -359,11 +359,11 @@ Partial Public Class frmPump
                         Call ChangeCascFrom(m_UnitNumber, iLoopNumber, 32)
 
                         'If pump was in process control set it to play mode
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
                             ' For foam and the level roles, only a pump already in process control
                             ' changes mode. A pump in any other mode keeps it, and only the
                             ' cascade source and the stored role change.
-                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.Hand)
+                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_FOAM)
                         End If
                         cmdFoam1.BackColor = CType(clrCmdSelBack, System.Drawing.Color)
                         cmdFoam1.ForeColor = CType(clrcmdSelFore, System.Drawing.Color)
@@ -373,8 +373,8 @@ Partial Public Class frmPump
                         Call ChangeCascFrom(m_UnitNumber, iLoopNumber, 32)
 
                         'If pump was in process control set it to play mode
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
-                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.Lv2Wet)
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
+                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_WET_ON)
                         End If
                         cmdLv2Wet1.BackColor = CType(clrCmdSelBack, System.Drawing.Color)
                         cmdLv2Wet1.ForeColor = CType(clrcmdSelFore, System.Drawing.Color)
@@ -384,8 +384,8 @@ Partial Public Class frmPump
                         Call ChangeCascFrom(m_UnitNumber, iLoopNumber, 32)
 
                         'If pump was in process control set it to play mode
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
-                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.Lv2Dry)
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
+                            Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_LVL2_DRY)
                         End If
                         cmdLv2Dry1.BackColor = CType(clrCmdSelBack, System.Drawing.Color)
                         cmdLv2Dry1.ForeColor = CType(clrcmdSelFore, System.Drawing.Color)
@@ -395,15 +395,15 @@ Partial Public Class frmPump
                         Call ChangeCascFrom(m_UnitNumber, iLoopNumber, 32)
 
                         'If pump was in process control set it to play mode
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
                             ' The mode depends on the unit type read from UnitIni: TELVITOR units
                             ' get Lv3Wet, any other type gets Lv3Influent. Case 7 makes the same
                             ' choice between Lv3Dry and Lv3Effluent.
-                            If (UnitIni(UnitNumber).UnitType = NBSmodel.UnitTypes.TELVITOR) Then
-                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.Lv3Wet)
+                            If (UnitIni(UnitNumber).UnitType = CUnitTypes.UTY51A) Then
+                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, 19)
 
                             Else
-                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.Lv3Influent)
+                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_LVL3_WET)
 
                             End If
                         End If
@@ -414,12 +414,12 @@ Partial Public Class frmPump
                         PumpData(iDisplay).PumpAsgn = 7
                         Call ChangeCascFrom(m_UnitNumber, iLoopNumber, 32)
                         'If pump was in process control set it to play mode
-                        If PumpData(iDisplay).ControlMode = DORVONIA.B310CTRL.clsB310Loop.LpMode.ProcessControl Then
-                            If (UnitIni(UnitNumber).UnitType = NBSmodel.UnitTypes.TELVITOR) Then
-                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.Lv3Dry)
+                        If PumpData(iDisplay).ControlMode = CM_MANUAL Then
+                            If (UnitIni(UnitNumber).UnitType = CUnitTypes.UTY51A) Then
+                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, 20)
 
                             Else
-                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, DORVONIA.B310CTRL.clsB310Loop.LpMode.Lv3Effluent)
+                                Call ChangeControlMode(m_UnitNumber, iLoopNumber, CM_WET_OFF)
 
                             End If
                         End If
@@ -450,7 +450,7 @@ Partial Public Class frmPump
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR-Mode1 Button")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(DORVONIA.B310CTRL.clsNBSEventLogger.LogType.ErrorConditions, DORVONIA.B310CTRL.clsNBSEventLogger.LogTargets.AlarmLog, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         End Try
     End Sub

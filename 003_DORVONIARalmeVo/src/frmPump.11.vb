@@ -77,7 +77,7 @@ Partial Public Class frmPump
                     ' cascade source. If there is none, the cascade stays cleared from the reset
                     ' above, but the role is still recorded.
                     For LpID = 0 To 31
-                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.Ctrl_Loop AndAlso _
+                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.LT_PH AndAlso _
                                     goLoops(m_UnitNumber, LpID).Primary Then
                             'found Loop - assign primary loop
                             Call ChangeCascFrom(m_UnitNumber, iSampSel, LpID)
@@ -107,7 +107,7 @@ Partial Public Class frmPump
                 Case 2 'Base Mode
                     'look for loop defined as "Primary"
                     For LpID = 0 To 31
-                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.Ctrl_Loop AndAlso _
+                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.LT_PH AndAlso _
                                 goLoops(m_UnitNumber, LpID).Primary Then
                             'found Loop - assign primary loop
                             Call ChangeCascFrom(m_UnitNumber, iSampSel, LpID)
@@ -211,7 +211,7 @@ Partial Public Class frmPump
             ' Style 16 shows a critical-icon box. The log call is skipped when EvLogger is
             ' Nothing.
             Call MsgBox(e.Message, 16, "ERROR-Mode2 Button")
-            EvLogger?.LogEvent(clsNBSEventLogger.LogType.NBS_ERROR, clsNBSEventLogger.LogTargets.NBSDataDB, e.Message & e.StackTrace)
+            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, e.Message & e.StackTrace)
         End Try
 
     End Sub
@@ -270,7 +270,7 @@ Partial Public Class frmPump
                     ' The first Ctrl_Loop flagged Primary among loops 0 to 31 becomes the cascade
                     ' source, matching panel 2.
                     For LpID = 0 To 31
-                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.Ctrl_Loop AndAlso _
+                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.LT_PH AndAlso _
                                     goLoops(m_UnitNumber, LpID).Primary Then
                             'found Loop - assign primary loop
                             Call ChangeCascFrom(m_UnitNumber, iSampSel, LpID)
@@ -294,7 +294,7 @@ Partial Public Class frmPump
 
                 Case 2 'Base Mode
                     For LpID = 0 To 31
-                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.Ctrl_Loop AndAlso _
+                        If goLoops(m_UnitNumber, LpID).LoopType = clsB310Loop.LpType.LT_PH AndAlso _
                                 goLoops(m_UnitNumber, LpID).Primary Then
                             'found Loop - assign primary loop
                             Call ChangeCascFrom(m_UnitNumber, iSampSel, LpID)
@@ -384,7 +384,7 @@ Partial Public Class frmPump
         Catch e As Exception
             ' Shows and logs the failure. Any unit calls made before the exception stay in effect.
             Call MsgBox(e.Message, 16, "ERROR-Mode3 Button")
-            EvLogger?.LogEvent(clsNBSEventLogger.LogType.NBS_ERROR, clsNBSEventLogger.LogTargets.NBSDataDB, e.Message & e.StackTrace)
+            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, e.Message & e.StackTrace)
 
         End Try
 
@@ -430,7 +430,7 @@ Partial Public Class frmPump
         Catch e As Exception
             ' Paging errors are shown and logged; iDisplay keeps whatever value it had reached.
             Call MsgBox(e.Message, 16, "ERROR-Next/Prev Button")
-            EvLogger?.LogEvent(clsNBSEventLogger.LogType.NBS_ERROR, clsNBSEventLogger.LogTargets.NBSDataDB, e.Message & e.StackTrace)
+            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, e.Message & e.StackTrace)
 
         End Try
 
@@ -494,7 +494,7 @@ Partial Public Class frmPump
         Catch ex As Exception
             ' Unlike the button handlers, this one also shows the stack trace in the message box.
             Call MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-Close")
-            EvLogger?.LogEvent(clsNBSEventLogger.LogType.NBS_ERROR, clsNBSEventLogger.LogTargets.NBSDataDB, ex.Message & ex.StackTrace)
+            EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DATABASE, ex.Message & ex.StackTrace)
         Finally
 
         End Try

@@ -253,7 +253,7 @@ Partial Public Class frmPump
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-Update")
             ' The log entry is written only when EvLogger exists, so the message box still appears
             ' if no logger has been created.
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -278,7 +278,7 @@ Partial Public Class frmPump
             If bHasHdw = True Then goLoops(m_UnitNumber, iLoopNum).Prime = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-StartPrime1")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -300,7 +300,7 @@ Partial Public Class frmPump
             If bHasHdw = True Then goLoops(m_UnitNumber, iLoopNum).Prime = False
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-StopPrime1")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -319,7 +319,7 @@ Partial Public Class frmPump
             If bHasHdw = True Then goLoops(m_UnitNumber, iLoopNum).Prime = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-StartPrime2")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -338,7 +338,7 @@ Partial Public Class frmPump
             If bHasHdw = True Then goLoops(m_UnitNumber, iLoopNum).Prime = False
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-StopPrime2")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -357,7 +357,7 @@ Partial Public Class frmPump
             If bHasHdw = True Then goLoops(m_UnitNumber, iLoopNum).Prime = True
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-StartPrime3")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -375,7 +375,7 @@ Partial Public Class frmPump
             If bHasHdw = True Then goLoops(m_UnitNumber, iLoopNum).Prime = False
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-StopPrime3")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -401,13 +401,13 @@ Partial Public Class frmPump
             ' opens.
             fInNumber.IsPump(True)
             fInNumber.SetExistingValue(objLabel.Text, objText.Text)
-            fInNumber.SetChangeItem(eChangeType.PUMP_CAL)
+            fInNumber.SetChangeItem(70) 'pump calibration
             ' This blocks until the pad closes, so EnterInput returns only after the entry is
             ' finished or cancelled.
             fInNumber.ShowDialog()
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-EnterInput")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.DEBUG, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
         Finally
 
         End Try

@@ -36,7 +36,7 @@ Partial Public Class frmPump
 			' The caption names the handler, and the box shows the stack trace as well as the
 			' message; when EvLogger is Nothing the error is only shown, never logged.
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-txtAmountClk")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -54,14 +54,14 @@ Partial Public Class frmPump
             ' raised while the error message box below is pumping messages.
             If TimerFlag Then Exit Sub
             TimerFlag = True
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.Threads, B310CTRL.clsNBSEventLogger.LogTargets.local, "frmPump Timer Tick")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, "frmPump Timer Tick")
             PumpUpdate()
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.Threads, B310CTRL.clsNBSEventLogger.LogTargets.local, "frmPump Timer Tick Exit")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, "frmPump Timer Tick Exit")
         Catch ex As Exception
             ' Unlike the other handlers, this box shows only the message; the stack trace goes
             ' only to the log.
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:Pump-Timer")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
         ' The flag is cleared after End Try rather than inside the Try, so it is released on both
         ' the success path and the error path; if it stayed True, every later tick would exit at
@@ -89,7 +89,7 @@ Partial Public Class frmPump
             Module1.ChangePumpTotalTo0(m_UnitNumber, iInput, 0)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdCalReset")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -132,7 +132,7 @@ Partial Public Class frmPump
 
         Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-LblSetptClick")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
     End Sub
@@ -162,7 +162,7 @@ Partial Public Class frmPump
 
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-LblSetptClick")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
     End Sub
@@ -192,7 +192,7 @@ Partial Public Class frmPump
 
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-LblSetptClick")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
     End Sub
@@ -203,7 +203,7 @@ Partial Public Class frmPump
     ''' default panels.
     ''' </summary>
     Private Sub frmPump_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Activated
-        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.Threads, B310CTRL.clsNBSEventLogger.LogTargets.local, "frmPump Activate")
+        If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.DEBUG, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, "frmPump Activate")
         FillPumpData()
         SetPanelDefaults()
         FillControls(iDisplay)
@@ -350,7 +350,7 @@ Partial Public Class frmPump
 			StartPrime1()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdPrime1Down")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -363,7 +363,7 @@ Partial Public Class frmPump
 			StopPrime1()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdPrime1Up")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -372,7 +372,7 @@ Partial Public Class frmPump
 			StartPrime2()
 		Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdPrime2Down")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -381,7 +381,7 @@ Partial Public Class frmPump
 			StopPrime2()
 		Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdPrime2Up")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -390,7 +390,7 @@ Partial Public Class frmPump
 			StartPrime3()
 		Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdPrime3Down")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -399,7 +399,7 @@ Partial Public Class frmPump
 			StopPrime3()
 		Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdPrime3Up")
-			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+			If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 		Finally
 		End Try
 	End Sub
@@ -454,7 +454,7 @@ Partial Public Class frmPump
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdCal1")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -471,7 +471,7 @@ Partial Public Class frmPump
             iPanel = 1
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdCal2")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 
@@ -489,7 +489,7 @@ Partial Public Class frmPump
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdCal3")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -575,7 +575,7 @@ Partial Public Class frmPump
             GroupBox13.Visible = True
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-cmdPop1")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.system, B310CTRL.clsNBSEventLogger.LogTargets.local, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
         End Try
 

@@ -225,7 +225,7 @@ Partial Public Class frmPump
         If objController(NewUnit).OITLocked Then
             'Goes to home screen
             Me.Close()
-            MainForm.ChangeScreen(MainScreens.MAINMENU)
+            MainForm.ChangeScreen(0)
         Else
             m_UnitNumber = NewUnit
             ' Resetting to 0 keeps the slot indexes within the new unit's loops instead of

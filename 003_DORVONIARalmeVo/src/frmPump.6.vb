@@ -11,7 +11,7 @@ Partial Public Class frmPump
 	
 	Private Sub frmPump_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
-        If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Debug, clsQUAVOVEXEventLogger.LogTargets.DebugPrint, "frmPump Load")
+        If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Debug, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, "frmPump Load")
 
 		FillPumpData()
 		' Runs after FillPumpData so the table is complete before the controls are filled.
@@ -110,7 +110,7 @@ Partial Public Class frmPump
 		Catch ex As Exception
 			' Loops after the failing one are skipped, while slots already filled keep their data.
 			MsgBox(ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "ERROR-FillPumpData")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.DebugPrint, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Err, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
 		End Try
 	End Sub
 End Class

@@ -547,7 +547,7 @@ Partial Public Class frmPump
             ' The message and stack trace are written to the file error log only when EvLogger
             ' exists; otherwise the message box is the only report.
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrLog, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
             End If
         End Try
     End Sub

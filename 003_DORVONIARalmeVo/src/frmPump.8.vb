@@ -900,7 +900,7 @@ Partial Public Class frmPump
             If EvLogger IsNot Nothing Then
                 ' The message and stack trace are joined without a separator and written to the
                 ' system diagnostic file target under the Errors type.
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Errors, clsQUAVOVEXEventLogger.LogTargets.SysDiagFile, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
         Finally
         End Try

@@ -10,19 +10,6 @@ Partial Public Class frmPump
 
     '----------------------------------------------
 
-    ''' <summary>
-    ''' Unit passed to ChangeControlMode, goLoops, UnitIni and the loop dialog; it defaults to 0
-    ''' until set, so it should be assigned before any button is handled.
-    ''' </summary>
-    Property UnitNumber() As Integer
-        Get
-            Return m_UnitNumber
-        End Get
-        Set(ByVal Value As Integer)
-            m_UnitNumber = Value
-        End Set
-    End Property
-
     '-----------------------------------------------------------------------------
     'This handler follows the same procedure for all 3 lines in the Pump Control Screen
     '-----------------------------------------------------------------------------
@@ -144,7 +131,7 @@ Partial Public Class frmPump
             ' The user sees only the message, while the log also gets the stack trace appended
             ' directly after it.
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR-Mode1 Button")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEv, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -239,7 +226,7 @@ Partial Public Class frmPump
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR-Mode2 Button")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEv, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -331,7 +318,7 @@ Partial Public Class frmPump
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR-Mode3 Button")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEv, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -388,7 +375,7 @@ Partial Public Class frmPump
             ' Unlike the mode handlers, this box shows the stack trace alongside the message, and
             ' the same text is logged.
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Pump-cmdMin1")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEv, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -437,7 +424,7 @@ Partial Public Class frmPump
             End Select
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Pump-cmdMin2")
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEv, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -488,7 +475,7 @@ Partial Public Class frmPump
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "ERROR:Pump-cmdMin3")
             ' The log entry is written only when EvLogger has been created; otherwise the message
             ' box is the only record.
-            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEv, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         Finally
         End Try
     End Sub

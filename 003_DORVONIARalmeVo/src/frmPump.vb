@@ -64,6 +64,23 @@ Partial Public Class frmPump
 	Private Const NUTRIENT As Integer = 8
 	Private Const HARVEST As Integer = 16
 	''' <summary>
+	''' Calibration slot of each pump, the value iRunCal holds while that pump calibrates.
+	''' </summary>
+	Public Enum Pumps
+		Pump1 = 0
+		Pump2 = 1
+		Pump3 = 2
+	End Enum
+	''' <summary>
+	''' Pump control modes the pump screen shows: off, manual and prime (the mode the Prime
+	''' button stands for).
+	''' </summary>
+	Private Enum ePIDMode
+		PID_MODE_OFF = 0
+		PID_MODE_MANUAL = 2
+		PID_MODE_PRIME = 8
+	End Enum
+	''' <summary>
 	''' Fonts are held as Object and copied from sFont and s16Font when the form is created.
 	''' </summary>
 	Private PumpFont As Object = sFont

@@ -136,7 +136,7 @@ Partial Public Class frmService
 		' Loop indices run from 0 to 31, which is also the range UpdateTMFCs accepts when it reads
 		' a Tag back.
 		For iStrt = 0 To 31
-			If goLoops(mUnit, iStrt).LoopType = B310CTRL.clsB310Loop.LpType.lpTMFC Then
+			If goLoops(mUnit, iStrt).LoopType = B310CTRL.clsB310Loop.LpType.LT_TMFC Then
 				iCount = iCount + 1
 				Select Case iCount
 					Case 1
@@ -145,7 +145,7 @@ Partial Public Class frmService
 					    ' other mode is shown green with Tag equal to index plus 100. Loop 7
 					    ' therefore gives Tag 7 when manual and 107 otherwise, so one Tag carries
 					    ' both the loop and its mode.
-					    If goLoops(mUnit, iStrt).ControlMode = B310CTRL.clsB310Loop.ContMode.cmManual Then
+					    If goLoops(mUnit, iStrt).ControlMode = CM_MANUAL Then
 					        btnGS1.BackColor = System.Drawing.Color.Red
 					        btnGS1.Tag = iStrt
 					    Else
@@ -161,7 +161,7 @@ Partial Public Class frmService
 
 					Case 2
 					    btnGS2.Text = goLoops(mUnit, iStrt).LpName
-					    If goLoops(mUnit, iStrt).ControlMode = B310CTRL.clsB310Loop.ContMode.cmManual Then
+					    If goLoops(mUnit, iStrt).ControlMode = CM_MANUAL Then
 					        btnGS2.BackColor = System.Drawing.Color.Red
 					        btnGS2.Tag = iStrt
 					    Else
@@ -175,7 +175,7 @@ Partial Public Class frmService
 
 					Case 3
 					    btnGS3.Text = goLoops(mUnit, iStrt).LpName
-					    If goLoops(mUnit, iStrt).ControlMode = B310CTRL.clsB310Loop.ContMode.cmManual Then
+					    If goLoops(mUnit, iStrt).ControlMode = CM_MANUAL Then
 					        btnGS3.BackColor = System.Drawing.Color.Red
 					        btnGS3.Tag = iStrt
 					    Else
@@ -189,7 +189,7 @@ Partial Public Class frmService
 
 					Case 4
 					    btnGS4.Text = goLoops(mUnit, iStrt).LpName
-					    If goLoops(mUnit, iStrt).ControlMode = B310CTRL.clsB310Loop.ContMode.cmManual Then
+					    If goLoops(mUnit, iStrt).ControlMode = CM_MANUAL Then
 					        btnGS4.BackColor = System.Drawing.Color.Red
 					        btnGS4.Tag = iStrt
 					    Else
@@ -222,12 +222,12 @@ Partial Public Class frmService
 		ShowVSPRow(btnVSP1, False)
 		ShowVSPRow(btnVSP2, False)
 		For iStrt = 0 To 31
-			If goLoops(mUnit, iStrt).LoopType = B310CTRL.clsB310Loop.LpType.lpVariSpeedPump Then
+			If goLoops(mUnit, iStrt).LoopType = B310CTRL.clsB310Loop.LpType.LT_VSPUMP Then
 				iCount = iCount + 1
 				Select Case iCount
 					Case 1
 					    btnVSP1.Text = goLoops(mUnit, iStrt).LpName
-					    If goLoops(mUnit, iStrt).ControlMode = B310CTRL.clsB310Loop.ContMode.cmManual Then
+					    If goLoops(mUnit, iStrt).ControlMode = CM_MANUAL Then
 					        btnVSP1.BackColor = System.Drawing.Color.Red
 					        btnVSP1.Tag = iStrt
 					    Else
@@ -240,7 +240,7 @@ Partial Public Class frmService
 
 					Case 2
 					    btnVSP2.Text = goLoops(mUnit, iStrt).LpName
-					    If goLoops(mUnit, iStrt).ControlMode = B310CTRL.clsB310Loop.ContMode.cmManual Then
+					    If goLoops(mUnit, iStrt).ControlMode = CM_MANUAL Then
 					        btnVSP2.BackColor = System.Drawing.Color.Red
 					        btnVSP2.Tag = iStrt
 					    Else

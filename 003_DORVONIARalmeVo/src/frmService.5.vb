@@ -15,7 +15,12 @@ Partial Public Class frmService
     Inherits System.Windows.Forms.Form
 
 #Region " Module Data "
-
+    ''' <summary>
+    ''' Units other than the BF510 (whose valve buttons FillBF510GasMix tags with sequencer output
+    ''' numbers) drive the gas valves as SPWM channels of this module, the module 3 that
+    ''' ReleaseSpargeGasOverrides releases.
+    ''' </summary>
+    Private Const A614Output As Integer = 3
 #End Region
 
 #Region " Module Code "
@@ -52,7 +57,7 @@ Partial Public Class frmService
 
     ''' <summary>
     ''' Clears the maintenance override on sequencer outputs 1 to 32, then sets the P-5A output from
-    ''' the control mode of the first OutPutZones loop on unit 0. It warns the technician first when
+    ''' the control mode of the first temperature loop on unit 0. It warns the technician first when
     ''' the sequencer is in maintenance mode.
     ''' </summary>
     Private Sub ReleaseSter()
@@ -67,9 +72,9 @@ Partial Public Class frmService
         If objSeq Is Nothing Then Exit Sub
 
         ' Takes the control mode from the first of loops 0 to 31 on unit 0 whose type is
-        ' OutPutZones. If none matches, the variable keeps its default value.
+        ' LT_TEMP. If none matches, the variable keeps its default value.
         For I = 0 To 31
-            If goLoops(0, I).LoopType = OutPutZones Then
+            If goLoops(0, I).LoopType = clsB310Loop.LpType.LT_TEMP Then
                 B310LoopContMode = goLoops(0, I).ControlMode
 
                 Exit For
@@ -97,10 +102,10 @@ Partial Public Class frmService
 
         ' P-5A is looked up by name on gobjSeq(0), not through objSeq. It is written after the
         ' reset loop, so this is the last value set on it: MaintMode 1 when the captured loop mode
-        ' equals OutPutZones, otherwise 0.
+        ' is CM_ON (the loop is on), otherwise 0.
         objValve = gobjSeq(0).GetOutDevByName("P-5A")
         If Not objValve Is Nothing Then
-            If B310LoopContMode <> OutPutZones Then
+            If B310LoopContMode <> CM_ON Then
                 'Changing control of sterilization loop from service screen
                 objValve.MaintMode = 0
             Else
@@ -206,7 +211,7 @@ Partial Public Class frmService
 
         If source.FlatStyle = FlatStyle.Flat Then
             ' Sparge Off: the four SG gas buttons are reset to idle. On units that are not
-            ' enumSeqCombo, SPWM channels 0 to 3 are all overridden with a third argument of 0.
+            ' BF510 (UTY51A), SPWM channels 0 to 3 are all overridden with a third argument of 0.
             If source.Tag = &H7C Then
                 source.FlatStyle = FlatStyle.Standard
                 source.BackColor = Color.Red
@@ -218,9 +223,9 @@ Partial Public Class frmService
                 btnSGCO2.BackColor = Color.MediumBlue
                 btnSGAir.FlatStyle = FlatStyle.Flat
                 btnSGAir.BackColor = Color.MediumBlue
-                ' On enumSeqCombo units the valves are reached through the sequencer by each gas
+                ' On BF510 (UTY51A) units the valves are reached through the sequencer by each gas
                 ' button's Tag and forced with MaintModeCd.Open instead of an SPWM override.
-                If UnitIni(mUnit).UnitType <> enumSeqCombo Then 'NOT 1 channel unit
+                If UnitIni(mUnit).UnitType <> CUnitTypes.UTY51A Then 'NOT 1 channel unit
                     objmodule = objController(mUnit).HdwModules(A614Output)    'Fixed in TankBoard channel map
                     If objmodule Is Nothing Then Exit Sub
                     ' Channels 0 to 3 form the sparge group, the same four channels
@@ -270,7 +275,7 @@ Partial Public Class frmService
                 btnOGAir.FlatStyle = FlatStyle.Flat
                 btnOGAir.BackColor = Color.MediumBlue
 
-                If UnitIni(mUnit).UnitType <> enumSeqCombo Then 'NOT 1 channel unit
+                If UnitIni(mUnit).UnitType <> CUnitTypes.UTY51A Then 'NOT 1 channel unit
                     objmodule = objController(mUnit).HdwModules(A614Output)    'Fixed in TankBoard channel map
                     If objmodule Is Nothing Then Exit Sub
                     objmodule.OverrideSPWM(4, 2000, 0)
@@ -315,7 +320,7 @@ Partial Public Class frmService
                 source.FlatStyle = FlatStyle.Standard
                 source.BackColor = Color.LimeGreen
 
-                If UnitIni(mUnit).UnitType <> enumSeqCombo Then 'NOT 1 channel unit
+                If UnitIni(mUnit).UnitType <> CUnitTypes.UTY51A Then 'NOT 1 channel unit
                     objmodule = objController(mUnit).HdwModules(A614Output)    'Fixed in TankBoard channel map
                     If objmodule Is Nothing Then Exit Sub
                     ' The gas button's Tag less 24 gives its SPWM channel. For example, a Tag of
@@ -330,7 +335,7 @@ Partial Public Class frmService
                     If Not objSeq Is Nothing Then
                         objValve = objSeq.Output(source.Tag)
                         If Not objValve Is Nothing Then
-                            ' On enumSeqCombo units a selected gas valve is forced with
+                            ' On BF510 (UTY51A) units a selected gas valve is forced with
                             ' MaintModeCd.Close, the opposite of the Open that the Off button
                             ' applies.
                             objValve.MaintMode = clsOutputCtrl.MaintModeCd.Close
@@ -347,7 +352,7 @@ Partial Public Class frmService
             source.FlatStyle = FlatStyle.Flat
             source.BackColor = Color.MediumBlue
             If Not (source.tag = &H7C) And Not (source.tag = &H80) Then
-                If UnitIni(mUnit).UnitType <> enumSeqCombo Then 'NOT 1 channel unit
+                If UnitIni(mUnit).UnitType <> CUnitTypes.UTY51A Then 'NOT 1 channel unit
                     objmodule = objController(mUnit).HdwModules(A614Output)    'Fixed in TankBoard channel map
                     If objmodule Is Nothing Then Exit Sub
                     ' Uses the same channel arithmetic as selection, but with a third argument of
@@ -373,7 +378,7 @@ Partial Public Class frmService
 
     End Sub
     ''' <summary>
-    ''' Undoes the sparge overrides. On units that are not enumSeqCombo it releases SPWM channels 0
+    ''' Undoes the sparge overrides. On units that are not BF510 (UTY51A) it releases SPWM channels 0
     ''' to 3 on module 3; otherwise it returns the four SG valves to MaintModeCd.Normal. Module 0 is
     ''' then set back to NoConfig. A missing module 3 exits before that reset, and button appearance
     ''' is left as it is.
@@ -384,7 +389,7 @@ Partial Public Class frmService
         Dim objmodule As clsB310HdwModule
         If objController(mUnit) Is Nothing Then Exit Sub
 
-        If UnitIni(mUnit).UnitType <> enumSeqCombo Then 'NOT 1 channel unit
+        If UnitIni(mUnit).UnitType <> CUnitTypes.UTY51A Then 'NOT 1 channel unit
             objmodule = objController(mUnit).HdwModules(3)
             If objmodule Is Nothing Then Exit Sub
             objmodule.ReleaseSPWM(0)
@@ -429,7 +434,7 @@ Partial Public Class frmService
     Private Sub ReleaseOverlayGasOverrides()
         Dim objmodule As clsB310HdwModule
         If objController(mUnit) Is Nothing Then Exit Sub
-        If UnitIni(mUnit).UnitType <> enumSeqCombo Then 'NOT 1 channel unit
+        If UnitIni(mUnit).UnitType <> CUnitTypes.UTY51A Then 'NOT 1 channel unit
             objmodule = objController(mUnit).HdwModules(3)
             If objmodule Is Nothing Then Exit Sub
             objmodule.ReleaseSPWM(4)

@@ -76,6 +76,19 @@ Partial Public Class frmStatus
     Private mCTRate As Integer
     Private mCommDly As Integer
     Private mScadaPri As String
+    Private mobjDLogger As clsDataLogger
+
+    ''' <summary>
+    ''' The program's data logger, whose thread state and log count the status shows.
+    ''' </summary>
+    Public Property DLogger() As clsDataLogger
+        Get
+            Return mobjDLogger
+        End Get
+        Set(ByVal newValue As clsDataLogger)
+            mobjDLogger = newValue
+        End Set
+    End Property
 
     Public Property CtrlBus() As clsB310ControlBus
         Get
@@ -262,6 +275,18 @@ Partial Public Class frmStatus
                 End Select
             End If
         Next
+
+        'Map the data logger thread to its labels
+        If Not mobjDLogger Is Nothing Then
+            If mobjDLogger.LogThrdStat = True Then
+                lblDLgStat.ForeColor = System.Drawing.Color.LimeGreen
+                lblDLgStat.Text = "Running"
+            Else
+                lblDLgStat.ForeColor = System.Drawing.Color.Red
+                lblDLgStat.Text = "Idle"
+            End If
+            lblDLgCnt.Text = CStr(mobjDLogger.LogCount)
+        End If
     End Sub
 
     Private Sub NoCtrlBus()

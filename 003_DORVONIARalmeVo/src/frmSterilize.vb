@@ -4,7 +4,7 @@ Imports B310CTRL
 ''' Operator screen for one unit's sterilize sequence. Set UnitNumber before the form is activated,
 ''' because Activated uses it to pick the sequencer and the config file.
 ''' </summary>
-Public Class frmSterilize
+Partial Public Class frmSterilize
 
     Private SeqCtrlr As clsSequencer
     Private DispPhaseOffSet As Integer = 0
@@ -800,7 +800,7 @@ Public Class frmSterilize
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Sterilize-txtGrowthSP_Click")
             If Not EvLogger Is Nothing Then _
-            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERROR, clsQUAVOVEXEventLogger.LogTargets.Full, ex.Message & ex.StackTrace)
+            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         Finally
 
         End Try

@@ -19,34 +19,34 @@ Partial Public Class frmSynoptic
     'Do not modify it using the code editor.
     Friend WithEvents picSynoptic As System.Windows.Forms.PictureBox
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
-    Friend WithEvents SynDisplay2 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay3 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay4 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay5 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay6 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay7 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay8 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay9 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay10 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay11 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay12 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay13 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay14 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay15 As DORVONIA.RalmeVo.SynDisplay
-    Friend WithEvents SynDisplay16 As DORVONIA.RalmeVo.SynDisplay
+    Friend WithEvents SynDisplay2 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay3 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay4 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay5 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay6 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay7 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay8 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay9 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay10 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay11 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay12 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay13 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay14 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay15 As Global.DORVONIA.SynDisplay
+    Friend WithEvents SynDisplay16 As Global.DORVONIA.SynDisplay
     Friend WithEvents picMotor As System.Windows.Forms.PictureBox
     Friend WithEvents picP1 As System.Windows.Forms.PictureBox
-    Friend WithEvents SynDisplay1 As DORVONIA.RalmeVo.SynDisplay
+    Friend WithEvents SynDisplay1 As Global.DORVONIA.SynDisplay
     Friend WithEvents picP2 As System.Windows.Forms.PictureBox
     Friend WithEvents picP3 As System.Windows.Forms.PictureBox
-    Friend WithEvents SynValve1 As DORVONIA.RalmeVo.SynValve
-    Friend WithEvents SynValve2 As DORVONIA.RalmeVo.SynValve
-    Friend WithEvents SynValve3 As DORVONIA.RalmeVo.SynValve
+    Friend WithEvents SynValve1 As Global.DORVONIA.SynValve
+    Friend WithEvents SynValve2 As Global.DORVONIA.SynValve
+    Friend WithEvents SynValve3 As Global.DORVONIA.SynValve
     Friend WithEvents picSpargeTrap As System.Windows.Forms.PictureBox
     Friend WithEvents picExhTrap As System.Windows.Forms.PictureBox
-    Friend WithEvents SynValve4 As DORVONIA.RalmeVo.SynValve
-    Friend WithEvents SynValve5 As DORVONIA.RalmeVo.SynValve
-    Friend WithEvents SynValve6 As DORVONIA.RalmeVo.SynValve
+    Friend WithEvents SynValve4 As Global.DORVONIA.SynValve
+    Friend WithEvents SynValve5 As Global.DORVONIA.SynValve
+    Friend WithEvents SynValve6 As Global.DORVONIA.SynValve
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
@@ -78,34 +78,34 @@ Partial Public Class frmSynoptic
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmSynoptic))
         Me.picSynoptic = New System.Windows.Forms.PictureBox
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
-        Me.SynDisplay2 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay3 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay4 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay5 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay6 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay7 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay8 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay9 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay10 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay11 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay12 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay13 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay14 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay15 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynDisplay16 = New DORVONIA.RalmeVo.SynDisplay
+        Me.SynDisplay2 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay3 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay4 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay5 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay6 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay7 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay8 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay9 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay10 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay11 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay12 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay13 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay14 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay15 = New Global.DORVONIA.SynDisplay
+        Me.SynDisplay16 = New Global.DORVONIA.SynDisplay
         Me.picMotor = New System.Windows.Forms.PictureBox
         Me.picP1 = New System.Windows.Forms.PictureBox
         Me.picP2 = New System.Windows.Forms.PictureBox
         Me.picP3 = New System.Windows.Forms.PictureBox
-        Me.SynDisplay1 = New DORVONIA.RalmeVo.SynDisplay
-        Me.SynValve1 = New DORVONIA.RalmeVo.SynValve
-        Me.SynValve2 = New DORVONIA.RalmeVo.SynValve
-        Me.SynValve3 = New DORVONIA.RalmeVo.SynValve
+        Me.SynDisplay1 = New Global.DORVONIA.SynDisplay
+        Me.SynValve1 = New Global.DORVONIA.SynValve
+        Me.SynValve2 = New Global.DORVONIA.SynValve
+        Me.SynValve3 = New Global.DORVONIA.SynValve
         Me.picSpargeTrap = New System.Windows.Forms.PictureBox
         Me.picExhTrap = New System.Windows.Forms.PictureBox
-        Me.SynValve4 = New DORVONIA.RalmeVo.SynValve
-        Me.SynValve5 = New DORVONIA.RalmeVo.SynValve
-        Me.SynValve6 = New DORVONIA.RalmeVo.SynValve
+        Me.SynValve4 = New Global.DORVONIA.SynValve
+        Me.SynValve5 = New Global.DORVONIA.SynValve
+        Me.SynValve6 = New Global.DORVONIA.SynValve
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label

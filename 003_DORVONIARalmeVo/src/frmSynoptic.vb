@@ -8,7 +8,7 @@ Option Explicit On
 ''' and the indicators, and they depend on the visibility and Tag values that UpdateForm leaves
 ''' behind.
 ''' </summary>
-Public Class frmSynoptic
+Partial Public Class frmSynoptic
 
     Public Sub New()
         ' The designer fields must exist before they go into the collections, so

@@ -375,7 +375,7 @@ Partial Public Class frmTabSetup
             ' when an event logger exists.
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:SaveNewTime")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.LogFile, (ex.Message & ex.StackTrace))
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, (ex.Message & ex.StackTrace))
             End If
 
         Finally
@@ -431,7 +431,7 @@ Partial Public Class frmTabSetup
             Me.txtCompName.Text = strName
         Else
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error, clsQUAVOVEXEventLogger.LogTargets.LogFile, "In frmTabSetup.Load: GetComputerName failed.")
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, "In frmTabSetup.Load: GetComputerName failed.")
             End If
         End If
 

@@ -144,7 +144,7 @@ Partial Public Class frmTabSetup
             Next sDrive
             Exit Sub
         Catch e As Exception
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEvent, clsQUAVOVEXEventLogger.LogTargets.ErrorListFile Or clsQUAVOVEXEventLogger.LogTargets.Console, e.Message & e.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, e.Message & e.StackTrace)
         Finally
 
         End Try
@@ -227,7 +227,7 @@ Partial Public Class frmTabSetup
 
 
         Catch e As Exception
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEvent, clsQUAVOVEXEventLogger.LogTargets.ErrorListFile Or clsQUAVOVEXEventLogger.LogTargets.Console, e.Message & e.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, e.Message & e.StackTrace)
         Finally
 
         End Try
@@ -387,7 +387,7 @@ Partial Public Class frmTabSetup
             ChangeUnitUpdate(miUnitNumber)
 
         Catch ex As Exception
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEvent, clsQUAVOVEXEventLogger.LogTargets.ErrorListFile Or clsQUAVOVEXEventLogger.LogTargets.Console, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -481,7 +481,7 @@ Partial Public Class frmTabSetup
         Dim ans As Long
         ans = MsgBox("Do you really want to EXIT ?", 4 + 32 + 256, "EXIT PROGRAM")
         If ans = MsgBoxResult.Yes Then
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.UserInput, clsQUAVOVEXEventLogger.LogTargets.EventListFile Or clsQUAVOVEXEventLogger.LogTargets.Console, "frmSetup Exit Button")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, "frmSetup Exit Button")
             Shell("C:\DORVONIA\QUAVOVEXUtility.exe", , False)
             MainForm.Timer1.Enabled = False
             Me.Timer1.Enabled = False
@@ -593,7 +593,7 @@ Partial Public Class frmTabSetup
             End If
         Catch ex As Exception
             MsgBox(ex.Message, 0 + 16, "ERROR:Setup-RecipeSave")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEvent, clsQUAVOVEXEventLogger.LogTargets.ErrorListFile Or clsQUAVOVEXEventLogger.LogTargets.Console, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -625,7 +625,7 @@ Partial Public Class frmTabSetup
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, 0 + 16, "ERROR:AddLp-Keybd")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ErrorEvent, clsQUAVOVEXEventLogger.LogTargets.ErrorListFile Or clsQUAVOVEXEventLogger.LogTargets.Console, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, ex.Message & ex.StackTrace)
         Finally
 
         End Try

@@ -9,6 +9,15 @@ Partial Public Class frmTabSetup
 #End Region
 
     ''' <summary>
+    ''' AuxpHMode of a unit with the aux pH module: 0 makes its first channel a second pH probe,
+    ''' any other value makes it Redox.
+    ''' </summary>
+    Private Enum pHMode
+        pHDual = 0
+        pHAuxTMFC = 1
+    End Enum
+
+    ''' <summary>
     ''' Opens the numeric keypad for the off time, then forces the text into the range 0 to the
     ''' cycle time. Any exception, including a cycle-time box that CInt cannot convert, is shown in
     ''' a message box and logged as an alarm.
@@ -49,7 +58,7 @@ Partial Public Class frmTabSetup
             Catch ex As Exception
 
                 MsgBox(ex.Message & ControlChars.CrLf & ControlChars.CrLf & ex.StackTrace, MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, "ERROR:AddLp-Keybd")
-                If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.logALARM, LogTargets.ALL, ex.Message & ex.StackTrace)
+                If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.ALL, ex.Message & ex.StackTrace)
             Finally
             End Try
     End Sub
@@ -66,17 +75,17 @@ Partial Public Class frmTabSetup
         If Not EvLogger Is Nothing Then
             Select Case iTemp
                 Case 0
-                    EvLogger.FilterLevel = LogType.logINFO
+                    EvLogger.FilterLevel = LogType.INFO
                 Case 1
-                    EvLogger.FilterLevel = LogType.logWARN
+                    EvLogger.FilterLevel = LogType.WARNING
                 Case 2
-                    EvLogger.FilterLevel = LogType.logALARM
+                    EvLogger.FilterLevel = LogType.ERR
                 Case 3
-                    EvLogger.FilterLevel = LogType.logDEBUG
+                    EvLogger.FilterLevel = LogType.DEBUG
                 Case 4
-                    EvLogger.FilterLevel = LogType.logEXTRADEBUG
+                    EvLogger.FilterLevel = LogType.ALL
                 Case 5
-                    EvLogger.FilterLevel = LogType.logIGNORE
+                    EvLogger.FilterLevel = LogType.NONE
             End Select
         End If
 
@@ -205,7 +214,7 @@ Partial Public Class frmTabSetup
 
         If cMd = MsgBoxResult.No Then Exit Sub
 
-        If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.logWARN, LogTargets.ALL, "Saving new configuration information")
+        If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.WARNING, LogTargets.ALL, "Saving new configuration information")
 
         ' The reboot decision uses the type reported by GetCurrentUnitType, while the comparison
         ' below only decides whether the stored UnitType key needs rewriting. The two can differ
@@ -329,10 +338,10 @@ Partial Public Class frmTabSetup
             ' VB's And binds tighter than Or, so a loop is kept when it is an auto feed pump not
             ' named "ExhstHtr", or any set-point pump, analyte or percent-O2 loop. All other loop
             ' types are dropped from UserLoops.
-            If goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.ctAutoFdPmp And goLoops(miUnitNumber, i).LpName <> "ExhstHtr" _
-                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.ctSPPmp _
-                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.ctAnalyte _
-                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.ctPctO2 Then
+            If goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.LT_ANALOG And goLoops(miUnitNumber, i).LpName <> "ExhstHtr" _
+                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.VarSpdLo _
+                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.LT_SERIAL _
+                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.ChtLp Then
                 ' UserLpCount is reset to 0 above and raised once per kept loop, so UserLoops
                 ' holds the kept loops packed from index 0 in slot order.
                 UserLoops(UserLpCount) = New clsLoopConfig(goLoops(miUnitNumber, i).LpName)

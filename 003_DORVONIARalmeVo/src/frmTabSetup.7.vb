@@ -218,7 +218,7 @@ Partial Public Class frmTabSetup : Inherits System.Windows.Forms.Form
             SetNormalMode()
         Else
             If MaintKeyPresent() = True Then
-                If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.Information, LogTargets.AllLogs, "Entered Maintenance Mode")
+                If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.INFO, LogTargets.ALL, "Entered Maintenance Mode")
                 MaintModeTimer = 300
                 cmdExit.Visible = True
                 cmdVol.Visible = True
@@ -457,7 +457,7 @@ keep_looking:
         If gSecurityObj Is Nothing Then Exit Sub
         gSecurityObj.Enabled = chkEnSec.Checked
         If chkEnSec.Checked Then
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.Information, LogTargets.AllLogs, "Enabled Secured Mode Operation")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.INFO, LogTargets.ALL, "Enabled Secured Mode Operation")
         End If
         RefreshAdminPage()
     End Sub

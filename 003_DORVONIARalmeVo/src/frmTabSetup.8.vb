@@ -132,7 +132,7 @@ Partial Public Class frmTabSetup
 
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:ChgCompName")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ErrorMsg, LogTargets.All, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(LogType.ERR, LogTargets.All, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -259,5 +259,266 @@ Partial Public Class frmTabSetup
 
     End Function
 
+
+#Region " Unit values "
+    ''' <summary>
+    ''' Loads the screen's working copy of the unit settings (type, mode, TMFCs, gas mix, vessel,
+    ''' aux pH and the option boxes) from UnitIni for NewUnit and shows it. While edits are pending
+    ''' (bChanged) on the same unit the working copy is kept, so coming back from an entry dialog
+    ''' does not undo them; SaveSettings is what writes them to the unit.
+    ''' </summary>
+    Public Sub ChangeUnitUpdate(ByVal NewUnit As Integer)
+        If bChanged And NewUnit = miUnitNumber And Not bNewLoad Then
+            RefreshScreen()
+            Exit Sub
+        End If
+        miUnitNumber = NewUnit
+        With UnitIni(miUnitNumber)
+            TempType = .UnitType
+            Ferm = (.ControlMode = "Fermentation")
+            NumTMFC = .NumTMFCs
+            TMFCRange = .TMFCRange
+            GasMixMd = .GasMixMode
+            VesselSize = .VesselSize
+            DualpH = (.AuxpHMode = pHMode.pHDual)
+            txtUnitName.Text = .UnitName
+            chkOvlTMFC.Checked = (.OvlyTMFC > 0)
+            chkOvlMix.Checked = (.OvlyMix > 0 And .OvlyTMFC = 0)
+            chkGlycol.Checked = (.CoolingMode = 1)
+            chkFOvl.Checked = (.FermOverlay = 1)
+            chkMagDrv.Checked = (.MagneticDrive = 1)
+            chkExCond.Checked = (.ExhaustCondenser = 1)
+            chkPress.Checked = (.PressureCtrl = 1)
+        End With
+        optDualpH.Checked = DualpH
+        optRedox.Checked = Not DualpH
+        If Ferm Then
+            SetFerm()
+            cmbMode.SelectedIndex = 0
+        Else
+            SetCell()
+            cmbMode.SelectedIndex = 1
+        End If
+        ' The gas option of the stored gas mix mode (the values the option Click handlers set).
+        Select Case GasMixMd
+            Case 0
+                optO2Enrh.Checked = True
+            Case 1
+                opt3GasCCpH.Checked = True
+            Case 3
+                opt2Gas.Checked = True
+            Case 4
+                opt3GasDO.Checked = True
+            Case 5
+                opt4Gas.Checked = True
+        End Select
+        FillVesselList()
+        RefreshCycle()
+        RefreshSCADA()
+        RefreshTMFC()
+        RefreshAuxPh()
+        RefreshController()
+        RefreshLogFilter()
+        RefreshScreen()
+        bChanged = False
+        bNewLoad = False
+    End Sub
+
+    ''' <summary>
+    ''' Fermentation mode: the fermentation gas options are offered and the cell culture ones hidden.
+    ''' </summary>
+    Private Sub SetFerm()
+        Ferm = True
+        optO2Enrh.Visible = True
+        opt3GasCO2.Visible = True
+        opt3GasNH3.Visible = True
+        opt2Gas.Visible = False
+        opt3GasDO.Visible = False
+        opt3GasCCpH.Visible = False
+        opt4Gas.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Cell culture mode: the cell culture gas options are offered and the fermentation ones hidden.
+    ''' </summary>
+    Private Sub SetCell()
+        Ferm = False
+        optO2Enrh.Visible = False
+        opt3GasCO2.Visible = False
+        opt3GasNH3.Visible = False
+        opt2Gas.Visible = True
+        opt3GasDO.Visible = True
+        opt3GasCCpH.Visible = True
+        opt4Gas.Visible = True
+    End Sub
+
+    ''' <summary>
+    ''' Shows the unit's gas mix cycle and off times; a cycle time below the 10 s the entry accepts
+    ''' shows the 120 s default.
+    ''' </summary>
+    Private Sub RefreshCycle()
+        If UnitIni(miUnitNumber).GasMixCycleTime < 10 Then
+            txtCyTime.Text = "120"
+        Else
+            txtCyTime.Text = CStr(UnitIni(miUnitNumber).GasMixCycleTime)
+        End If
+        txtOffTime.Text = CStr(UnitIni(miUnitNumber).GasMixOffTime)
+    End Sub
+
+    ''' <summary>
+    ''' Number of TMFCs and their range; the range reads "NA" when the unit has no TMFC.
+    ''' </summary>
+    Private Sub RefreshTMFC()
+        lblNumTMFC.Text = CStr(NumTMFC)
+        If NumTMFC = 0 Then
+            lblRange.Text = "NA"
+        Else
+            lblRange.Text = Format(TMFCRange, "##0.0") & " SLPM"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The dual pH / Redox choice applies only to a unit with the aux pH module.
+    ''' </summary>
+    Private Sub RefreshAuxPh()
+        GroupBox5.Visible = (UnitIni(miUnitNumber).AuxPhModule = 1)
+    End Sub
+
+    ''' <summary>
+    ''' Fills the four unit module lists (row 0 is the header the DrawItem handlers paint) with
+    ''' "name|status|good|errors|" for modules 0 to 7 of each controller, and shows whether the
+    ''' SCADA link of this unit is active.
+    ''' </summary>
+    Private Sub RefreshController()
+        Dim lists() As ListBox = {Unit1Modules, Unit2Modules, Unit3Modules, Unit4Modules}
+        Dim iUnit, iMod, iSel As Integer
+        Dim oMod As B310CTRL.clsB310HdwModule
+        Dim sStatus As String
+
+        For iUnit = 0 To 3
+            iSel = lists(iUnit).SelectedIndex
+            lists(iUnit).BeginUpdate()
+            lists(iUnit).Items.Clear()
+            lists(iUnit).Items.Add("")
+            If bHasHdw AndAlso Not objController(iUnit) Is Nothing Then
+                For iMod = 0 To 7
+                    oMod = objController(iUnit).HdwModules(iMod)
+                    If Not oMod Is Nothing Then
+                        If oMod.Active Then sStatus = "OK" Else sStatus = "Missing"
+                        lists(iUnit).Items.Add(oMod.ModuleName & "|" & sStatus & "|" & CStr(oMod.GoodCount) & "|" & CStr(oMod.ErrorCount) & "|")
+                    End If
+                Next
+            End If
+            If iSel < lists(iUnit).Items.Count Then lists(iUnit).SelectedIndex = iSel
+            lists(iUnit).EndUpdate()
+        Next
+        lblScadaActive.Text = "InActive"
+        If bHasHdw AndAlso Not objController(miUnitNumber) Is Nothing Then
+            If Not objController(miUnitNumber).SCADAPortObj Is Nothing AndAlso objController(miUnitNumber).SCADAPortObj.SCADA_Active Then
+                lblScadaActive.Text = "Active"
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the current date and time in the time setting fields, unless one is being edited.
+    ''' </summary>
+    Private Sub RefreshScreen()
+        If TimeEditFlag Then Exit Sub
+        Dim dNow As Date = Now
+        If cmbMonth.Items.Count >= 12 Then cmbMonth.SelectedIndex = dNow.Month - 1
+        txtDay.Text = CStr(dNow.Day)
+        txtYear.Text = CStr(dNow.Year)
+        txtHours.Text = CStr(dNow.Hour)
+        txtMins.Text = Format(dNow.Minute, "00")
+        ' Filling the fields raises their TextChanged handlers; the time is not being edited.
+        TimeEditFlag = False
+    End Sub
+
+    ''' <summary>
+    ''' The error log filter is offered in maintenance mode only, showing the logger's present level
+    ''' in the order cmbLogFilter_SelectedIndexChanged maps: info, warn, alarm, debug, extra debug,
+    ''' ignore.
+    ''' </summary>
+    Private Sub RefreshLogFilter()
+        Dim bMaint As Boolean = (MaintModeTimer > 0)
+        lblErLog.Visible = bMaint
+        cmbLogFilter.Visible = bMaint
+        If Not bMaint Then Exit Sub
+        If cmbLogFilter.Items.Count = 0 Then
+            cmbLogFilter.Items.AddRange(New Object() {"Info", "Warning", "Alarm", "Debug", "Extra Debug", "Ignore"})
+        End If
+        If EvLogger Is Nothing Then Exit Sub
+        Select Case EvLogger.FilterLevel
+            Case LogType.INFO
+                cmbLogFilter.SelectedIndex = 0
+            Case LogType.WARNING
+                cmbLogFilter.SelectedIndex = 1
+            Case LogType.ERR
+                cmbLogFilter.SelectedIndex = 2
+            Case LogType.DEBUG
+                cmbLogFilter.SelectedIndex = 3
+            Case LogType.ALL
+                cmbLogFilter.SelectedIndex = 4
+            Case LogType.NONE
+                cmbLogFilter.SelectedIndex = 5
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Applies the SCADA choice on screen: list index 0 is AFS over serial (SCADAMode 1), index 1
+    ''' Modbus over serial (SCADAMode 2). A numeric unit address in txtUnitID is stored for that
+    ''' protocol ("Off" keeps the stored one), both are saved, and SetBioCmd hands them to the
+    ''' controller's SCADA port.
+    ''' </summary>
+    Private Sub SetupSCADAInterface()
+        Dim nMode As Integer = cmbSCADAMode.SelectedIndex
+        If nMode < 0 Then Exit Sub
+
+        If MainIni.SCADAMode <> nMode + 1 Then
+            MainIni.SCADAMode = nMode + 1
+            SaveIniValue("SCADAMode", CStr(MainIni.SCADAMode))
+        End If
+        If IsNumeric(txtUnitID.Text) Then
+            If nMode = 0 Then
+                UnitIni(miUnitNumber).AFSAddress = CInt(txtUnitID.Text)
+                SaveControlIniValue(miUnitNumber, "AFSAddress", CStr(UnitIni(miUnitNumber).AFSAddress))
+            Else
+                UnitIni(miUnitNumber).ModbusAddress = CInt(txtUnitID.Text)
+                SaveControlIniValue(miUnitNumber, "ModbusAddress", CStr(UnitIni(miUnitNumber).ModbusAddress))
+            End If
+        End If
+        SetBioCmd(miUnitNumber)
+    End Sub
+
+    ''' <summary>
+    ''' Loads a configuration file (the factory default one) into this unit and, with hardware,
+    ''' sends every loop of it to the controller, as the file screen's load does.
+    ''' </summary>
+    Private Sub LoadFile(ByVal sFile As String)
+        Dim i As Integer
+        Dim frmWaiter As New frmProgress
+
+        frmWaiter.Text = RM.Rs("LD")
+        frmWaiter.pbProgress.Minimum = 0
+        frmWaiter.pbProgress.Maximum = 100
+        frmWaiter.Show()
+        frmWaiter.Refresh()
+        bNewCfgUnit = miUnitNumber
+        Try
+            LoadConfigFile(sFile, miUnitNumber, frmWaiter.pbProgress)
+            If bHasHdw Then
+                For i = 0 To 31
+                    goLoops(miUnitNumber, i) = objController(miUnitNumber).Loops(i)
+                    SendFileDBtoDLL(miUnitNumber, i)
+                Next
+            End If
+        Finally
+            bNewCfgUnit = 255
+            frmWaiter.Close()
+        End Try
+        bNewLoad = True
+    End Sub
+#End Region
 
 End Class

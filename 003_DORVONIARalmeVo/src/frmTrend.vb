@@ -8,7 +8,7 @@ Imports B310CTRL
 ''' picGraph_Paint, DrawTrend, DrawTrace) and the one-second Timer1 path (Timer1_Tick, UpdateTrend,
 ''' AppendTrace). All time values are held as seconds ago, counted back from the present.
 ''' </summary>
-Public Class frmTrend
+Partial Public Class frmTrend
 
     Public Sub New()
         MyBase.New()
@@ -268,7 +268,7 @@ Public Class frmTrend
             frmF = New frmFile()
             frmF.Visible = False
             frmF.DirectoryName = ""
-            frmF.Mode = eFileModes.eFMExportfile
+            frmF.Mode = frmFile.MODE_SAVE_XL
             frmF.FillTextbox(txtExpFile)
             frmF.TempFile = ""
             frmF.ShowDialog()
@@ -286,7 +286,7 @@ Public Class frmTrend
         Catch ex As System.Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:Trend - Export")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.TextFile, ex.Message & ex.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
             End If
             Exit Sub
         Finally
@@ -609,7 +609,7 @@ Public Class frmTrend
     ''' </summary>
     Private Sub frmTrend_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If Not EvLogger Is Nothing Then
-            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.UserActivity, clsQUAVOVEXEventLogger.LogTargets.TextFile, "frmTrend Acivate")
+            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmTrend Acivate")
         End If
         Label26.Text = Rm.Rs("SETUP") + ":"
         cmdSingle.Text = Rm.Rs("SNG")
@@ -779,7 +779,7 @@ Public Class frmTrend
         Dim SP As String 'sp data
         TimerFlag = True
         If Not EvLogger Is Nothing Then
-            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.UserActivity, clsQUAVOVEXEventLogger.LogTargets.TextFile, "frmTrend Timer Tick")
+            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmTrend Timer Tick")
         End If
 
         Try
@@ -870,11 +870,11 @@ Public Class frmTrend
         Catch err As System.ApplicationException
             MsgBox("Error Trend timer tick. " & err.ToString())
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.TextFile, err.Message & err.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.FILE, err.Message & err.StackTrace)
             End If
         End Try
         If Not EvLogger Is Nothing Then
-            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.UserActivity, clsQUAVOVEXEventLogger.LogTargets.TextFile, "frmTrend Timer Tick Exit")
+            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmTrend Timer Tick Exit")
         End If
         TimerFlag = False
     End Sub
@@ -901,7 +901,7 @@ Public Class frmTrend
                 MainForm.btnTrend.BackColor = clrButtonDefaultBack 'unhighlight trend button
                 MainForm.btnTrend.ForeColor = clrButtonDefaultFore
                 Select Case goLoops(miUnitNumber, LoopNumber).LoopType
-                    Case eLoopType.eL_OVRLY 'open overlay form
+                    Case clsB310Loop.LpType.OverlayLoop 'open overlay form
                         Dim F1 As frmOvrly
                         F1 = New frmOvrly()
                         F1.MdiParent = MainForm
@@ -911,9 +911,9 @@ Public Class frmTrend
                         F1.Show()
                         CurrentForm = F1
                         MainForm.ChangeScreenDisp(Rm.Rs("OVLS"))
-                    Case eLoopType.eL_PUMP, eLoopType.eL_VALV 'open pump screen
+                    Case clsB310Loop.LpType.LT_FS_PUMP, clsB310Loop.LpType.LT_VSPUMP 'open pump screen
                         MainForm.picScrLbl.Image = MainForm.btnPumps.Image
-                        MainForm.ChangeScreen(eFunction.ePumps)
+                        MainForm.ChangeScreen(4)
                     Case Else 'open gauge screen
                         Dim F2 As frmGauge = New frmGauge
                         F2.MdiParent = MainForm
@@ -929,7 +929,7 @@ Public Class frmTrend
         Catch myerr As Exception
             MsgBox(myerr.Message, MsgBoxStyle.Critical, "Trend to Gauge")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.TextFile, myerr.Message & myerr.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.FILE, myerr.Message & myerr.StackTrace)
             End If
         End Try
 
@@ -1625,7 +1625,7 @@ Public Class frmTrend
     ''' </summary>
     Private Sub frmTrend_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not EvLogger Is Nothing Then
-            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.UserActivity, clsQUAVOVEXEventLogger.LogTargets.TextFile, "frmTrend Load")
+            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.INFO, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmTrend Load")
         End If
         PositionScreen(Me)
     End Sub
@@ -1644,7 +1644,7 @@ Public Class frmTrend
         'updates display to new active unit
         If objController(NewUnit).OITLocked Then
             Me.Close()
-            MainForm.ChangeScreen(eFunction.eSetup102UnitSelect)
+            MainForm.ChangeScreen(0)
         Else
             miUnitNumber = NewUnit
             SetupTrendParams()

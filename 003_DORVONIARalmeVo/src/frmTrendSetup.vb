@@ -1,4 +1,4 @@
-Public Class frmTrendSetup
+Partial Public Class frmTrendSetup
     Inherits System.Windows.Forms.Form
 
 #Region " Windows Form Designer generated code "
@@ -85,6 +85,26 @@ Public Class frmTrendSetup
         '
         '************[Program Code]****************************************************************************************
 
+        Me.Hide()
+    End Sub
+    ''' <summary>
+    ''' Stores the choices for this trend position in the logger's trend settings and saves them
+    ''' with the chosen loop; a loop that was trended here before and is no longer chosen is saved
+    ''' without a position. Hides the form like Cancel.
+    ''' </summary>
+    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        With moLogger.TrendSettings
+            .SelectedLoopNumber(miUnit, miLoop) = miSelLp
+            .DisplayColor(miUnit, miLoop) = lblColor.BackColor
+            If miSelLp >= 0 And miSelLp < 32 Then
+                .DisplayHigh(miUnit, miLoop) = CSng(txtMax.Text)
+                .DisplayLow(miUnit, miLoop) = CSng(txtMin.Text)
+                .SampleRate(miUnit, miLoop) = CInt(lblSmpRate.Text)
+                .TrendParam(miUnit, miLoop) = IIf(optSP.Checked, 1, 0)
+                ChangeTrendSettings(miUnit, miSelLp, miLoop)
+            End If
+        End With
+        If miPrevSel <> miSelLp And miPrevSel >= 0 And miPrevSel < 32 Then ChangeTrendSettings(miUnit, miPrevSel, -1)
         Me.Hide()
     End Sub
     ''' <summary>

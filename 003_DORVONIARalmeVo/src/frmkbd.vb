@@ -45,7 +45,7 @@ Public Class frmkbd
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KeyBD-Load")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
 
         Finally
 
@@ -69,7 +69,7 @@ Public Class frmkbd
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KeyBd-FillSPButtons")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -93,7 +93,7 @@ Public Class frmkbd
             spChars(9) = "" 'alpha />
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KeyBD-FillSPChars")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -129,7 +129,7 @@ Public Class frmkbd
             sChar(83) = "." '    .
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KeyBd-FillChars")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -178,7 +178,7 @@ Public Class frmkbd
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KeyBD-FillBtnOrder")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -194,7 +194,7 @@ Public Class frmkbd
             Next
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KeyBD-FillBtnWChars")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -402,7 +402,7 @@ Public Class frmkbd
             End With
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KeyBD-FillButtons")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -426,7 +426,7 @@ Public Class frmkbd
             m_FirstTime = False
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Keybd_Button")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -435,7 +435,7 @@ Public Class frmkbd
             m_Control = x
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-SetMasterCTL")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -449,7 +449,7 @@ Public Class frmkbd
             m_LabelString = x
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-SetExistValue")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -461,7 +461,7 @@ Public Class frmkbd
             m_LoopName = GetLoopName(m_Unit, m_Loop)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-SetUnitLoop")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -472,7 +472,7 @@ Public Class frmkbd
             m_iChangeItem = iChg
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-SetChgItem")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -496,7 +496,7 @@ Public Class frmkbd
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdBackSp")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -515,7 +515,7 @@ Public Class frmkbd
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdClear")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -526,7 +526,7 @@ Public Class frmkbd
             txtResult.Text = txtResult.Text & " "
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdSpace")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -537,7 +537,7 @@ Public Class frmkbd
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdCancel")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -565,7 +565,7 @@ Public Class frmkbd
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdOK")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try
@@ -626,7 +626,7 @@ Public Class frmkbd
             FillButtonWithChars()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdCaps")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Error_Msg, clsQUAVOVEXEventLogger.LogTargets.Log_File, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
         Finally
 
         End Try

@@ -148,7 +148,7 @@ Module modForms
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, _
                                    MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, _
                                    "ERROR:ModForms-ShowSplash")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.Errors, B310CTRL.clsNBSEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
         Finally
             ' nop
         End Try
@@ -181,7 +181,7 @@ Module modForms
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, _
                                    MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, _
                                    "ERROR:ModForms-SetMainDir")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.Errors, B310CTRL.clsNBSEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
         Finally
             ' nop
         End Try
@@ -282,7 +282,7 @@ Module modForms
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, _
                                    MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, _
                                    "ERROR:ModForms-ChgToFerm")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.Errors, B310CTRL.clsNBSEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
         Finally
             ' nop
         End Try
@@ -361,7 +361,7 @@ Module modForms
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, _
                                    MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, _
                                    "ERROR:ModForms-ChgToCell")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsNBSEventLogger.LogType.Errors, B310CTRL.clsNBSEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(B310CTRL.clsQUAVOVEXEventLogger.LogType.ERR, B310CTRL.clsQUAVOVEXEventLogger.LogTargets.Database, ex.Message & ex.StackTrace)
         Finally
             ' nop
         End Try

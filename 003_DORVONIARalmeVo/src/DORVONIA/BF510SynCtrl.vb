@@ -4,7 +4,7 @@ Namespace Global.DORVONIA
 ''' A fixed 60 by 40 gauge showing a loop name, setpoint and value. A click on any of its five
 ''' labels raises CtrlClick with the control itself as sender, so handlers can read LpNum from it.
 ''' </summary>
-Public Class BF510SynCtrl
+Partial Public Class BF510SynCtrl
 	Inherits System.Windows.Forms.UserControl
 	''' <summary>
 	''' -1 means not yet assigned; nothing in this class checks the value before it is read.

@@ -3,7 +3,7 @@ Option Explicit On
 Imports DORVONIA.RalmeVo
 Imports System.ComponentModel
 Namespace Global.DORVONIA
-Public Class BF510Valve
+Partial Public Class BF510Valve
 
     Public Sub New()
         MyBase.New()

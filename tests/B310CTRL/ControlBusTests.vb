@@ -1,0 +1,198 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Runtime.CompilerServices
+Imports System.Threading
+Imports System.Threading.Tasks
+Imports B310CTRL
+
+''' <summary>
+''' The controller library as the operator program uses it: a clsB310ControlBus on COM1 with two
+''' BF415 units of the B310 stand-in, their loops, the SCADA port (Modbus over TCP and serial) and
+''' loops fed by serial probes. Serial lines other than the bus are socat pty pairs linked as COMn
+''' in the working folder. Run with stubs/env.sh sourced.
+''' </summary>
+<Collection("B310 stand-in")>
+Public Class ControlBusTests
+    Implements IClassFixture(Of ControlBusTests.Bus)
+
+    Public Class Bus
+        Implements IDisposable
+        Public ReadOnly Bench As New B310Bench(2, 1)
+        Public ReadOnly ControlBus As clsB310ControlBus
+        Public ReadOnly Procs As New List(Of Process)
+
+        Public Sub New()
+            Dim cwd As String = Environment.CurrentDirectory
+            Environment.CurrentDirectory = Bench.Folder
+            ControlBus = New clsB310ControlBus(1, 38400)
+            Environment.CurrentDirectory = cwd
+            WaitFor(Function() ControlBus.Controllers(1).UnitType <> -1, 20)
+        End Sub
+
+        ''' <summary>
+        ''' A pty pair: COM[Port] in the working folder for the library, the returned path for the
+        ''' other side.
+        ''' </summary>
+        Public Function PtyPair(ByVal Port As Integer) As String
+            Dim com As String = Path.GetFullPath("COM" & Port)
+            Dim other As String = com & "-far"
+            File.Delete(com)
+            Procs.Add(Process.Start("socat", "pty,raw,echo=0,link=" & com & " pty,raw,echo=0,link=" & other))
+            WaitFor(Function() File.Exists(com) And File.Exists(other), 10)
+            Return other
+        End Function
+
+        Public Sub StartProbe(ByVal Device As String, ByVal Args As String, <CallerFilePath> Optional ByVal Here As String = "")
+            Dim sim As String = Directory.GetFiles(Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Here), "..", "..", "stubs", "B310Sim")), "B310Sim.exe", SearchOption.AllDirectories)(0)
+            Procs.Add(Process.Start("mono", """" & sim & """ probe " & Device & " " & Args))
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            ControlBus.Dispose()
+            For Each p As Process In Procs
+                If Not p.HasExited Then p.Kill()
+            Next
+            Bench.Dispose()
+        End Sub
+    End Class
+
+    Private ReadOnly Fx As Bus
+    Private ReadOnly Ctrl As clsB310Controller
+
+    Public Sub New(ByVal Fixture As Bus)
+        Fx = Fixture
+        Ctrl = Fixture.ControlBus.Controllers(0)
+    End Sub
+
+    Private Shared Function WaitFor(ByVal Cond As Func(Of Boolean), ByVal Seconds As Integer) As Boolean
+        Dim until As Date = Now.AddSeconds(Seconds)
+        While Not Cond() And Now < until
+            Thread.Sleep(100)
+        End While
+        Return Cond()
+    End Function
+
+    <Fact>
+    Public Sub Bus_FindsTheUnitsThatAnswerAndTheirType()
+        Assert.Equal(1, Fx.ControlBus.Controllers(0).UnitType)
+        Assert.Equal(1, Fx.ControlBus.Controllers(1).UnitType)
+        Assert.Equal(-1, Fx.ControlBus.Controllers(2).UnitType)
+        Assert.Equal(-1, Fx.ControlBus.Controllers(3).UnitType)
+        Assert.True(Fx.ControlBus.Controllers(1).Active)
+        Assert.Equal("Active", Fx.ControlBus.Status)
+    End Sub
+
+    <Fact>
+    Public Sub Loop_SetPointAndModeReachTheUnitAndComeBack()
+        Dim lp As clsB310Loop = Fx.ControlBus.Controllers(1).Loops(3)
+        lp.ControlMode = clsB310Loop.ContMode.CM_AUTO
+        lp.SetPoint = 60
+        ' The unit controls toward the new setpoint only if it got both.
+        Assert.True(WaitFor(Function() Math.Abs(lp.CurrValue - 60) < 1, 15), "CurrValue " & lp.CurrValue)
+        Assert.Equal(60.0F, lp.SetPoint)
+        Assert.Equal(clsB310Loop.ContMode.CM_AUTO, lp.ControlMode)
+    End Sub
+
+    <Fact>
+    Public Sub Loop_ManualOutputIsKeptByTheUnit()
+        Dim lp As clsB310Loop = Fx.ControlBus.Controllers(1).Loops(4)
+        lp.ControlMode = clsB310Loop.ContMode.CM_MANUAL
+        lp.OutPercent = 80
+        Thread.Sleep(1500)
+        Assert.Equal(80.0F, lp.OutPercent)
+        Assert.Equal(clsB310Loop.ContMode.CM_MANUAL, lp.ControlMode)
+    End Sub
+
+    <Fact>
+    Public Sub ScadaModbusTcp_ReadsALoopAndWritesItsSetPoint()
+        Dim lp As clsB310Loop = Ctrl.Loops(5)
+        Dim probe As New TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Ctrl.ModbusAddress = 1
+        Ctrl.SCADAPortObj.SCADAMode = "Modbus"
+        Ctrl.SCADAPortObj.SCADATCPPort = port
+        Ctrl.SCADAPortObj.SCADAConnection = "Socket"
+        Using client As New TcpClient("127.0.0.1", port)
+            Dim s As NetworkStream = client.GetStream()
+            s.ReadTimeout = 5000
+            ' Read registers 74/75: loop 5's setpoint, high word first.
+            s.Write(New Byte() {0, 7, 0, 0, 0, 6, 1, 3, 0, 74, 0, 2}, 0, 12)
+            Dim reply(12) As Byte
+            ReadAll(s, reply)
+            Assert.Equal(New Byte() {0, 7, 0, 0, 0, 7, 1, 3, 4}, reply.Take(9).ToArray())
+            Assert.Equal(lp.SetPoint, BitConverter.ToSingle(New Byte() {reply(12), reply(11), reply(10), reply(9)}, 0))
+            Dim sp() As Byte = BitConverter.GetBytes(42.5F)
+            s.Write(New Byte() {0, 8, 0, 0, 0, 11, 1, 16, 0, 74, 0, 2, 4, sp(3), sp(2), sp(1), sp(0)}, 0, 17)
+            Dim ack(11) As Byte
+            ReadAll(s, ack)
+            Assert.Equal(New Byte() {0, 8, 0, 0, 0, 6, 1, 16, 0, 74, 0, 2}, ack)
+        End Using
+        Assert.Equal(42.5F, lp.SetPoint)
+        ' Still there after polls of the unit, so the unit holds it too.
+        Thread.Sleep(1500)
+        Assert.Equal(42.5F, lp.SetPoint)
+    End Sub
+
+    <Fact>
+    Public Sub ScadaModbusSerial_IgnoresAFrameWithABadCrc()
+        Dim far As String = Fx.PtyPair(12)
+        Ctrl.ModbusAddress = 1
+        Ctrl.SCADAPortObj.SCADAMode = "Modbus"
+        Ctrl.SCADAPortObj.SCADACommPort = 12
+        Ctrl.SCADAPortObj.SCADAConnection = "Serial"
+        Using fs As New FileStream(far, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
+            Dim good() As Byte = {1, 3, 0, 74, 0, 2, &HE5, &HDD}
+            Dim bad() As Byte = CType(good.Clone(), Byte())
+            bad(7) = bad(7) Xor &HFF
+            Dim buf(8) As Byte
+            Thread.Sleep(500)
+            Dim reading As Task(Of Integer) = fs.ReadAsync(buf, 0, 9)
+            fs.Write(bad, 0, bad.Length)
+            fs.Flush()
+            Assert.False(reading.Wait(1500), "a reply came to a corrupted frame")
+            fs.Write(good, 0, good.Length)
+            fs.Flush()
+            Assert.True(reading.Wait(3000), "no reply to a good frame")
+            Assert.Equal(New Byte() {1, 3, 4}, buf.Take(3).ToArray())
+        End Using
+        Ctrl.SCADAPortObj.SCADAConnection = "Socket"
+    End Sub
+
+    <Fact>
+    Public Sub SerialProbeLoops_ParseAsciiAndModbusReplies()
+        Dim asciiLoop As clsB310Loop = Ctrl.Loops(10)
+        Dim modbusLoop As clsB310Loop = Ctrl.Loops(11)
+        Fx.StartProbe(Fx.PtyPair(25), "ascii value=7.25")
+        Fx.StartProbe(Fx.PtyPair(26), "modbus value=3.5")
+        Try
+            asciiLoop.InputModule = 25
+            asciiLoop.InputDevice = 1
+            asciiLoop.SerialConfigFile = DataFile("ProbeAscii.dcf")
+            modbusLoop.InputModule = 26
+            modbusLoop.InputDevice = 1
+            modbusLoop.SerialConfigFile = DataFile("ProbeModbus.dcf")
+            Assert.True(WaitFor(Function() Math.Abs(asciiLoop.CurrValue - 7.25) < 0.1, 20), "ASCII " & asciiLoop.CurrValue)
+            Assert.True(WaitFor(Function() Math.Abs(modbusLoop.CurrValue - 3.5) < 0.1, 20), "Modbus " & modbusLoop.CurrValue)
+            Assert.True(asciiLoop.SerialDriverStatus And modbusLoop.SerialDriverStatus)
+        Finally
+            asciiLoop.SerialConfigFile = ""
+            modbusLoop.SerialConfigFile = ""
+        End Try
+    End Sub
+
+    Private Shared Sub ReadAll(ByVal s As Stream, ByVal buf() As Byte)
+        Dim got As Integer = 0
+        While got < buf.Length
+            Dim n As Integer = s.Read(buf, got, buf.Length - got)
+            If n <= 0 Then Exit While
+            got += n
+        End While
+    End Sub
+
+    Private Shared Function DataFile(ByVal Name As String, <CallerFilePath> Optional ByVal Here As String = "") As String
+        Return Path.Combine(Path.GetDirectoryName(Here), Name)
+    End Function
+
+End Class
