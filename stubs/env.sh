@@ -8,6 +8,12 @@ gcc -shared -fPIC -O2 -o "$STUBS/out/win32.so" "$STUBS/win32.c"
 for n in Kernel32.dll kernel32 kernel32.dll User32.dll user32.dll Advapi32.dll Shell32.dll ewfapi.dll susi.dll; do
     ln -sf win32.so "$STUBS/out/$n"
 done
+# Mono's own config sends every "Kernel32.dll" call into Mono itself (for four memory calls no code makes); without
+# that map, Kernel32.dll is win32.so like kernel32 (FlushFileBuffers, CloseHandle, GetComputerName ...)
+sed '/<dllmap dll="i:kernel32.dll">/,/<\/dllmap>/d' /etc/mono/config > "$STUBS/out/mono.config"
+export MONO_CONFIG=$STUBS/out/mono.config
 export WINDRIVES=${WINDRIVES:-$STUBS/out/drives}
 mkdir -p "$WINDRIVES/C" "$WINDRIVES/D"
 export MONO_IOMAP=all LD_PRELOAD=$STUBS/out/winhost.so LD_LIBRARY_PATH=$STUBS/out${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
+# stubs/cmd: the panel's batch files that the program runs by name
+export PATH=$STUBS/cmd:$PATH

@@ -9,14 +9,14 @@ Imports System.Threading
 ''' CRC16 as clsB310ModbusSlv computes it (low byte first). Slave address = unit number + 1. A
 ''' unit that does not answer within CommReadDelay ms (200) is absent and keeps UnitType -1.
 ''' Function codes 3 (read holding registers, at most 125), 6 (write one) and 16 (write several).
-''' Each unit has 8192 holding registers; Singles take two, high word first.
+''' Each unit has 16640 holding registers; Singles take two, high word first.
 '''   0 UnitType (0 BF310, 1 BF415, 2 BF510, 3 CGBLU), 1 number of loops, 2 firmware version * 100
 '''     (these three are the unit's own); 16..22 unit settings (clsB310Controller).
 '''   Loop L block at 256 + L * 64: +0 CurrValue (unit's), +2 SetPoint, +4 OutPercent (unit's; the
 '''     bus writes it in manual mode), +6 ControlMode, +7 LoopType, +8..+47 tuning, limits and
 '''     calibration Singles, +48..+63 device assignments, types, action, cascade, flags, PWM,
 '''     pump and shutdown settings (clsB310Loop).
-'''   Module M block at 4352 + M * 32: per device D at +D * 4 override flag, period, on-time (ms).
+'''   Module M block at 4352 + M * 128: per device D (0..31) at +D * 4 override flag, period, on-time (ms).
 ''' Each pass the thread probes absent units (at start and when ScanFlag is set), sends the queued
 ''' writes, reads registers 0..7 of every loop of each unit found, and every ControlThreadRate ms
 ''' runs each controller's ControlPass.
@@ -27,7 +27,7 @@ Public Class clsB310ControlBus
     Friend Const LOOP_BASE As Integer = 256
     Friend Const LOOP_SIZE As Integer = 64
     Friend Const MODULE_BASE As Integer = 4352
-    Friend Const MODULE_SIZE As Integer = 32
+    Friend Const MODULE_SIZE As Integer = 128
     Private Const POLL_REGS As Integer = 8
 
     Private Class PendingWrite

@@ -8,7 +8,7 @@ Imports System.Threading
 ''' </summary>
 Public Class clsB310HdwModule
 
-    Public Const NUM_DEVICES As Integer = 8
+    Public Const NUM_DEVICES As Integer = 32
 
     Public Structure InpDev
         ''' <summary>

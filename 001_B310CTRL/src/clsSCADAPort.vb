@@ -378,9 +378,6 @@ Public Class clsSCADAPort
     End Sub
 
     ''' <summary>
-    ''' Passed only to a serial link; with a socket connection or no link the call does nothing.
-    ''' </summary>
-    ''' <summary>
     ''' Raised when a SCADA write changed a setting the application keeps (loop database, control
     ''' INI, calibration file), so that it can store it for the given unit.
     ''' </summary>
@@ -400,6 +397,9 @@ Public Class clsSCADAPort
         RaiseEvent SaveCalibrationValueRequest(Unit, Section, Item, Value)
     End Sub
 
+    ''' <summary>
+    ''' Passed only to a serial link; with a socket connection or no link the call does nothing.
+    ''' </summary>
     Public Sub TriggerModbusError(ByVal Val As Boolean)
         If Not (mSerialSCADAComm Is Nothing) Then
             mSerialSCADAComm.TriggerModbusError(Val)

@@ -47,7 +47,7 @@ Partial Module Module1
                 '_________________________________________________________________________________________
                 '___START CONTROLLER SECTION______________________________________________________________
 
-                controllerEnd = "[CONTROLLER]"
+                controllerEnd = "[Unit]"
                 ' InStr is 1-based and returns 0 when the text is absent. Only the first
                 ' occurrence of the header counts.
                 controllerStart = InStr(FileText, controllerEnd)

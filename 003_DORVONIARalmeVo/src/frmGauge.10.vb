@@ -302,6 +302,21 @@ Partial Public Class frmGauge
     End Sub
 
     ''' <summary>
+    ''' Opens the alarm settings of this gauge's loop, as the alarm summary does for a row.
+    ''' </summary>
+    Private Sub cmdAlarmSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAlarmSettings.Click
+        Dim frmAlm As New Frmalarm
+        frmAlm.MdiParent = MainForm
+        frmAlm.Visible = False
+        frmAlm.UnitNumber = m_UnitNumber
+        frmAlm.LoopNumber = m_LoopNumber
+        frmAlm.PreviousScreenLabel = RM.Rs("GAUGE")
+        frmAlm.Show()
+        CurrentForm = frmAlm
+        MainForm.ChangeScreenDisp(RM.Rs("ALMS"))
+    End Sub
+
+    ''' <summary>
     ''' Overrides the four gas-mix output channels from the check boxes. Channel 3 is Air, 1 is N2,
     ''' 2 is O2 and 0 is CO2.
     ''' </summary>

@@ -308,7 +308,11 @@ Partial Public Class frmPump
         End If
     End Sub
 
-    Private Sub GroupBox24_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox24.Enter
+    Private Sub GroupBox24_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox24.Enter, GroupBox14.Enter, GroupBox22.Enter, GroupBox32.Enter, GroupBox34.Enter
+
+    End Sub
+
+    Private Sub Panel100_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel100.Paint
 
     End Sub
 

@@ -305,6 +305,30 @@ Partial Public Class frmTabSetup
         GasMixMd = 5
     End Sub
 
+    ''' <summary>
+    ''' The fermentation gas options: 0 is O2 enrichment, 1 adds a CO2 loop and 2 an NH3 loop, the
+    ''' GasMixMode values BuildCfgInfo builds the gas loops for.
+    ''' </summary>
+    Private Sub opt3GasCO2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles opt3GasCO2.Click
+        GasMixMd = 1
+    End Sub
+
+    Private Sub opt3GasNH3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles opt3GasNH3.Click
+        GasMixMd = 2
+    End Sub
+
+    Private Sub optO2Enrh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optO2Enrh.Click
+        GasMixMd = 0
+    End Sub
+
+    Private Sub optDualpH_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optDualpH.Click
+        DualpH = True
+    End Sub
+
+    Private Sub optRedox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optRedox.Click
+        DualpH = False
+    End Sub
+
 
     Private Sub cmbMode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbMode.SelectedIndexChanged
         If cmbMode.SelectedIndex = 0 And Not Ferm Then
@@ -318,6 +342,13 @@ Partial Public Class frmTabSetup
             bChanged = True
         End If
         FillVesselList()
+    End Sub
+
+    ''' <summary>
+    ''' SaveSettings reads the selected size itself; FillVesselList's Items.Clear also raises this.
+    ''' </summary>
+    Private Sub cmbVesselSize_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbVesselSize.SelectedIndexChanged
+        bChanged = True
     End Sub
 
     Private Sub txtDay_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDay.TextChanged
@@ -599,8 +630,73 @@ Partial Public Class frmTabSetup
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Opens the file screen on the recipe folder in the given mode: MODE_SAVE writes this unit's
+    ''' configuration (SaveConfigFile), MODE_LOAD reads one into it (LoadConfigFile). The name chosen
+    ''' there is shown in lblRecipeFile.
+    ''' </summary>
+    Private Sub ShowFileScreen(ByVal iMode As Integer)
+        Dim frmF As New frmFile
+        Dim txtFile As New TextBox
+
+        If Not Directory.Exists(WRITEDRIVE & RECIPEDIR) Then Directory.CreateDirectory(WRITEDRIVE & RECIPEDIR)
+        txtFile.Text = lblRecipeFile.Text
+        frmF.Visible = False
+        frmF.DirectoryName = WRITEDRIVE & RECIPEDIR
+        frmF.Mode = iMode
+        frmF.FillTextbox(txtFile)
+        frmF.ShowDialog()
+        frmF.Dispose()
+        lblRecipeFile.Text = txtFile.Text
+    End Sub
+
+    ''' <summary>
+    ''' Save keeps the name shown in lblRecipeFile offered; Save As offers the same file screen,
+    ''' where another name is typed.
+    ''' </summary>
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click, cmdSvAs.Click
+        ShowFileScreen(frmFile.MODE_SAVE)
+    End Sub
+
+    ''' <summary>
+    ''' After the load the screen shows the values the file gave the unit (bNewLoad makes
+    ''' ChangeUnitUpdate take them even with edits pending).
+    ''' </summary>
+    Private Sub cmdLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLoad.Click
+        ShowFileScreen(frmFile.MODE_LOAD)
+        bNewLoad = True
+        ChangeUnitUpdate(miUnitNumber)
+    End Sub
+
+    ''' <summary>
+    ''' Deletes the configuration file shown in lblRecipeFile from the recipe folder, after a Yes.
+    ''' frmFile saves a name typed without extension as name.rp3, so the extension is added the same way.
+    ''' </summary>
+    Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
+        Dim sFile As String = lblRecipeFile.Text
+        If sFile = "" Then Exit Sub
+        If InStr(sFile, ".rp3", CompareMethod.Text) = 0 Then sFile = sFile & ".rp3"
+        If MsgBox(RM.Rs("DEL") & " " & sFile & "?", 4 + 256, lblUnitType.Text) = vbNo Then Exit Sub
+        If DeleteFile(WRITEDRIVE & RECIPEDIR & sFile) Then
+            lblRecipeFile.Text = ""
+            UnitIni(miUnitNumber).RecipeFile = "None"
+        End If
+    End Sub
+
     Private Sub txtCyTime_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCyTime.TextChanged
         bChanged = True
+    End Sub
+
+    Private Sub txtUnitName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUnitName.TextChanged
+        bChanged = True
+    End Sub
+
+    Private Sub txtUnitName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUnitName.Click
+        Dim kBd As New frmkbd
+        kBd.Visible = False
+        kBd.SetMasterCtl(txtUnitName)
+        kBd.SetExistingValue(RM.Rs("UN"), txtUnitName.Text)
+        kBd.ShowDialog()
     End Sub
 
     Private Sub txtCyTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCyTime.Click

@@ -458,6 +458,16 @@ Partial Public Class frmTabSetup
     End Sub
 
     ''' <summary>
+    ''' "Save and Close": SaveSettings asks its own Yes/No, then the screen closes to the main one.
+    ''' </summary>
+    Private Sub cmdDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDone.Click
+        SaveSettings()
+        bChanged = False
+        Me.Close()
+        MainForm.ChangeScreen(0)
+    End Sub
+
+    ''' <summary>
     ''' Each gas-mix and pH option change only marks the screen dirty; the option values themselves
     ''' are read when SaveSettings runs.
     ''' </summary>

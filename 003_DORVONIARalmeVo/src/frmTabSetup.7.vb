@@ -281,7 +281,7 @@ keep_looking:
 
         End Try
     End Function
-    Private Sub lblBios_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBios.Click
+    Private Sub lblBios_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblBios.Click, lblDLLRev.Click
 
     End Sub
     Private Sub chkConfig_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkConfig.CheckedChanged

@@ -165,6 +165,60 @@ Partial Public Class frmTabSetup
         SetupSCADAInterface()
     End Sub
 
+    Private Sub cmdSetSCADA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSetSCADA.Click
+        SetupSCADAInterface()
+    End Sub
+
+    ''' <summary>
+    ''' Asks the control bus to probe again for the units that have not answered, and opens the scan
+    ''' progress window that Timer1_Tick advances and closes.
+    ''' </summary>
+    Private Sub ScanHardware()
+        If Not objControlBus Is Nothing Then objControlBus.ScanFlag = True
+        If Not frmWait Is Nothing Then Exit Sub
+        ScanWait = 0
+        frmWait = New frmProgress
+        frmWait.Text = RM.Rs("HSET")
+        frmWait.lblStatus.Text = RM.Rs("SCAN")
+        frmWait.pbProgress.Minimum = 0
+        frmWait.pbProgress.Maximum = 20
+        frmWait.pbProgress.Value = 0
+        frmWait.Show()
+        frmWait.Refresh()
+    End Sub
+
+    Private Sub cmdScanX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdScanX.Click
+        ScanHardware()
+    End Sub
+
+    ''' <summary>
+    ''' ">>>": new hardware for a unit; the scan waits the longer adding-hardware time for it.
+    ''' </summary>
+    Private Sub cmdSet1X_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSet1X.Click, cmdSet2X.Click, cmdSet3X.Click, cmdSet4X.Click
+        bAddingHdw = True
+        ScanHardware()
+    End Sub
+
+    ''' <summary>
+    ''' "<<<": clears the good and error counts of that unit's modules (as btnClrErrs does for all
+    ''' units) and scans again.
+    ''' </summary>
+    Private Sub cmdReset1X_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdReset1X.Click, cmdReset2X.Click, cmdReset3X.Click, cmdReset4X.Click
+        Dim buttons() As Button = {cmdReset1X, cmdReset2X, cmdReset3X, cmdReset4X}
+        Dim iUnit As Integer = Array.IndexOf(buttons, sender)
+        Dim iModule As Integer
+
+        If Not objController(iUnit) Is Nothing Then
+            For iModule = 0 To 7
+                If Not objController(iUnit).HdwModules(iModule) Is Nothing Then
+                    objController(iUnit).HdwModules(iModule).GoodCount = 0
+                    objController(iUnit).HdwModules(iModule).ErrorCount = 0
+                End If
+            Next
+        End If
+        ScanHardware()
+    End Sub
+
     Private Sub txtUnitID_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtUnitID.MouseMove
         ' Clearing the selection on each mouse move keeps the text from being highlighted; editing
         ' goes through the number dialog.
@@ -409,7 +463,7 @@ Partial Public Class frmTabSetup
                     End If
                 Next
             End If
-            If iSel < lists(iUnit).Items.Count Then lists(iUnit).SelectedIndex = iSel
+            If iSel >= 0 And iSel < lists(iUnit).Items.Count Then lists(iUnit).SelectedIndex = iSel
             lists(iUnit).EndUpdate()
         Next
         lblScadaActive.Text = "InActive"

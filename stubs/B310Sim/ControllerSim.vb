@@ -1,10 +1,10 @@
 ' Stand-in for the B310 controller hardware: up to four units on one Modbus RTU line (slave address
-' = unit + 1), as clsB310ControlBus talks to them. Register map (per unit, 8192 holding registers):
+' = unit + 1), as clsB310ControlBus talks to them. Register map (per unit, 16640 holding registers):
 '   0 UnitType, 1 number of loops (32), 2 firmware version * 100 - owned by the unit.
 '   Loop L block at 256 + L*64: +0/+1 CurrValue (Single, unit), +2/+3 SetPoint (Single),
 '   +4/+5 OutPercent (Single), +6 ControlMode (0 Off, 1 Auto, 2 Manual, other = running),
 '   +7 LoopType, +8..+63 other settings, stored only.
-'   Hardware module M block at 4352 + M*32: stored only.
+'   Hardware module M block at 4352 + M*128: stored only.
 ' Every register written is stored and read back, except the unit-owned ones. Each 100 ms every loop
 ' moves: running -> CurrValue 10% toward SetPoint (plus jitter), OutPercent = 50 + 5*(SP-PV) in 0..100;
 ' Manual -> CurrValue toward StartValue * OutPercent / 50; Off -> OutPercent 0, CurrValue back
@@ -14,7 +14,7 @@ Imports System.Threading
 Friend Class ControllerSim
     Inherits ModbusSlaveSim
 
-    Const NUM_REGS As Integer = 8192
+    Const NUM_REGS As Integer = 16640
     Const NUM_LOOPS As Integer = 32
     Const LOOP_BASE As Integer = 256
     Const LOOP_SIZE As Integer = 64

@@ -12,7 +12,8 @@ Public Class B310Bench
     Public ReadOnly Folder As String
     Private ReadOnly mProcs As New List(Of Process)
 
-    Public Sub New(Optional ByVal Units As Integer = 1, Optional ByVal UnitType As Integer = 2)
+    ''' <param name="Scale">Also the GSE scale stand-in on COM4, which each unit's controller opens once found.</param>
+    Public Sub New(Optional ByVal Units As Integer = 1, Optional ByVal UnitType As Integer = 2, Optional ByVal Scale As Boolean = False)
         Folder = Path.Combine(Path.GetTempPath(), "b310" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Folder)
         Start("socat", "pty,raw,echo=0,link=" & Path.Combine(Folder, "COM1") & " pty,raw,echo=0,link=" & Path.Combine(Folder, "SIM"))
@@ -22,6 +23,13 @@ Public Class B310Bench
         End While
         Dim sim As Process = Start("mono", SimExe() & " controller " & Path.Combine(Folder, "SIM") & " units=" & Units & " type=" & UnitType)
         sim.StandardOutput.ReadLine()
+        If Scale Then
+            Start("socat", "pty,raw,echo=0,link=" & Path.Combine(Folder, "COM4") & " pty,raw,echo=0,link=" & Path.Combine(Folder, "SIM4"))
+            While Not File.Exists(Path.Combine(Folder, "SIM4")) And Now < until.AddSeconds(10)
+                Thread.Sleep(50)
+            End While
+            Start("mono", SimExe() & " scale " & Path.Combine(Folder, "SIM4")).StandardOutput.ReadLine()
+        End If
     End Sub
 
     Private Function Start(ByVal Exe As String, ByVal Args As String) As Process

@@ -1,3 +1,6 @@
+' WINDRIVES, like the working folder the bus tests set, belongs to the whole test process: tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' A temporary folder holding drives C and D for the Windows host stand-in (stubs/winhost.c), which maps
 ''' "C:\..." and "D:\..." to $WINDRIVES/C/... and $WINDRIVES/D/.... While it lives, WINDRIVES points at it, for

@@ -1,0 +1,184 @@
+Imports System.Reflection
+Imports System.Runtime.CompilerServices
+Imports System.Runtime.Serialization
+Imports System.Windows.Forms
+Imports B310CTRL
+Imports DORVONIA.RalmeVo
+
+''' <summary>
+''' A unit configuration file as the setup screens use it: Module1.SaveConfigFile writes it from goLoops,
+''' Module1.LoadConfigFile reads it into the unit's D:\Active\CONTROL0.CFG, and SendFileDBtoDLL brings each
+''' loop back into goLoops, as frmFile and frmTabSetup do. The controllers are those of a clsB310ControlBus
+''' on COM1 of the B310 stand-in. Module1 and Globals are the program's own (Friend) modules, reached by
+''' reflection on DORVONIA.exe.
+''' </summary>
+<Collection("B310 stand-in")>
+Public Class ConfigFileTests
+    Implements IClassFixture(Of ConfigFileTests.Program)
+
+    Private Shared ReadOnly Exe As Assembly = GetType(frmMain).Assembly
+    Private Shared ReadOnly Globals As Type = Exe.GetType("DORVONIA.RalmeVo.Globals")
+    Private Shared ReadOnly Module1 As Type = Exe.GetType("DORVONIA.RalmeVo.Module1")
+    Private Shared ReadOnly Types() As clsB310Loop.LpType = {clsB310Loop.LpType.LT_TEMP, clsB310Loop.LpType.LT_AGIT, clsB310Loop.LpType.LT_PH, clsB310Loop.LpType.LT_DO}
+
+    ''' <summary>
+    ''' The globals the start fills: frmMain.New opens the bus, frmMain_Load puts the controllers in
+    ''' objController and their loops in goLoops, UpdateControllerStatus sets bHasHdw for an active
+    ''' controller, and frmMain is MainForm (only its message line is used here).
+    ''' </summary>
+    Public Class Program
+        Implements IDisposable
+        Public ReadOnly Drives As New WinDrives()
+        Public ReadOnly Bench As New B310Bench()
+        Public ReadOnly Ctrl As clsB310Controller
+
+        Public Sub New()
+            Drives.Put("D:\Active\CONTROL0.CFG", File.ReadAllText(DefFile()))
+            Dim cwd As String = Environment.CurrentDirectory
+            Environment.CurrentDirectory = Bench.Folder
+            Dim bus As New clsB310ControlBus(1, 38400)
+            Environment.CurrentDirectory = cwd
+            SetGlobal("objControlBus", bus)
+            Ctrl = bus.Controllers(0)
+            Dim until As Date = Now.AddSeconds(20)
+            While Not Ctrl.Active And Now < until
+                Threading.Thread.Sleep(100)
+            End While
+            CType(GetGlobal("objController"), clsB310Controller())(0) = Ctrl
+            For m As Integer = 0 To 31
+                Loops(0, m) = Ctrl.Loops(m)
+            Next
+            SetGlobal("bHasHdw", Ctrl.Active)
+            SetGlobal("gobjLogger", New clsDataLogger(Loops))
+            Dim main As frmMain = CType(FormatterServices.GetUninitializedObject(GetType(frmMain)), frmMain)
+            GC.SuppressFinalize(main)
+            GetType(frmMain).GetProperty("P2LabelErrMsg", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, New Label)
+            SetGlobal("MainForm", main)
+        End Sub
+
+        ''' <summary>The BF510 default unit file that FillUnitIni copies to CONTROL0.CFG.</summary>
+        Private Shared Function DefFile(<CallerFilePath> Optional ByVal Here As String = "") As String
+            Return Path.Combine(Path.GetDirectoryName(Here), "..", "..", "003_DORVONIARalmeVo", "drives", "C", "DORVONIA", "Locked", "BF510CONTROL.DEF")
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            CType(GetGlobal("objControlBus"), clsB310ControlBus).Dispose()
+            Bench.Dispose()
+            Drives.Dispose()
+        End Sub
+    End Class
+
+    Private ReadOnly Fx As Program
+
+    Public Sub New(ByVal Fixture As Program)
+        Fx = Fixture
+    End Sub
+
+    Private Shared Function GetGlobal(ByVal Name As String) As Object
+        Return Globals.GetField(Name).GetValue(Nothing)
+    End Function
+
+    Private Shared Sub SetGlobal(ByVal Name As String, ByVal Value As Object)
+        Globals.GetField(Name).SetValue(Nothing, Value)
+    End Sub
+
+    Private Shared ReadOnly Property Loops As clsB310Loop(,)
+        Get
+            Return CType(GetGlobal("goLoops"), clsB310Loop(,))
+        End Get
+    End Property
+
+    Private Shared Property UnitName As String
+        Get
+            Return CStr(GetGlobal("UnitIni").GetValue(0).UnitName)
+        End Get
+        Set(ByVal Value As String)
+            Dim units As Array = CType(GetGlobal("UnitIni"), Array)
+            Dim unit As ValueType = CType(units.GetValue(0), ValueType)
+            unit.GetType().GetField("UnitName").SetValue(unit, Value)
+            units.SetValue(unit, 0)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Runs Job and returns the titles of the message boxes it showed, each closed by a timer.
+    ''' </summary>
+    Private Shared Function Reports(ByVal Job As Action) As List(Of String)
+        Dim shown As New List(Of String)
+        Using t As New Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       shown.Add(f.Text)
+                                       f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            Job()
+        End Using
+        Return shown
+    End Function
+
+    ''' <summary>
+    ''' Unit 0 named Name, loops 0..15 active with names, types and set points from their number, saved
+    ''' to a new file; then all of them changed, so only a load can bring them back.
+    ''' </summary>
+    Private Function SaveUnit(ByVal Name As String) As String
+        Dim sFile As String = "D:\Active\" & Name & ".rp3"
+        File.Delete(Fx.Drives.Real(sFile))
+        UnitName = Name
+        For i As Integer = 0 To 15
+            Loops(0, i).Active = True
+            Loops(0, i).LpName = "L" & i
+            Loops(0, i).LoopType = Types(i Mod 4)
+            Loops(0, i).SetPoint = i + 0.5!
+        Next
+        Assert.Empty(Reports(Sub() Module1.GetMethod("SaveConfigFile").Invoke(Nothing, {sFile, 0, New ProgressBar})))
+        UnitName = "changed"
+        For i As Integer = 0 To 15
+            Loops(0, i).LpName = "changed"
+            Loops(0, i).LoopType = clsB310Loop.LpType.LT_GAS
+            Loops(0, i).SetPoint = 99
+        Next
+        Return sFile
+    End Function
+
+    ''' <summary>Loads sFile into unit 0 as the setup screens do; returns the message box titles.</summary>
+    Private Function LoadUnit(ByVal sFile As String) As List(Of String)
+        Return Reports(Sub()
+                           Module1.GetMethod("LoadConfigFile").Invoke(Nothing, {sFile, 0, New ProgressBar})
+                           For i As Integer = 0 To 31
+                               Loops(0, i) = Fx.Ctrl.Loops(i)
+                               Module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, {0, i})
+                           Next
+                       End Sub)
+    End Function
+
+    Private Shared Sub AssertLoopsBack()
+        For i As Integer = 0 To 15
+            Assert.Equal("L" & i, Loops(0, i).LpName)
+            Assert.Equal(Types(i Mod 4), Loops(0, i).LoopType)
+            Assert.Equal(i + 0.5!, Loops(0, i).SetPoint)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SaveThenLoad_BringsTheUnitNameAndEveryLoopBack()
+        Dim sFile As String = SaveUnit("VesselA")
+
+        Assert.Empty(LoadUnit(sFile))
+
+        Assert.Equal("VesselA", UnitName)
+        AssertLoopsBack()
+    End Sub
+
+    <Fact>
+    Public Sub FileWithoutEnd_IsReportedAndWhatWasReadStays()
+        Dim sFile As String = SaveUnit("VesselB")
+        File.WriteAllText(Fx.Drives.Real(sFile), File.ReadAllText(Fx.Drives.Real(sFile)).Replace("[END]", ""))
+
+        Assert.Equal(New String() {"ERROR - Loop Section Not Found"}, LoadUnit(sFile).ToArray())
+
+        Assert.Equal("VesselB", UnitName)
+        AssertLoopsBack()
+    End Sub
+End Class
