@@ -160,6 +160,12 @@ Public Class frmMain
             End If
 
             objControlBus = New clsB310ControlBus(1, 38400)
+            ' Settings written from SCADA are kept in the unit's files as the screens keep their own.
+            With objControlBus.Controllers(0).SCADAPortObj
+                AddHandler .SaveDBValueRequest, AddressOf SaveDBValue
+                AddHandler .SaveControlIniValueRequest, AddressOf SaveControlIniValue
+                AddHandler .SaveCalibrationValueRequest, AddressOf SaveCalibrationValue
+            End With
 
             ' Waits for the bus to report unit types. Each pass sleeps 5 s on the UI thread, then
             ' copies the four controllers' UnitType into UnitIni, so five passes block start-up
