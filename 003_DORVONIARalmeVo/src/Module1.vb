@@ -90,7 +90,7 @@ Partial Module Module1
 	
 	'Get the Drive Type
 	'Module Drive Types
-	Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByRef nDrive As String) As Integer
+	Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Integer
 
 	''' <summary>
 	''' pDevName is an Integer, so passing 0 sends a null name, which selects the current display
