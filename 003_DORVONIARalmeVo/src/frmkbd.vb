@@ -10,9 +10,9 @@ Public Class frmkbd
     Dim m_Control As Control
     Dim m_ValueString, m_LabelString, m_LoopName As String
     Dim m_Unit, m_Loop, m_iChangeItem, m_Caps As Integer
-    Dim sChar() As String
-    Dim iBtnOrder() As Integer
-    Dim spChars() As String
+    Dim sChar(99) As String
+    Dim iBtnOrder(39) As Integer
+    Dim spChars(9) As String
     Dim m_Cancel As Boolean
     Dim m_Logon, m_ChgPW, m_SetPW As Boolean
     Dim m_txtTarget As Control
