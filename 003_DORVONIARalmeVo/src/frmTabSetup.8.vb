@@ -358,7 +358,9 @@ Partial Public Class frmTabSetup
             Case 0
                 optO2Enrh.Checked = True
             Case 1
-                opt3GasCCpH.Checked = True
+                If Ferm Then opt3GasCO2.Checked = True Else opt3GasCCpH.Checked = True
+            Case 2
+                opt3GasNH3.Checked = True
             Case 3
                 opt2Gas.Checked = True
             Case 4
