@@ -26,7 +26,7 @@ Public Class ControlBusTests
             Environment.CurrentDirectory = Bench.Folder
             ControlBus = New clsB310ControlBus(1, 38400)
             Environment.CurrentDirectory = cwd
-            WaitFor(Function() ControlBus.Controllers(1).UnitType <> -1, 20)
+            B310Bench.WaitFor(Function() ControlBus.Controllers(1).UnitType <> -1, 20)
         End Sub
 
         ''' <summary>
@@ -38,7 +38,7 @@ Public Class ControlBusTests
             Dim other As String = com & "-far"
             File.Delete(com)
             Procs.Add(Process.Start("socat", "pty,raw,echo=0,link=" & com & " pty,raw,echo=0,link=" & other))
-            WaitFor(Function() File.Exists(com) And File.Exists(other), 10)
+            B310Bench.WaitFor(Function() File.Exists(com) And File.Exists(other), 10)
             Return other
         End Function
 
@@ -64,14 +64,6 @@ Public Class ControlBusTests
         Ctrl = Fixture.ControlBus.Controllers(0)
     End Sub
 
-    Private Shared Function WaitFor(ByVal Cond As Func(Of Boolean), ByVal Seconds As Integer) As Boolean
-        Dim until As Date = Now.AddSeconds(Seconds)
-        While Not Cond() And Now < until
-            Thread.Sleep(100)
-        End While
-        Return Cond()
-    End Function
-
     <Fact>
     Public Sub Bus_FindsTheUnitsThatAnswerAndTheirType()
         Assert.Equal(1, Fx.ControlBus.Controllers(0).UnitType)
@@ -88,7 +80,7 @@ Public Class ControlBusTests
         lp.ControlMode = clsB310Loop.ContMode.CM_AUTO
         lp.SetPoint = 60
         ' The unit controls toward the new setpoint only if it got both.
-        Assert.True(WaitFor(Function() Math.Abs(lp.CurrValue - 60) < 1, 15), "CurrValue " & lp.CurrValue)
+        Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 60) < 1, 15), "CurrValue " & lp.CurrValue)
         Assert.Equal(60.0F, lp.SetPoint)
         Assert.Equal(clsB310Loop.ContMode.CM_AUTO, lp.ControlMode)
     End Sub
@@ -173,8 +165,8 @@ Public Class ControlBusTests
             modbusLoop.InputModule = 26
             modbusLoop.InputDevice = 1
             modbusLoop.SerialConfigFile = DataFile("ProbeModbus.dcf")
-            Assert.True(WaitFor(Function() Math.Abs(asciiLoop.CurrValue - 7.25) < 0.1, 20), "ASCII " & asciiLoop.CurrValue)
-            Assert.True(WaitFor(Function() Math.Abs(modbusLoop.CurrValue - 3.5) < 0.1, 20), "Modbus " & modbusLoop.CurrValue)
+            Assert.True(B310Bench.WaitFor(Function() Math.Abs(asciiLoop.CurrValue - 7.25) < 0.1, 20), "ASCII " & asciiLoop.CurrValue)
+            Assert.True(B310Bench.WaitFor(Function() Math.Abs(modbusLoop.CurrValue - 3.5) < 0.1, 20), "Modbus " & modbusLoop.CurrValue)
             Assert.True(asciiLoop.SerialDriverStatus And modbusLoop.SerialDriverStatus)
         Finally
             asciiLoop.SerialConfigFile = ""

@@ -22,7 +22,7 @@ Public Class SequencerTests
             ControlBus = New clsB310ControlBus(1, 38400)
             Environment.CurrentDirectory = cwd
             Ctrl = ControlBus.Controllers(0)
-            WaitFor(Function() Ctrl.UnitType <> -1, 20)
+            B310Bench.WaitFor(Function() Ctrl.UnitType <> -1, 20)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -36,14 +36,6 @@ Public Class SequencerTests
     Public Sub New(ByVal Fixture As Bus)
         Ctrl = Fixture.Ctrl
     End Sub
-
-    Private Shared Function WaitFor(ByVal Cond As Func(Of Boolean), ByVal Seconds As Integer) As Boolean
-        Dim until As Date = Now.AddSeconds(Seconds)
-        While Not Cond() And Now < until
-            Thread.Sleep(100)
-        End While
-        Return Cond()
-    End Function
 
     ''' <summary>
     ''' Outputs 1..4 on module 0 devices 0..3 (4 and 5 are CTRL on loop 1: below and above its
@@ -146,14 +138,14 @@ Public Class SequencerTests
 
         ' Drain: ON, OFF, DEF, CTRL below its set point, CTRL above it.
         Tick(seq, 1)
-        Assert.True(WaitFor(Function() Pct(0) > 99.9 And Pct(1) < 0.1 And Pct(3) > 99.9 And Pct(4) < 0.1, 5))
+        Assert.True(B310Bench.WaitFor(Function() Pct(0) > 99.9 And Pct(1) < 0.1 And Pct(3) > 99.9 And Pct(4) < 0.1, 5))
         Tick(seq, 1)
         Assert.Equal(2, seq.CurrentPhase)
         Tick(seq, 1)
         Assert.Equal(3, seq.CurrentPhase)
 
         ' Heat: the first device is released, the second runs at half its period.
-        Assert.True(WaitFor(Function() Pct(0) < 0.1 And Math.Abs(Pct(1) - 50) < 0.1, 5))
+        Assert.True(B310Bench.WaitFor(Function() Pct(0) < 0.1 And Math.Abs(Pct(1) - 50) < 0.1, 5))
     End Sub
 
     <Fact>
@@ -168,7 +160,7 @@ Public Class SequencerTests
 
             Ctrl.Loops(0).SetPoint = 40
             Ctrl.Loops(0).ControlMode = clsB310Loop.ContMode.CM_AUTO
-            Assert.True(WaitFor(Function() Ctrl.Loops(0).CurrValue >= 30, 15))
+            Assert.True(B310Bench.WaitFor(Function() Ctrl.Loops(0).CurrValue >= 30, 15))
             Tick(seq, 1)
             Assert.Equal(4, seq.CurrentPhase)
         Finally
@@ -179,7 +171,7 @@ Public Class SequencerTests
     <Fact>
     Public Sub SterilTimeHoldsWhileTheTemperatureIsLow()
         Ctrl.Loops(0).LoopType = clsB310Loop.LpType.B310_FAHR
-        Assert.True(WaitFor(Function() Ctrl.Loops(0).LoopType = clsB310Loop.LpType.B310_FAHR, 5))
+        Assert.True(B310Bench.WaitFor(Function() Ctrl.Loops(0).LoopType = clsB310Loop.LpType.B310_FAHR, 5))
         Dim seq As clsSequencer = LoadSequence(WriteSequence())
         seq.Phase(3).TrigValue = -1000
         seq.Start()
@@ -208,7 +200,7 @@ Public Class SequencerTests
         Assert.Equal(5, seq.CurrentPhase)
         Assert.Equal(5, New clsSequencer(Nothing, file).CurrentPhase)
         Tick(seq, 1)
-        Assert.True(WaitFor(Function() Pct(2) > 99.9 And Pct(0) < 0.1, 5))
+        Assert.True(B310Bench.WaitFor(Function() Pct(2) > 99.9 And Pct(0) < 0.1, 5))
     End Sub
 
     <Fact>
@@ -221,10 +213,10 @@ Public Class SequencerTests
         Tick(seq, 1)
 
         Assert.True(seq.IsMaintMode)
-        Assert.True(WaitFor(Function() Pct(0) < 0.1 And Pct(1) > 99.9, 5))
+        Assert.True(B310Bench.WaitFor(Function() Pct(0) < 0.1 And Pct(1) > 99.9, 5))
         seq.CancelMaintMode()
         Tick(seq, 1)
-        Assert.True(WaitFor(Function() Pct(0) > 99.9 And Pct(1) < 0.1, 5))
+        Assert.True(B310Bench.WaitFor(Function() Pct(0) > 99.9 And Pct(1) < 0.1, 5))
     End Sub
 
     <Fact>
@@ -233,7 +225,7 @@ Public Class SequencerTests
         seq.Start()
         Ctrl.SeqCtrlr = seq
         Try
-            Assert.True(WaitFor(Function() seq.CurrentPhase = 3, 10))
+            Assert.True(B310Bench.WaitFor(Function() seq.CurrentPhase = 3, 10))
         Finally
             Ctrl.SeqCtrlr = Nothing
         End Try

@@ -55,6 +55,15 @@ Public Class B310Bench
         Return """" & found(0) & """"
     End Function
 
+    ''' <summary>True once Cond holds, polled every 100 ms for at most Seconds.</summary>
+    Public Shared Function WaitFor(ByVal Cond As Func(Of Boolean), ByVal Seconds As Integer) As Boolean
+        Dim until As Date = Now.AddSeconds(Seconds)
+        While Not Cond() And Now < until
+            Thread.Sleep(100)
+        End While
+        Return Cond()
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each p As Process In mProcs
             Try
