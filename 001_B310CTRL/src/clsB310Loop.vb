@@ -35,8 +35,10 @@ Public Class clsB310Loop
     End Enum
 
     ''' <summary>
-    ''' Loop types. 0..9 are the operator program's LT_ codes (Globals), which also index its
-    ''' default-settings tables; the rest are loop kinds of their own.
+    ''' Loop types, one number a kind. 0..9 are the operator program's LT_ codes (Globals), which
+    ''' also index its default-settings tables, and 10..16 the library's further LT_ kinds; the
+    ''' names from 18 on come from other versions and name kinds that no BF510 loop has (18, 19:
+    ''' the loops frmAddLoop adds). A kind of the unit is tested under its LT_ name only.
     ''' </summary>
     Public Enum LpType As Integer
         LT_NONE = -1
@@ -57,7 +59,6 @@ Public Class clsB310Loop
         LT_PRESSURE = 14
         LT_REDOX = 15
         LT_FLOW = 16
-        B310_FAHR = 17
         VarSpdLo = 18
         ChtLp = 19
         CALC = 20
@@ -69,7 +70,6 @@ Public Class clsB310Loop
         LCS = 26
         INLET_FAN = 27
         UVLIGHT = 28
-        OverlayLoop = 29
         PID = 30
         Prop_Only = 31
         On_Off = 32
@@ -87,6 +87,9 @@ Public Class clsB310Loop
         Density2 = 44
         DensityNC = 45
         DiscreteCntr = 46
+        MANUAL_LOOP = 47
+        EXT_OUTPUT_LOOP = 48
+        OHHAL_LOOP = 49
     End Enum
 
     ''' <summary>

@@ -93,7 +93,7 @@ Partial Public Class frmGauge
                     ' and OHHAL loops, turns the set point into a percent output in a 0 to 100
                     ' range. It is seeded with the present OutPercent, e.g. an output at 37 %
                     ' gives a manual set point of 37.
-                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_GASMIX And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_SERIAL Then
+                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.EXT_OUTPUT_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.OHHAL_LOOP Then
                         goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit = 100
                         goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = 0
                         dSetpt = goLoops(m_UnitNumber, m_LoopNumber).OutPercent
@@ -102,7 +102,7 @@ Partial Public Class frmGauge
                 ElseIf iOldMode = CM_OFF And iMode = 2 Then
                     ' Going from off to manual changes limits only on pump loops. They start
                     ' at set point 0 within 0 to 100.
-                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_AGIT Then
+                    If goLoops(m_UnitNumber, m_LoopNumber).LoopType = LpType.LT_VSPUMP Then
                         goLoops(m_UnitNumber, m_LoopNumber).SPHighLimit = 100
                         goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = 0
                         goLoops(m_UnitNumber, m_LoopNumber).SetPoint = 0
@@ -189,7 +189,7 @@ Partial Public Class frmGauge
                         ' external-output and OHHAL loops only have their existing limits
                         ' clamped into that range, and MANUAL_LOOP limits are left alone.
                         ' Nothing changes unless bHasHdw is set.
-                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_GAS And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_GASMIX And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_SERIAL Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_GAS And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.EXT_OUTPUT_LOOP And goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.OHHAL_LOOP Then
                             If bHasHdw Then
                                 ' Example: OutputAction 2 gives -100 to 100; OutputAction 0 or
                                 ' 1 gives 0 to 100.
@@ -201,7 +201,7 @@ Partial Public Class frmGauge
                                     goLoops(m_UnitNumber, m_LoopNumber).SPLowLimit = 0
                                 End If
                             End If
-                        ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP Then
+                        ElseIf goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP Then
                             If bHasHdw Then
                                 If iOutputType > 1 Then
                                     ' Clamp example: limits 0 to 500 become 0 to 100, and 20
@@ -229,7 +229,7 @@ Partial Public Class frmGauge
                         ' Non-manual loops now hold a percent set point, so the units label
                         ' shows percent. MANUAL_LOOP loops keep the loop's own units label set
                         ' above.
-                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.LT_VSPUMP Then
+                        If goLoops(m_UnitNumber, m_LoopNumber).LoopType <> LpType.MANUAL_LOOP Then
                             lblSetptUnits.Text = "( % )"
                         End If
 

@@ -901,7 +901,7 @@ Partial Public Class frmTrend
                 MainForm.btnTrend.BackColor = clrButtonDefaultBack 'unhighlight trend button
                 MainForm.btnTrend.ForeColor = clrButtonDefaultFore
                 Select Case goLoops(miUnitNumber, LoopNumber).LoopType
-                    Case clsB310Loop.LpType.OverlayLoop 'open overlay form
+                    Case clsB310Loop.LpType.LT_MIX 'open overlay form
                         Dim F1 As frmOvrly
                         F1 = New frmOvrly()
                         F1.MdiParent = MainForm

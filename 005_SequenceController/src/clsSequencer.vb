@@ -309,12 +309,12 @@ Partial Public Class clsSequencer
                 ' tick a transition occurs, it therefore tests the newly entered phase.
                 strSterilCheck = UCase(mPhases(mPhaseNum - 1).Name)
 
-                ' In a phase named STERIL (matched after upper-casing), the first loop of type
-                ' B310_FAHR is compared with that phase's TrigValue.
+                ' In a phase named STERIL (matched after upper-casing), the first temperature
+                ' loop (LT_TEMP) is compared with that phase's TrigValue.
                 If strSterilCheck = "STERIL" Then
                     Dim Loop549 As Integer = -1
                     For N = 0 To 31
-                        If mCtrlrObj.Loops(N).LoopType = clsB310Loop.LpType.B310_FAHR Then
+                        If mCtrlrObj.Loops(N).LoopType = clsB310Loop.LpType.LT_TEMP Then
                             Loop549 = N
                             Exit For
                         End If

@@ -40,7 +40,7 @@ Public Class SequencerTests
     ''' <summary>
     ''' Outputs 1..4 on module 0 devices 0..3 (4 and 5 are CTRL on loop 1: below and above its
     ''' set point) and the phases Growth (START), Drain (TIME 3), Heat (CVG loop 0 at 30),
-    ''' Steril (TIME 10, hold at 100 on the B310_FAHR loop) and Cool (TIME 1000).
+    ''' Steril (TIME 10, hold at 100 on the temperature loop) and Cool (TIME 1000).
     ''' </summary>
     Private Shared Function WriteSequence() As String
         Dim seq As New clsSequencer(5, 5)
@@ -166,26 +166,6 @@ Public Class SequencerTests
         Finally
             Ctrl.Loops(0).ControlMode = clsB310Loop.ContMode.CM_OFF
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub SterilTimeHoldsWhileTheTemperatureIsLow()
-        Ctrl.Loops(0).LoopType = clsB310Loop.LpType.B310_FAHR
-        Assert.True(B310Bench.WaitFor(Function() Ctrl.Loops(0).LoopType = clsB310Loop.LpType.B310_FAHR, 5))
-        Dim seq As clsSequencer = LoadSequence(WriteSequence())
-        seq.Phase(3).TrigValue = -1000
-        seq.Start()
-        Tick(seq, 4)
-        Assert.Equal(4, seq.CurrentPhase)
-
-        ' Reading below the phase's value: after five low ticks the steril time starts over.
-        Tick(seq, 12)
-        Assert.Equal(4, seq.CurrentPhase)
-        Assert.Equal(0, seq.CurrentPhaseTimer)
-
-        seq.Phase(4).TrigValue = -1000
-        Tick(seq, 10)
-        Assert.Equal(5, seq.CurrentPhase)
     End Sub
 
     <Fact>

@@ -11,6 +11,7 @@ Public Class B310Bench
 
     Public ReadOnly Folder As String
     Private ReadOnly mProcs As New List(Of Process)
+    Private ReadOnly mSimOut As New List(Of String)
 
     ''' <param name="Scale">Also the GSE scale stand-in on COM4, which each unit's controller opens once found.</param>
     Public Sub New(Optional ByVal Units As Integer = 1, Optional ByVal UnitType As Integer = 2, Optional ByVal Scale As Boolean = False)
@@ -23,6 +24,17 @@ Public Class B310Bench
         End While
         Dim sim As Process = Start("mono", SimExe() & " controller " & Path.Combine(Folder, "SIM") & " units=" & Units & " type=" & UnitType)
         sim.StandardOutput.ReadLine()
+        ' What the stand-in prints (the writes it received) is kept, and its output pipe never fills.
+        Dim reader As New Thread(Sub()
+                                     Dim line As String = sim.StandardOutput.ReadLine()
+                                     While line IsNot Nothing
+                                         SyncLock mSimOut
+                                             mSimOut.Add(line)
+                                         End SyncLock
+                                         line = sim.StandardOutput.ReadLine()
+                                     End While
+                                 End Sub) With {.IsBackground = True}
+        reader.Start()
         If Scale Then
             Start("socat", "pty,raw,echo=0,link=" & Path.Combine(Folder, "COM4") & " pty,raw,echo=0,link=" & Path.Combine(Folder, "SIM4"))
             While Not File.Exists(Path.Combine(Folder, "SIM4")) And Now < until.AddSeconds(10)
@@ -53,6 +65,13 @@ Public Class B310Bench
             found = Directory.GetFiles(simDir, "B310Sim.exe", SearchOption.AllDirectories)
         End If
         Return """" & found(0) & """"
+    End Function
+
+    ''' <summary>The lines the controller stand-in printed after its start line, e.g. "unit 0 reg 313 = 5".</summary>
+    Public Function SimOutput() As String()
+        SyncLock mSimOut
+            Return mSimOut.ToArray()
+        End SyncLock
     End Function
 
     ''' <summary>True once Cond holds, polled every 100 ms for at most Seconds.</summary>
