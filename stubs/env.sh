@@ -17,3 +17,5 @@ mkdir -p "$WINDRIVES/C" "$WINDRIVES/D"
 export MONO_IOMAP=all LD_PRELOAD=$STUBS/out/winhost.so LD_LIBRARY_PATH=$STUBS/out${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
 # stubs/cmd: the panel's batch files that the program runs by name
 export PATH=$STUBS/cmd:$PATH
+# the Windows fonts the forms are designed with (Microsoft Sans Serif, Arial, Tahoma ...): metric-compatible fonts
+export FONTCONFIG_FILE=$STUBS/fonts.conf
