@@ -13,7 +13,7 @@ Public Class frmInNumber
     Private clrOKBack, clrOKFore As Object
     Private clrCancelBack, clrCancelFore As Object
     Private clrClearBack, clrClearFore As Object
-    Private sNum() As String
+    Private sNum(15) As String
     Private sFont As System.Drawing.Font
     Private m_Location As Point
     Private m_Control As System.Windows.Forms.Control
@@ -30,9 +30,9 @@ Public Class frmInNumber
     Private m_bIsPump As Boolean
 
     Private m_sLpName As String         'holds the loop name from the calling proceedure.
-    Private m_ICascade As Integer       'Index of the cascade Controller assigned priorly
-    Private m_HighLim As Double         'High limit that can be input for display on User Interface.
-    Private m_LowLim As Double          'Low limit ...
+    Private m_ICascade As Integer = -1  'Index of the cascade Controller assigned priorly
+    Private m_HighLim As Double = -1    'High limit that can be input for display on User Interface.
+    Private m_LowLim As Double = -1     'Low limit ...
     Private m_CascMin As Double         'Cascade outpu range minimum.  NOT SCALED!
     Private m_CascMax As Double         'Cascade outpu range maximum.  NOT SCALED!
 
@@ -207,6 +207,8 @@ Public Class frmInNumber
             iIndex = 0
 
             iCounter = 0
+            m_Location.X = 25
+            m_Location.Y = 140
 
             ' Builds 4 rows of 3 buttons from sNum(0..11): 7 8 9 / 4 5 6 / 1 2 3 / +/- 0 . The
             ' pitch is 94 px across and 64 px down.
