@@ -356,15 +356,15 @@ Public Class frmInNumber
                             ChangeCascMinSet(m_Unit, m_Loop, Val(lblVal.Text))
 
                         Case 31
-                            ' New cascade minimum: offset is set to the minimum and gain to one
-                            ' hundredth of the span. Example: min 10, max 60 gives offset 10 and
-                            ' gain 0.5. The maximum comes from m_CascMax, so SetCascOut must be
-                            ' called first or a maximum of 0 is used.
+                            ' New cascade minimum: offset is set to the minimum and gain scales
+                            ' the span to 0-100, as the cascade screen's save does. Example: min 10,
+                            ' max 60 gives offset 10 and gain 2. The maximum comes from m_CascMax,
+                            ' so SetCascOut must be called first or a maximum of 0 is used.
                             dNewCascMin = CDbl(lblVal.Text)
                             dNewCascMax = m_CascMax
 
                             dCascOffset = dNewCascMin
-                            dCascGain = (dNewCascMax - dNewCascMin) / 100.0
+                            dCascGain = 100.0 / (dNewCascMax - dNewCascMin)
 
                             ' Offset and gain are sent as two separate calls, offset first, for
                             ' both cascade cases.
@@ -382,7 +382,7 @@ Public Class frmInNumber
                             dNewCascMax = CDbl(lblVal.Text)
 
                             dCascOffset = dNewCascMin
-                            dCascGain = (dNewCascMax - dNewCascMin) / 100.0
+                            dCascGain = 100.0 / (dNewCascMax - dNewCascMin)
 
                             ChangeCascOffset(m_Unit, m_Loop, dCascOffset)
                             ChangeCascGain(m_Unit, m_Loop, dCascGain)
