@@ -115,7 +115,7 @@ Public Class frmkbd
             For i = 0 To 25
                 sChar(i + 10) = Mid(sLargeChrs, i + 1, 1)
             Next
-            sSmallChrs = RM.Rs("")
+            sSmallChrs = RM.Rs("SMALLCHRS")
             For i = 0 To 25
                 sChar(i + 40) = Mid(sSmallChrs, i + 1, 1)
             Next
@@ -207,6 +207,7 @@ Public Class frmkbd
 
 
             k = 0 : j = 0 : i = 0 : k = 0
+            m_Location.X = 25 : m_Location.Y = 130
             For k = 0 To 3
                 For j = 0 To 9
                     btn = New Button
@@ -534,6 +535,7 @@ Public Class frmkbd
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Try
+            m_Cancel = True
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:KEYBD-cmdCancel")
@@ -546,7 +548,7 @@ Public Class frmkbd
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Try
             m_Cancel = False
-            m_Control.Text = txtResult.Text
+            If Not m_Logon And Not m_SetPW And Not m_ChgPW Then m_Control.Text = txtResult.Text
             'check PW and PWCFM
             If m_SetPW Then
                 If Not m_PW = m_CFm Then
