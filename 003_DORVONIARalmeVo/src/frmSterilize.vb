@@ -446,6 +446,7 @@ Partial Public Class frmSterilize
         fNum.Visible = False
 
         fNum.SetMasterCtl(txtDrainTime)
+        fNum.SetChangeItem(-1)
         fNum.IsPump(False)
         fNum.SetUnitLoop(0, -1)
         fNum.SetExistingValue(RM.Rs("DTIME"), txtDrainTime.Text)
@@ -461,6 +462,7 @@ Partial Public Class frmSterilize
         fNum.Visible = False
 
         fNum.SetMasterCtl(txtHeatB)
+        fNum.SetChangeItem(-1)
         fNum.IsPump(False)
         fNum.SetUnitLoop(0, -1)
         fNum.SetExistingValue(RM.Rs("HEATB"), txtHeatB.Text)
@@ -488,6 +490,7 @@ Partial Public Class frmSterilize
         End If
         fNum.Visible = False
         fNum.SetMasterCtl(txtSterTemp)
+        fNum.SetChangeItem(-1)
         fNum.IsPump(False)
         fNum.SetUnitLoop(0, -1)
         fNum.SetExistingValue(RM.Rs("STEMP"), txtSterTemp.Text)
@@ -505,6 +508,7 @@ Partial Public Class frmSterilize
         fNum.Visible = False
 
         fNum.SetMasterCtl(txtSterTime)
+        fNum.SetChangeItem(-1)
         fNum.IsPump(False)
         fNum.SetUnitLoop(0, -1)
         fNum.SetExistingValue(RM.Rs("STIME"), txtSterTime.Text)
@@ -520,6 +524,7 @@ Partial Public Class frmSterilize
         fNum.Visible = False
 
         fNum.SetMasterCtl(txtCoolB)
+        fNum.SetChangeItem(-1)
         fNum.IsPump(False)
         fNum.SetUnitLoop(0, -1)
         fNum.SetExistingValue(RM.Rs("COOLB"), txtCoolB.Text)
@@ -935,6 +940,7 @@ Partial Public Class frmSterilize
         fNum = New frmInNumber
         fNum.Visible = False
         fNum.SetMasterCtl(txtReset)
+        fNum.SetChangeItem(-1)
         fNum.IsPump(False)
         fNum.SetUnitLoop(0, -1)
         fNum.SetExistingValue("Ster Phase Reset Temp", txtReset.Text)
