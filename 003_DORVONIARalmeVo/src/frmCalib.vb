@@ -1373,4 +1373,8 @@ Partial Public Class frmCalib
     End Sub
 
 
+    Private Sub lblN2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblN2.Click
+
+    End Sub
+
 End Class

@@ -31,19 +31,19 @@ Partial Public Class frmGauge
             TimerFlag = True
 
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.ScreenLogging, LogTargets.File, "frmGauge Timer Tick")
+                EvLogger.LogEvent(LogType.DEBUG, LogTargets.File, "frmGauge Timer Tick")
             End If
 
             GaugeUpdate()
 
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.ScreenLogging, LogTargets.File, "frmGauge Timer Tick Exit")
+                EvLogger.LogEvent(LogType.DEBUG, LogTargets.File, "frmGauge Timer Tick Exit")
             End If
 
         Catch exception As Exception
             MsgBox(exception.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-Timer")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.FatalError, LogTargets.File, exception.Message & exception.StackTrace)
+                EvLogger.LogEvent(LogType.CRITICAL, LogTargets.File, exception.Message & exception.StackTrace)
             End If
         End Try
 
@@ -60,7 +60,7 @@ Partial Public Class frmGauge
                 pnlMixSelect.Visible = False
             End If
             ' Only fermentation gas-flow loops clear the gas checkboxes when switched off.
-            If (UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = B310CTRL.clsB310Loop.LpType.GasFlows) Then
+            If (UnitIni(m_UnitNumber).ControlMode = "Fermentation" And goLoops(m_UnitNumber, m_LoopNumber).LoopType = B310CTRL.clsB310Loop.LpType.LT_GAS) Then
                 chkAir.Checked = False
                 chkO2.Checked = False
                 chkN2.Checked = False
@@ -69,7 +69,7 @@ Partial Public Class frmGauge
         Catch exception As Exception
             MsgBox(exception.Message & VB.vbCrLf & VB.vbCrLf & exception.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-cmdOFF")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.FatalError, LogTargets.File, exception.Message & exception.StackTrace)
+                EvLogger.LogEvent(LogType.CRITICAL, LogTargets.File, exception.Message & exception.StackTrace)
             End If
         Finally
         End Try
@@ -86,8 +86,8 @@ Partial Public Class frmGauge
 
                 ' If this is to be a primary control loop, ask the user to verify that they want to change the primary control loop
                 Select Case (goLoops(m_UnitNumber, m_LoopNumber).LoopType)
-                    Case clsB310Loop.LpType.Temperature, clsB310Loop.LpType.Fermentation, clsB310Loop.LpType.PH, clsB310Loop.LpType.Redox
-                        ' If Temp, Fermentation or pH loop type or the Redox Primary loop
+                    Case clsB310Loop.LpType.LT_TEMP, clsB310Loop.LpType.LT_PH, clsB310Loop.LpType.LT_REDOX
+                        ' If Temp or pH loop type or the Redox Primary loop
                         If Not goLoops(m_UnitNumber, m_LoopNumber).Primary Then
                             ' And the selected primary loop is not already the primary loop
                             Msg = RM.Rs("PRILP")
@@ -99,27 +99,27 @@ Partial Public Class frmGauge
                                 ' If they say yes, change the previous primary loop back to Automatic control and not primary
                                 For LoopNumber As Integer = 0 To 31
                                     ' Only execute this if the selected loop is a Redox or a pH loop.
-                                    If (goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.Redox Or goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.PH) Then
+                                    If (goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_REDOX Or goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_PH) Then
                                         ' Is the loop we are checking a Redox or a pH loop?
                                         ' Exclude the Redox loop
                                         ' And is the loop the one that was primary before?
-                                        If (goLoops(m_UnitNumber, LoopNumber).LoopType = clsB310Loop.LpType.Redox Or goLoops(m_UnitNumber, LoopNumber).LoopType = clsB310Loop.LpType.PH) _
+                                        If (goLoops(m_UnitNumber, LoopNumber).LoopType = clsB310Loop.LpType.LT_REDOX Or goLoops(m_UnitNumber, LoopNumber).LoopType = clsB310Loop.LpType.LT_PH) _
                                             And goLoops(m_UnitNumber, LoopNumber).LpName <> "Redox" _
                                             And goLoops(m_UnitNumber, LoopNumber).Primary Then
                                             ' Each old primary is set to Automatic and then made
                                             ' non-primary before the new loop is marked primary
                                             ' below.
-                                            ChangeControlMode(m_UnitNumber, LoopNumber, clsB310Loop.ContMode.Automatic)
+                                            ChangeControlMode(m_UnitNumber, LoopNumber, clsB310Loop.ContMode.CM_AUTO)
                                             ChangePrimary(m_UnitNumber, LoopNumber, 0)
                                         End If
                                     End If
-                                    ' Only execute this if the selected loop is a Temperature or a Fermentation.
-                                    If (goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.Temperature Or goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.Fermentation) Then
-                                        ' Is the loop we are checking a Temp or a Ferm?
+                                    ' Only execute this if the selected loop is a Temperature loop.
+                                    If (goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.LT_TEMP) Then
+                                        ' Is the loop we are checking a Temp loop?
                                         ' And is the loop the one that was primary before?
-                                        If (goLoops(m_UnitNumber, LoopNumber).LoopType = clsB310Loop.LpType.Temperature Or goLoops(m_UnitNumber, LoopNumber).LoopType = clsB310Loop.LpType.Fermentation) _
+                                        If (goLoops(m_UnitNumber, LoopNumber).LoopType = clsB310Loop.LpType.LT_TEMP) _
                                             And goLoops(m_UnitNumber, LoopNumber).Primary Then
-                                            ChangeControlMode(m_UnitNumber, LoopNumber, clsB310Loop.ContMode.Automatic)
+                                            ChangeControlMode(m_UnitNumber, LoopNumber, clsB310Loop.ContMode.CM_AUTO)
                                             ChangePrimary(m_UnitNumber, LoopNumber, 0)
                                         End If
                                     End If
@@ -142,7 +142,7 @@ Partial Public Class frmGauge
         Catch exception As Exception
             MsgBox(exception.Message & VB.vbCrLf & VB.vbCrLf & exception.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-cmdAuto")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.FatalError, LogTargets.File, exception.Message & exception.StackTrace)
+                EvLogger.LogEvent(LogType.CRITICAL, LogTargets.File, exception.Message & exception.StackTrace)
             End If
         Finally
         End Try
@@ -154,7 +154,7 @@ Partial Public Class frmGauge
             ' In "Mix" mode the gas checkboxes are disabled, so they only display which gases take
             ' part and cannot be edited here.
             If (cmdManual.Tag = "Mix") Then
-                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = clsB310Loop.ContMode.MixLoop Then
+                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = clsB310Loop.ContMode.CM_MIX Then
                     Exit Sub
                 End If
                 pnlMixSelect.Visible = True
@@ -172,7 +172,7 @@ Partial Public Class frmGauge
                 ' recoloured here. FillMixLps then runs again to refresh the boxes under the new
                 ' mode. With no gas checked, ChangeCtlMode handles the change.
                 If chkAir.Checked Or chkO2.Checked Or chkN2.Checked Or chkCO2.Checked Then
-                    ChangeControlMode(m_UnitNumber, m_LoopNumber, clsB310Loop.ContMode.MixLoop)
+                    ChangeControlMode(m_UnitNumber, m_LoopNumber, clsB310Loop.ContMode.CM_MIX)
                     cmdOFF.ForeColor = clrCmdFore
                     cmdOFF.BackColor = clrCmdBack
                     cmdAuto.BackColor = clrCmdBack
@@ -181,14 +181,14 @@ Partial Public Class frmGauge
                     cmdManual.ForeColor = Color.White
                     FillMixLps()
                 Else
-                    ChangeCtlMode(clsB310Loop.ContMode.MixLoop)
+                    ChangeCtlMode(clsB310Loop.ContMode.CM_MIX)
                 End If
             Else
-                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = clsB310Loop.ContMode.ManualOutput Then
+                If goLoops(m_UnitNumber, m_LoopNumber).ControlMode = clsB310Loop.ContMode.CM_MANUAL Then
                     Exit Sub
                 End If
                 Select Case goLoops(m_UnitNumber, m_LoopNumber).LoopType
-                    Case clsB310Loop.LpType.AgitationLoop
+                    Case clsB310Loop.LpType.LT_AGIT
                         ' This is an OK-only notice. The switch to manual still happens below.
                         MsgBox(RM.Rs("AGMAN"), MsgBoxStyle.OkOnly, "Manual Mode")
                 End Select
@@ -197,7 +197,7 @@ Partial Public Class frmGauge
         Catch exception As Exception
             MsgBox(exception.Message & VB.vbCrLf & VB.vbCrLf & exception.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-cmdManual")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.FatalError, LogTargets.File, exception.Message & exception.StackTrace)
+                EvLogger.LogEvent(LogType.CRITICAL, LogTargets.File, exception.Message & exception.StackTrace)
             End If
         Finally
         End Try
@@ -227,7 +227,7 @@ Partial Public Class frmGauge
 
             ' Use % as the unit in manual output mode unless this is a timed loop,
             ' else use the loop's own units
-            If ((ctlmd = clsB310Loop.ContMode.ManualOutput) And Not (LpType = clsB310Loop.LpType.timed)) Then
+            If ((ctlmd = clsB310Loop.ContMode.CM_MANUAL) And Not (LpType = clsB310Loop.LpType.LT_VSPUMP)) Then
                 unitlbl = "%"
             Else
                 unitlbl = lblUnits.Text
@@ -239,7 +239,7 @@ Partial Public Class frmGauge
             setptfrm.SetMasterCtl(txtSetpoint)
             setptfrm.SetUnitLoop(m_UnitNumber, m_LoopNumber)
 
-            If (LpType = clsB310Loop.LpType.Pumps) Then
+            If (LpType = clsB310Loop.LpType.LT_VSPUMP) Then
                 setptfrm.IsPump(True)
             Else
                 setptfrm.IsPump(False)
@@ -248,7 +248,7 @@ Partial Public Class frmGauge
             txtlabel = RM.Rs("SP") & " " & unitlbl
             setptfrm.SetExistingValue(txtlabel, txtSetpoint.Text)
             setptfrm.SetChangeItem(0)
-            If (ctlmd = clsB310Loop.ContMode.ManualOutput) And Not (LpType = clsB310Loop.LpType.timed) Then
+            If (ctlmd = clsB310Loop.ContMode.CM_MANUAL) And Not (LpType = clsB310Loop.LpType.LT_VSPUMP) Then
                 setptfrm.SetLimits(CDbl(lblOutLowLim.Text), CDbl(lblOutHighLim.Text))
             Else
                 setptfrm.SetLimits(CLimit, HLimit)
@@ -260,7 +260,7 @@ Partial Public Class frmGauge
             setptfrm.ShowDialog()
             setptfrm.Dispose()
 
-            If (LpType = clsB310Loop.LpType.GasFlows And ctlmd = clsB310Loop.ContMode.ManualOutput) Then
+            If (LpType = clsB310Loop.LpType.LT_GAS And ctlmd = clsB310Loop.ContMode.CM_MANUAL) Then
 
                 ' The setpoint is re-read from the text box after the dialog closes, together with
                 ' the current gas outputs.
@@ -273,18 +273,18 @@ Partial Public Class frmGauge
                 ' FermCO2 is <= 100%
 
                 Select Case goLoops(m_UnitNumber, m_LoopNumber).OutputADevice
-                    Case FermCtlDmd.Oxygen
+                    Case Oxygen
                         If currsetpoint > (100.0 - FermO2 - FermN2) Then
                             ChangeSetPoint(m_UnitNumber, m_LoopNumber, (100.0 - FermO2 - FermN2))
                         End If
                     ' Caps nitrogen so that the mix stays at or under 100%. For example, O2 at 30
                     ' and CO2 at 20 give a cap of 50, so a setpoint of 60 becomes 50. A setpoint
                     ' at or below the cap is left unchanged, and no case ever raises one.
-                    Case FermCtlDmd.Nitrogen
+                    Case Nitrogen
                         If currsetpoint > (100.0 - FermO2 - FermCO2) Then
                             ChangeSetPoint(m_UnitNumber, m_LoopNumber, (100.0 - FermO2 - FermCO2))
                         End If
-                    Case FermCtlDmd.CO2
+                    Case CarbonDioxide
                         If currsetpoint > (100.0 - FermCO2 - FermN2) Then
                             ChangeSetPoint(m_UnitNumber, m_LoopNumber, (100.0 - FermCO2 - FermN2))
                         End If
@@ -296,7 +296,7 @@ Partial Public Class frmGauge
         Catch exception As Exception
             MsgBox(exception.Message & VB.vbCrLf & VB.vbCrLf & exception.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-txtSetptClick")
             If Not EvLogger Is Nothing Then
-                EvLogger.LogEvent(LogType.FatalError, LogTargets.File, exception.Message & exception.StackTrace)
+                EvLogger.LogEvent(LogType.CRITICAL, LogTargets.File, exception.Message & exception.StackTrace)
             End If
         Finally
         End Try

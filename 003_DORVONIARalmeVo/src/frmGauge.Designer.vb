@@ -130,13 +130,13 @@ Partial Class frmGauge
         '
         'Timer1
         '
-        Me.Timer1.Interval = 1000
+        Me.Timer1.Interval = 500
         '
         'Panel1
         '
         Me.Panel1.Location = New System.Drawing.Point(5, 5)
         Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(520, 330)
+        Me.Panel1.Size = New System.Drawing.Size(520, 255)
         '
         'cmdConfiguration
         '
@@ -146,106 +146,106 @@ Partial Class frmGauge
         '
         'lblUnits
         '
-        Me.lblUnits.Location = New System.Drawing.Point(215, 50)
+        Me.lblUnits.Location = New System.Drawing.Point(215, 45)
         Me.lblUnits.Name = "lblUnits"
         Me.lblUnits.Size = New System.Drawing.Size(100, 30)
         '
         'Panel4
         '
-        Me.Panel4.Location = New System.Drawing.Point(5, 340)
+        Me.Panel4.Location = New System.Drawing.Point(5, 265)
         Me.Panel4.Name = "Panel4"
-        Me.Panel4.Size = New System.Drawing.Size(520, 110)
+        Me.Panel4.Size = New System.Drawing.Size(520, 105)
         '
         'pnlSetpoint
         '
-        Me.pnlSetpoint.Location = New System.Drawing.Point(190, 120)
+        Me.pnlSetpoint.Location = New System.Drawing.Point(190, 100)
         Me.pnlSetpoint.Name = "pnlSetpoint"
-        Me.pnlSetpoint.Size = New System.Drawing.Size(40, 160)
+        Me.pnlSetpoint.Size = New System.Drawing.Size(40, 120)
         Me.pnlSetpoint.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
         'lblSetLowLim
         '
-        Me.lblSetLowLim.Location = New System.Drawing.Point(240, 260)
+        Me.lblSetLowLim.Location = New System.Drawing.Point(240, 200)
         Me.lblSetLowLim.Name = "lblSetLowLim"
         Me.lblSetLowLim.Size = New System.Drawing.Size(60, 20)
         '
         'lblSetHighLim
         '
-        Me.lblSetHighLim.Location = New System.Drawing.Point(240, 120)
+        Me.lblSetHighLim.Location = New System.Drawing.Point(240, 100)
         Me.lblSetHighLim.Name = "lblSetHighLim"
         Me.lblSetHighLim.Size = New System.Drawing.Size(60, 20)
         '
         'lblSet
         '
-        Me.lblSet.Location = New System.Drawing.Point(180, 95)
+        Me.lblSet.Location = New System.Drawing.Point(180, 80)
         Me.lblSet.Name = "lblSet"
         Me.lblSet.Size = New System.Drawing.Size(100, 20)
         '
         'lblSet2
         '
-        Me.lblSet2.Location = New System.Drawing.Point(180, 290)
+        Me.lblSet2.Location = New System.Drawing.Point(180, 225)
         Me.lblSet2.Name = "lblSet2"
         Me.lblSet2.Size = New System.Drawing.Size(110, 25)
         '
         'pnlOut
         '
-        Me.pnlOut.Location = New System.Drawing.Point(360, 120)
+        Me.pnlOut.Location = New System.Drawing.Point(360, 100)
         Me.pnlOut.Name = "pnlOut"
-        Me.pnlOut.Size = New System.Drawing.Size(40, 160)
+        Me.pnlOut.Size = New System.Drawing.Size(40, 120)
         Me.pnlOut.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
         'pnlCV
         '
-        Me.pnlCV.Location = New System.Drawing.Point(20, 120)
+        Me.pnlCV.Location = New System.Drawing.Point(20, 100)
         Me.pnlCV.Name = "pnlCV"
-        Me.pnlCV.Size = New System.Drawing.Size(40, 160)
+        Me.pnlCV.Size = New System.Drawing.Size(40, 120)
         Me.pnlCV.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         '
         'lblOutLowLim
         '
-        Me.lblOutLowLim.Location = New System.Drawing.Point(410, 260)
+        Me.lblOutLowLim.Location = New System.Drawing.Point(410, 200)
         Me.lblOutLowLim.Name = "lblOutLowLim"
         Me.lblOutLowLim.Size = New System.Drawing.Size(60, 20)
         '
         'lblOutHighLim
         '
-        Me.lblOutHighLim.Location = New System.Drawing.Point(410, 120)
+        Me.lblOutHighLim.Location = New System.Drawing.Point(410, 100)
         Me.lblOutHighLim.Name = "lblOutHighLim"
         Me.lblOutHighLim.Size = New System.Drawing.Size(60, 20)
         '
         'lblCVLowLim
         '
-        Me.lblCVLowLim.Location = New System.Drawing.Point(70, 260)
+        Me.lblCVLowLim.Location = New System.Drawing.Point(70, 200)
         Me.lblCVLowLim.Name = "lblCVLowLim"
         Me.lblCVLowLim.Size = New System.Drawing.Size(60, 20)
         '
         'lblCVHighLim
         '
-        Me.lblCVHighLim.Location = New System.Drawing.Point(70, 120)
+        Me.lblCVHighLim.Location = New System.Drawing.Point(70, 100)
         Me.lblCVHighLim.Name = "lblCVHighLim"
         Me.lblCVHighLim.Size = New System.Drawing.Size(60, 20)
         '
         'lblOut
         '
-        Me.lblOut.Location = New System.Drawing.Point(350, 95)
+        Me.lblOut.Location = New System.Drawing.Point(350, 80)
         Me.lblOut.Name = "lblOut"
         Me.lblOut.Size = New System.Drawing.Size(100, 20)
         '
         'lblCV
         '
-        Me.lblCV.Location = New System.Drawing.Point(10, 95)
+        Me.lblCV.Location = New System.Drawing.Point(10, 80)
         Me.lblCV.Name = "lblCV"
         Me.lblCV.Size = New System.Drawing.Size(100, 20)
         '
         'lblOut2
         '
-        Me.lblOut2.Location = New System.Drawing.Point(350, 290)
+        Me.lblOut2.Location = New System.Drawing.Point(350, 225)
         Me.lblOut2.Name = "lblOut2"
         Me.lblOut2.Size = New System.Drawing.Size(110, 25)
         '
         'lblCV2
         '
-        Me.lblCV2.Location = New System.Drawing.Point(10, 290)
+        Me.lblCV2.Location = New System.Drawing.Point(10, 225)
         Me.lblCV2.Name = "lblCV2"
         Me.lblCV2.Size = New System.Drawing.Size(110, 25)
         '
@@ -269,33 +269,33 @@ Partial Class frmGauge
         '
         'Panel2
         '
-        Me.Panel2.Location = New System.Drawing.Point(5, 455)
+        Me.Panel2.Location = New System.Drawing.Point(5, 372)
         Me.Panel2.Name = "Panel2"
-        Me.Panel2.Size = New System.Drawing.Size(520, 90)
+        Me.Panel2.Size = New System.Drawing.Size(520, 68)
         '
         'cmdManual
         '
-        Me.cmdManual.Location = New System.Drawing.Point(165, 25)
+        Me.cmdManual.Location = New System.Drawing.Point(165, 20)
         Me.cmdManual.Name = "cmdManual"
-        Me.cmdManual.Size = New System.Drawing.Size(75, 55)
+        Me.cmdManual.Size = New System.Drawing.Size(75, 45)
         '
         'cmdAuto
         '
-        Me.cmdAuto.Location = New System.Drawing.Point(85, 25)
+        Me.cmdAuto.Location = New System.Drawing.Point(85, 20)
         Me.cmdAuto.Name = "cmdAuto"
-        Me.cmdAuto.Size = New System.Drawing.Size(75, 55)
+        Me.cmdAuto.Size = New System.Drawing.Size(75, 45)
         '
         'cmdOFF
         '
-        Me.cmdOFF.Location = New System.Drawing.Point(5, 25)
+        Me.cmdOFF.Location = New System.Drawing.Point(5, 20)
         Me.cmdOFF.Name = "cmdOFF"
-        Me.cmdOFF.Size = New System.Drawing.Size(75, 55)
+        Me.cmdOFF.Size = New System.Drawing.Size(75, 45)
         '
         'lblCurrVal
         '
-        Me.lblCurrVal.Location = New System.Drawing.Point(10, 40)
+        Me.lblCurrVal.Location = New System.Drawing.Point(10, 35)
         Me.lblCurrVal.Name = "lblCurrVal"
-        Me.lblCurrVal.Size = New System.Drawing.Size(200, 45)
+        Me.lblCurrVal.Size = New System.Drawing.Size(200, 40)
         '
         'lblNormal
         '
@@ -489,39 +489,39 @@ Partial Class frmGauge
         '
         'cmdWetOff
         '
-        Me.cmdWetOff.Location = New System.Drawing.Point(385, 25)
+        Me.cmdWetOff.Location = New System.Drawing.Point(385, 20)
         Me.cmdWetOff.Name = "cmdWetOff"
-        Me.cmdWetOff.Size = New System.Drawing.Size(65, 55)
+        Me.cmdWetOff.Size = New System.Drawing.Size(65, 45)
         '
         'cmdWetOn
         '
-        Me.cmdWetOn.Location = New System.Drawing.Point(315, 25)
+        Me.cmdWetOn.Location = New System.Drawing.Point(315, 20)
         Me.cmdWetOn.Name = "cmdWetOn"
-        Me.cmdWetOn.Size = New System.Drawing.Size(65, 55)
+        Me.cmdWetOn.Size = New System.Drawing.Size(65, 45)
         '
         'cmdFoam
         '
-        Me.cmdFoam.Location = New System.Drawing.Point(245, 25)
+        Me.cmdFoam.Location = New System.Drawing.Point(245, 20)
         Me.cmdFoam.Name = "cmdFoam"
-        Me.cmdFoam.Size = New System.Drawing.Size(65, 55)
+        Me.cmdFoam.Size = New System.Drawing.Size(65, 45)
         '
         'cmdO2Enrh
         '
-        Me.cmdO2Enrh.Location = New System.Drawing.Point(245, 25)
+        Me.cmdO2Enrh.Location = New System.Drawing.Point(245, 20)
         Me.cmdO2Enrh.Name = "cmdO2Enrh"
-        Me.cmdO2Enrh.Size = New System.Drawing.Size(65, 55)
+        Me.cmdO2Enrh.Size = New System.Drawing.Size(65, 45)
         '
         'cmd4Gas
         '
-        Me.cmd4Gas.Location = New System.Drawing.Point(315, 25)
+        Me.cmd4Gas.Location = New System.Drawing.Point(315, 20)
         Me.cmd4Gas.Name = "cmd4Gas"
-        Me.cmd4Gas.Size = New System.Drawing.Size(65, 55)
+        Me.cmd4Gas.Size = New System.Drawing.Size(65, 45)
         '
         'cmdSparge
         '
-        Me.cmdSparge.Location = New System.Drawing.Point(385, 25)
+        Me.cmdSparge.Location = New System.Drawing.Point(385, 20)
         Me.cmdSparge.Name = "cmdSparge"
-        Me.cmdSparge.Size = New System.Drawing.Size(65, 55)
+        Me.cmdSparge.Size = New System.Drawing.Size(65, 45)
         '
         'pnlAddDel
         '
@@ -615,13 +615,13 @@ Partial Class frmGauge
         '
         Me.lblControlMode.Location = New System.Drawing.Point(5, 2)
         Me.lblControlMode.Name = "lblControlMode"
-        Me.lblControlMode.Size = New System.Drawing.Size(200, 20)
+        Me.lblControlMode.Size = New System.Drawing.Size(200, 18)
         '
         'pnlMixSelect
         '
-        Me.pnlMixSelect.Location = New System.Drawing.Point(300, 340)
+        Me.pnlMixSelect.Location = New System.Drawing.Point(300, 265)
         Me.pnlMixSelect.Name = "pnlMixSelect"
-        Me.pnlMixSelect.Size = New System.Drawing.Size(220, 110)
+        Me.pnlMixSelect.Size = New System.Drawing.Size(220, 105)
         Me.pnlMixSelect.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.pnlMixSelect.Visible = False
         '
@@ -683,30 +683,35 @@ Partial Class frmGauge
         '
         Me.lblCycle.Location = New System.Drawing.Point(530, 400)
         Me.lblCycle.Name = "lblCycle"
+        Me.lblCycle.Visible = False
         Me.lblCycle.Size = New System.Drawing.Size(200, 20)
         '
         'txtCyTime
         '
         Me.txtCyTime.Location = New System.Drawing.Point(615, 422)
         Me.txtCyTime.Name = "txtCyTime"
+        Me.txtCyTime.Visible = False
         Me.txtCyTime.Size = New System.Drawing.Size(60, 25)
         '
         'lblCyTime
         '
         Me.lblCyTime.Location = New System.Drawing.Point(530, 425)
         Me.lblCyTime.Name = "lblCyTime"
+        Me.lblCyTime.Visible = False
         Me.lblCyTime.Size = New System.Drawing.Size(80, 20)
         '
         'txtOffTime
         '
         Me.txtOffTime.Location = New System.Drawing.Point(740, 422)
         Me.txtOffTime.Name = "txtOffTime"
+        Me.txtOffTime.Visible = False
         Me.txtOffTime.Size = New System.Drawing.Size(50, 25)
         '
         'lblOffTime
         '
         Me.lblOffTime.Location = New System.Drawing.Point(680, 425)
         Me.lblOffTime.Name = "lblOffTime"
+        Me.lblOffTime.Visible = False
         Me.lblOffTime.Size = New System.Drawing.Size(60, 20)
         '
         'cmdTare

@@ -129,9 +129,6 @@ Partial Public Class frmService
         ProcessButtonClick(sender)
     End Sub
 
-    Private Sub Label30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label30.Click
-
-    End Sub
 #End Region
 
 End Class

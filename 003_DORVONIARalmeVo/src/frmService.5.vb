@@ -633,5 +633,9 @@ Partial Public Class frmService
         mMsgFlag = False    'Initialize to false
     End Sub
 
+    Private Sub Label30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label30.Click
+
+    End Sub
+
 #End Region
 End Class
