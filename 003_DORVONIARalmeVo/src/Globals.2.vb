@@ -34,9 +34,7 @@ Module Globals
         Dim SSDOPort As Integer
         Dim OITLocked As Integer
 
-        Dim TMFCMod As Integer
         Dim FoamMod As Integer
-        Dim GasMixMod As Integer
         Dim PumpsMod As Integer
         Dim pHDOMod As Integer
         Dim DOAgitCascLin As Single

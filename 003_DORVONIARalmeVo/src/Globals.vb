@@ -351,6 +351,8 @@ Module Globals
         Dim DOAgitCascLin As Single
         ' Configuration revision
         Dim CfgFileRev As String
+        Dim TMFCMod As Integer
+        Dim GasMixMod As Integer
     End Structure
     ''' <summary>
     ''' Entries 0 to 3, one per unit index.

@@ -129,7 +129,7 @@ Public Class frmBF115Casc
         ' Only loops 0 to 15 are searched, and the first primary DO loop wins. If none is found,
         ' DOLp stays 255.
         For X = 0 To 15
-            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Dissolved_Oxygen Then
+            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_DO Then
                 If goLoops(WrkgUnit, X).Primary Then
                     DOLp = X
                     ' The PI gain boxes are filled and enabled here even though the designer hides
@@ -198,19 +198,19 @@ Public Class frmBF115Casc
                     ' gas flow by TMFC named "GasFlo". The click and limit handlers use the same
                     ' tests, so change them together. If several loops match, the last one's
                     ' limits fill the boxes.
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Agitator Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_AGIT Then
                         AgitCasc = True
                         txtAgitLoLim.Text = CStr(goLoops(WrkgUnit, X).CascadeLoLim)
                         txtAgitHiLim.Text = CStr(goLoops(WrkgUnit, X).CascadeHiLim)
                         txtAgitLoLim.BackColor = Color.White : txtAgitLoLim.Enabled = True
                         txtAgitHiLim.BackColor = Color.White : txtAgitHiLim.Enabled = True
-                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Gas_Mixer And goLoops(WrkgUnit, X).OutputADevice = 2 Then
+                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(WrkgUnit, X).OutputADevice = 2 Then
                         O2Casc = True
                         txtO2LoLim.Text = CStr(goLoops(WrkgUnit, X).CascadeLoLim)
                         txtO2HiLim.Text = CStr(goLoops(WrkgUnit, X).CascadeHiLim)
                         txtO2LoLim.BackColor = Color.White : txtO2LoLim.Enabled = True
                         txtO2HiLim.BackColor = Color.White : txtO2HiLim.Enabled = True
-                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
+                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
                         GasCasc = True
                         txtGasLoLim.Text = CStr(goLoops(WrkgUnit, X).CascadeLoLim)
                         txtGasHiLim.Text = CStr(goLoops(WrkgUnit, X).CascadeHiLim)
@@ -292,7 +292,7 @@ Public Class frmBF115Casc
             ' With DOLp at 255 nothing is sent, but the screen is still refreshed below.
             If DOLp >= 0 And DOLp <= 31 Then
                 For X = 0 To 31
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Agitator Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_AGIT Then
                         ' Linking keeps this order: the source first, then offset, gain and linear
                         ' flag, and the enable last.
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
@@ -320,7 +320,7 @@ Public Class frmBF115Casc
         If Me.optAgitO2.Checked Then
             If DOLp >= 0 And DOLp <= 31 Then
                 For X = 0 To 31
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Agitator Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_AGIT Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, -100)
                         ' 1.3 / 1.69 is about 0.769, lower than the 0.5 of Agit alone? No: higher.
@@ -328,7 +328,7 @@ Public Class frmBF115Casc
                         Call ChangeCascGain(WrkgUnit, X, 1.3 / 1.69)
                         Call ChangeCascLinear(WrkgUnit, X, 0)
                         Call ChangeCascEnable(WrkgUnit, X, DOLp, 1)
-                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Gas_Mixer And goLoops(WrkgUnit, X).OutputADevice = 2 Then
+                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(WrkgUnit, X).OutputADevice = 2 Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, 30)
                         ' 7.0 / 4.9 is about 1.429. The three-way option sends the same O2 offset,
@@ -352,14 +352,14 @@ Public Class frmBF115Casc
         If Me.optAgitGasFlo.Checked Then
             If DOLp >= 0 And DOLp <= 31 Then
                 For X = 0 To 31
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Agitator Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_AGIT Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, -100)
                         ' 2.5 / 3.5 is about 0.714.
                         Call ChangeCascGain(WrkgUnit, X, 2.5 / 3.5)
                         Call ChangeCascLinear(WrkgUnit, X, 0)
                         Call ChangeCascEnable(WrkgUnit, X, DOLp, 1)
-                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
+                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, 40)
                         ' 10.0 / 6.0 is about 1.667. GasFlo/O2 uses the same gain for gas flow,
@@ -383,21 +383,21 @@ Public Class frmBF115Casc
         If Me.optAgitO2Gas.Checked Then
             If DOLp >= 0 And DOLp <= 31 Then
                 For X = 0 To 31
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Agitator Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_AGIT Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, -100)
                         ' The agitator gain is 1.0 here, higher than in any two-output option.
                         Call ChangeCascGain(WrkgUnit, X, 1.0)
                         Call ChangeCascLinear(WrkgUnit, X, 0)
                         Call ChangeCascEnable(WrkgUnit, X, DOLp, 1)
-                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
+                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, 0)
                         ' 10.0 / 3.0 is about 3.333, with offset 0.
                         Call ChangeCascGain(WrkgUnit, X, 10.0 / 3.0)
                         Call ChangeCascLinear(WrkgUnit, X, 1)
                         Call ChangeCascEnable(WrkgUnit, X, DOLp, 1)
-                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Gas_Mixer And goLoops(WrkgUnit, X).OutputADevice = 2 Then
+                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(WrkgUnit, X).OutputADevice = 2 Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, 30)
                         Call ChangeCascGain(WrkgUnit, X, 7.0 / 4.9)
@@ -419,7 +419,7 @@ Public Class frmBF115Casc
         If Me.optO2.Checked Then
             If DOLp >= 0 And DOLp <= 31 Then
                 For X = 0 To 31
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Gas_Mixer And goLoops(WrkgUnit, X).OutputADevice = 2 Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(WrkgUnit, X).OutputADevice = 2 Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, -100)
                         Call ChangeCascGain(WrkgUnit, X, 0.5)
@@ -441,13 +441,13 @@ Public Class frmBF115Casc
         If Me.optGasO2.Checked Then
             If DOLp >= 0 And DOLp <= 31 Then
                 For X = 0 To 31
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, -100)
                         Call ChangeCascGain(WrkgUnit, X, 10.0 / 6.0)
                         Call ChangeCascLinear(WrkgUnit, X, 1)
                         Call ChangeCascEnable(WrkgUnit, X, DOLp, 1)
-                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Gas_Mixer And goLoops(WrkgUnit, X).OutputADevice = 2 Then
+                    ElseIf goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(WrkgUnit, X).OutputADevice = 2 Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, -40)
                         ' 5.0 / 7.0 is about 0.714, with offset -40. This differs from the 30 and
@@ -502,7 +502,7 @@ Public Class frmBF115Casc
         For X = 0 To 31
             ' Takes the first agitator found, whether or not it is linked to DOLp. The test
             ' matches the one the click handlers use.
-            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Agitator Then
+            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_AGIT Then
                 SelLp = X
                 Exit For
             End If
@@ -523,7 +523,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextAgitLoClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -541,7 +541,7 @@ Public Class frmBF115Casc
 
         'Find the Cascade loop
         For X = 0 To 31
-            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Agitator Then
+            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_AGIT Then
                 SelLp = X
                 Exit For
             End If
@@ -563,7 +563,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextAgitHiClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -583,7 +583,7 @@ Public Class frmBF115Casc
         For X = 0 To 31
             ' Takes the first O2 mixer found, using the same Gas_Mixer and OutputADevice 2 test as
             ' the click handlers.
-            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Gas_Mixer And goLoops(WrkgUnit, X).OutputADevice = 2 Then
+            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(WrkgUnit, X).OutputADevice = 2 Then
                 SelLp = X
                 Exit For
             End If
@@ -604,7 +604,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextO2HiClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -622,7 +622,7 @@ Public Class frmBF115Casc
 
         'Find the Cascade loop
         For X = 0 To 31
-            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.Gas_Mixer And goLoops(WrkgUnit, X).OutputADevice = 2 Then
+            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(WrkgUnit, X).OutputADevice = 2 Then
                 SelLp = X
                 Exit For
             End If
@@ -643,7 +643,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextO2HiClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -662,7 +662,7 @@ Public Class frmBF115Casc
         'Find the Cascade loop
         For X = 0 To 31
             ' Takes the first TMFC loop named "GasFlo", using the same test as the click handlers.
-            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
+            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
                 SelLp = X
                 Exit For
             End If
@@ -683,7 +683,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextGasLoClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -702,7 +702,7 @@ Public Class frmBF115Casc
 
         'Find the Cascade loop
         For X = 0 To 31
-            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
+            If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
                 SelLp = X
                 Exit For
             End If
@@ -723,7 +723,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextGasHiClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -754,7 +754,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextDOIGainClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -783,7 +783,7 @@ Public Class frmBF115Casc
         Catch excp As Exception
             MsgBox(excp.Message & vbCrLf & vbCrLf & excp.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-TextDOPGainClick")
             If EvLogger IsNot Nothing Then
-                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.General_Error, clsQUAVOVEXEventLogger.LogTargets.User_Log, excp.Message & excp.StackTrace)
+                EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, excp.Message & excp.StackTrace)
             End If
         Finally
 
@@ -797,7 +797,7 @@ Public Class frmBF115Casc
         If Me.optGasFlo.Checked Then
             If DOLp >= 0 And DOLp <= 31 Then
                 For X = 0 To 31
-                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
+                    If goLoops(WrkgUnit, X).LoopType = clsB310Loop.LpType.LT_TMFC And goLoops(WrkgUnit, X).LpName = "GasFlo" Then
                         Call ChangeCascFrom(WrkgUnit, X, DOLp)
                         Call ChangeCascOffset(WrkgUnit, X, -100)
                         ' Offset -100 and gain 0.5 match Agit alone and O2 alone. Only the linear
