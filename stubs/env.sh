@@ -17,3 +17,5 @@ mkdir -p "$WINDRIVES/C" "$WINDRIVES/D"
 export MONO_IOMAP=all LD_PRELOAD=$STUBS/out/winhost.so LD_LIBRARY_PATH=$STUBS/out${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
 # stubs/cmd: the panel's batch files that the program runs by name
 export PATH=$STUBS/cmd:$PATH
+# stubs/Management: the WMI stand-in, which Mono loads in place of its own System.Management
+export MONO_PATH=$STUBS/Management/bin/Debug/net48${MONO_PATH:+:$MONO_PATH}

@@ -7,6 +7,8 @@
 # program wrote itself, e.g. D:\Active\CONTROL0.CFG) are left as they are; seed an empty folder for a first start.
 # The code names the same folders in two spellings (D:\Active and D:\ACTIVE, C:\DORVONIA and C:\dorvonia),
 # which are one folder on Windows; the second spelling is made a link to the first.
+# It also puts the built updater (004_FenneRio) at C:\DORVONIA\FENNERIO.EXE, where a software update takes it
+# from, and the stand-in for the other programs the code starts (stubs/winprog.sh) at their Windows paths.
 # Usage: stubs/seed-drives.sh WINDRIVES_DIR [BF310Eng.resources]
 #   (default resources: the first BF310Eng.resources found under 003_DORVONIARalmeVo/src/bin)
 set -e
@@ -19,6 +21,12 @@ cp -R "$here/003_DORVONIARalmeVo/drives/C/." "$dest/C/"
 cp -R "$here/003_DORVONIARalmeVo/drives/D/." "$dest/D/"
 rm -f "$dest/C/DORVONIA/BF310Eng.txt"
 cp "$res" "$dest/C/DORVONIA/BF310Eng.resources"
+fr=$(find "$here/004_FenneRio/src/bin" -name FenneRio.exe 2>/dev/null | head -n 1)
+[ -z "$fr" ] || install -m 755 "$fr" "$dest/C/DORVONIA/FENNERIO.EXE"
+for p in Windows/System32/xAuto4PtsCal.exe "Program Files/EloTouchSystems/EloVa.exe" Program DORVONIA/ClockApp.exe \
+         DORVONIA/QUAVOVEXUtility.exe Install/GPIOSetup.exe SUSIDRVR/Install.bat; do
+    mkdir -p "$(dirname "$dest/C/$p")" && cp "$here/stubs/winprog.sh" "$dest/C/$p"
+done
 [ -e "$dest/D/ACTIVE" ] || ln -s Active "$dest/D/ACTIVE"
 [ -e "$dest/C/dorvonia" ] || ln -s DORVONIA "$dest/C/dorvonia"
 echo "$dest"

@@ -2,6 +2,9 @@
  * 1. Drives: maps Windows drive paths (C:\..., D:\..., also after a cwd prefix such as /x/D:/...) to
  *    $WINDRIVES/C/..., $WINDRIVES/D/..., turning backslashes into slashes. WINDRIVES is read on every call.
  *    Use it with MONO_IOMAP=all, which makes Mono treat \ as a path separator.
+ *    The drive list: Mono's Directory.GetLogicalDrives() reads /proc/self/mountinfo; that file here lists one
+ *    mount "X:\" for each drive folder X under $WINDRIVES (C:\, D:\, and a USB drive E:\ ...).
+ *    Programs: a program started by its Windows path (execve) runs from its drive folder.
  * 2. Serial ports: lets Mono open a pty (made by socat) as a serial port; the modem-line ioctls that a pty
  *    refuses answer success.
  * Built and set up by stubs/env.sh. */
@@ -31,10 +34,23 @@ static const char *map(const char *p, char *buf) {
     for (char *c = buf + (s ? strlen(root) : 0); *c; c++) if (*c == '\\') *c = '/';
     (void)n; return buf;
 }
+/* /proc/self/mountinfo as a Windows host has it: the drive folders under $WINDRIVES, as "X:\" */
+static int drives_fd(const char *p) {
+    const char *root = getenv("WINDRIVES");
+    if (!root || !p || strcmp(p, "/proc/self/mountinfo") != 0) return -1;
+    FILE *f = tmpfile(); char d[4096]; struct stat st;
+    if (!f) return -1;
+    for (char l = 'A'; l <= 'Z'; l++) {
+        snprintf(d, sizeof d, "%s/%c", root, l);
+        if (stat(d, &st) == 0 && S_ISDIR(st.st_mode)) fprintf(f, "%d 1 8:%d / %c:\\134 rw - vfat /dev/win%c rw\n", 100 + l, l, l, l);
+    }
+    fflush(f);
+    int fd = dup(fileno(f)); fclose(f); lseek(fd, 0, SEEK_SET); return fd;
+}
 #define REAL(name) static __typeof__(name) *real; if (!real) real = dlsym(RTLD_NEXT, #name)
-int open(const char *p, int f, ...) { REAL(open); char b[4096]; mode_t m = 0; if (f & O_CREAT) { va_list a; va_start(a, f); m = va_arg(a, int); va_end(a); } return real(map(p, b), f, m); }
-int open64(const char *p, int f, ...) { REAL(open64); char b[4096]; mode_t m = 0; if (f & O_CREAT) { va_list a; va_start(a, f); m = va_arg(a, int); va_end(a); } return real(map(p, b), f, m); }
-int openat(int d, const char *p, int f, ...) { REAL(openat); char b[4096]; mode_t m = 0; if (f & O_CREAT) { va_list a; va_start(a, f); m = va_arg(a, int); va_end(a); } return real(d, map(p, b), f, m); }
+int open(const char *p, int f, ...) { REAL(open); char b[4096]; int dfd = drives_fd(p); if (dfd >= 0) return dfd; mode_t m = 0; if (f & O_CREAT) { va_list a; va_start(a, f); m = va_arg(a, int); va_end(a); } return real(map(p, b), f, m); }
+int open64(const char *p, int f, ...) { REAL(open64); char b[4096]; int dfd = drives_fd(p); if (dfd >= 0) return dfd; mode_t m = 0; if (f & O_CREAT) { va_list a; va_start(a, f); m = va_arg(a, int); va_end(a); } return real(map(p, b), f, m); }
+int openat(int d, const char *p, int f, ...) { REAL(openat); char b[4096]; int dfd = drives_fd(p); if (dfd >= 0) return dfd; mode_t m = 0; if (f & O_CREAT) { va_list a; va_start(a, f); m = va_arg(a, int); va_end(a); } return real(d, map(p, b), f, m); }
 int stat(const char *p, struct stat *s) { REAL(stat); char b[4096]; return real(map(p, b), s); }
 int lstat(const char *p, struct stat *s) { REAL(lstat); char b[4096]; return real(map(p, b), s); }
 int stat64(const char *p, struct stat64 *s) { REAL(stat64); char b[4096]; return real(map(p, b), s); }
@@ -59,6 +75,8 @@ int link(const char *o, const char *n) { REAL(link); char b[4096], c[4096]; retu
 char *realpath(const char *p, char *r) { REAL(realpath); char b[4096]; return real(map(p, b), r); }
 FILE *fopen(const char *p, const char *m) { REAL(fopen); char b[4096]; return real(map(p, b), m); }
 FILE *fopen64(const char *p, const char *m) { REAL(fopen64); char b[4096]; return real(map(p, b), m); }
+/* Programs started by a Windows path (Shell("C:\DORVONIA\ClockApp.exe")) run from their drive folder */
+int execve(const char *p, char *const argv[], char *const envp[]) { REAL(execve); char b[4096]; return real(map(p, b), argv, envp); }
 int truncate(const char *p, off_t l) { REAL(truncate); char b[4096]; return real(map(p, b), l); }
 int creat(const char *p, mode_t m) { REAL(creat); char b[4096]; return real(map(p, b), m); }
 #include <sys/ioctl.h>
