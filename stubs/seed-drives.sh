@@ -16,6 +16,10 @@ here=$(cd "$(dirname "$0")/.." && pwd)
 dest=${1:?usage: seed-drives.sh WINDRIVES_DIR [BF310Eng.resources]}
 res=${2:-$(find "$here/003_DORVONIARalmeVo/src/bin" -name BF310Eng.resources 2>/dev/null | head -n 1)}
 [ -f "$res" ] || { echo "seed-drives: BF310Eng.resources not found; build 003 first or name it" >&2; exit 1; }
+# D:\Active\TSCalDone.txt (touch screen calibrated) comes with a new D:\Active only: deleted, it stays away, and the
+# loader asks for the touch-screen calibration as on a first boot.
+cal=$dest/D/Active/TSCalDone.txt
+[ -e "$cal" ] || [ ! -d "$dest/D/Active" ] || nocal=1
 mkdir -p "$dest/C" "$dest/D"
 cp -R "$here/003_DORVONIARalmeVo/drives/C/." "$dest/C/"
 cp -R "$here/003_DORVONIARalmeVo/drives/D/." "$dest/D/"
@@ -27,6 +31,7 @@ for p in Windows/System32/xAuto4PtsCal.exe "Program Files/EloTouchSystems/EloVa.
          DORVONIA/QUAVOVEXUtility.exe Install/GPIOSetup.exe SUSIDRVR/Install.bat; do
     mkdir -p "$(dirname "$dest/C/$p")" && cp "$here/stubs/winprog.sh" "$dest/C/$p"
 done
+[ -z "$nocal" ] || rm -f "$cal"
 [ -e "$dest/D/ACTIVE" ] || ln -s Active "$dest/D/ACTIVE"
 [ -e "$dest/C/dorvonia" ] || ln -s DORVONIA "$dest/C/dorvonia"
 echo "$dest"

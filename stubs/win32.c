@@ -4,13 +4,15 @@
  * the code calls are here. Requests to the system (shell launch, reboot, write-filter, GPIO, display, computer
  * name, screen saver) print one line on stderr saying what was asked and answer success; the rest does the work:
  * RtlMoveMemory copies, FlushFileBuffers syncs, GetComputerName and GetDriveTypeA look at this machine and
- * $WINDRIVES, the private-profile calls read and write the INI file. The registry here holds no keys. */
+ * $WINDRIVES, the private-profile calls read and write the INI file; SetLocalTime records the clock it was asked
+ * for (GetLocalTime reads it). The registry here holds no keys. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
 #include <unistd.h>
 #include <sys/stat.h>
+#include <time.h>
 
 #define SAY(...) (fprintf(stderr, __VA_ARGS__), fputc('\n', stderr), fflush(stderr))
 static const char *s(const char *p) { return p ? p : ""; }
@@ -35,6 +37,21 @@ int GetDriveTypeA(const char *root) {
     snprintf(p, sizeof p, "%s/%c", w, l);
     if (stat(p, &st) != 0) return 1;
     return (l == 'C' || l == 'D') ? 3 : 2;
+}
+/* The local clock: SetLocalTime records what was asked and keeps it as an offset to this machine's clock, which
+ * GetLocalTime adds. SYSTEMTIME: year, month, day of week, day, hour, minute, second, milliseconds. */
+static time_t clock_offset;
+void GetLocalTime(unsigned short st[8]) {
+    time_t t = time(NULL) + clock_offset; struct tm tm; localtime_r(&t, &tm);
+    st[0] = tm.tm_year + 1900; st[1] = tm.tm_mon + 1; st[2] = tm.tm_wday; st[3] = tm.tm_mday;
+    st[4] = tm.tm_hour; st[5] = tm.tm_min; st[6] = tm.tm_sec; st[7] = 0;
+}
+int SetLocalTime(const unsigned short st[8]) {
+    struct tm tm = { .tm_year = st[0] - 1900, .tm_mon = st[1] - 1, .tm_mday = st[3], .tm_hour = st[4], .tm_min = st[5], .tm_sec = st[6], .tm_isdst = -1 };
+    time_t t = mktime(&tm);
+    if (t == (time_t)-1 || st[1] < 1 || st[1] > 12 || st[3] < 1 || st[3] > 31 || st[4] > 23 || st[5] > 59 || st[6] > 59) return 0;
+    clock_offset = t - time(NULL);
+    SAY("SetLocalTime %04u-%02u-%02u %02u:%02u:%02u", st[0], st[1], st[3], st[4], st[5], st[6]); return 1;
 }
 void *GetModuleHandleW(void *name) { (void)name; return (void *)1; }
 /* Private-profile (INI) files: [section] lines and key=value lines */

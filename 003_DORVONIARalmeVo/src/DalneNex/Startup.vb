@@ -239,6 +239,21 @@ Module Startup
             Return -1
         End Try
 
+        ' frmCalWait shows its texts through RM, which frmMain makes only after this: made here in the
+        ' language of the main settings (English for a language with no texts of its own).
+        FillMainIni()
+        RM = New clsResMgr
+        Select Case MainIni.Language
+            Case "German"
+                RM.Language = clsResMgr.Lang.German
+            Case "French"
+                RM.Language = clsResMgr.Lang.French
+            Case "Spanish"
+                RM.Language = clsResMgr.Lang.Spanish
+            Case Else
+                RM.Language = clsResMgr.Lang.English
+        End Select
+
         Dim TSDone As Boolean = False
         Dim CalWait As frmCalWait
         ' Repeats until frmCalWait reports a WaitCount of 120 or less. Each timeout shows the
