@@ -1108,6 +1108,33 @@ Partial Module Module1
             If Not IsNumeric(sVal) Then sVal = "0"
             Call ChangeAlarmABSHighLimit(iUnit, iLoop, CDbl(sVal))
 
+            ' The trend position 0 to 7 the loop was saved at (ChangeTrendSettings, SaveConfigFile);
+            ' 255 means no position, and a position still holding this loop is freed.
+            sVal = GetString(sLoopSection, "TrendPosition")
+            If Not IsNumeric(sVal) Then sVal = "255"
+            With gobjLogger.TrendSettings
+                For ie = 0 To 7
+                    If .SelectedLoopNumber(iUnit, ie) = iLoop Then .SelectedLoopNumber(iUnit, ie) = -1
+                Next ie
+                ie = CInt(sVal)
+                If ie >= 0 And ie <= 7 Then
+                    .SelectedLoopNumber(iUnit, ie) = iLoop
+                    sVal = GetString(sLoopSection, "TrendColor")
+                    If IsNumeric(sVal) Then .DisplayColor(iUnit, ie) = Color.FromKnownColor(CInt(sVal))
+                    sVal = GetString(sLoopSection, "TrendHigh")
+                    If Not IsNumeric(sVal) Then sVal = "100"
+                    .DisplayHigh(iUnit, ie) = CSng(sVal)
+                    sVal = GetString(sLoopSection, "TrendLow")
+                    If Not IsNumeric(sVal) Then sVal = "0"
+                    .DisplayLow(iUnit, ie) = CSng(sVal)
+                    sVal = GetString(sLoopSection, "TrendSampleRate")
+                    If Not IsNumeric(sVal) Then sVal = "30"
+                    .SampleRate(iUnit, ie) = CInt(sVal)
+                    goLoops(iUnit, iLoop).TrendHighLimit = .DisplayHigh(iUnit, ie)
+                    goLoops(iUnit, iLoop).TrendLowLimit = .DisplayLow(iUnit, ie)
+                End If
+            End With
+
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, vbCritical, "ERROR:Module1-SendDBtoDLL")
             If EvLogger Is Nothing = False Then

@@ -81,16 +81,16 @@ Partial Public Class frmTrendSetup
         '
         '   Function    : cmdCancel_Click()
         '
-        '   Description : Hides form on click of cancel button
+        '   Description : Closes form on click of cancel button
         '
         '************[Program Code]****************************************************************************************
 
-        Me.Hide()
+        Me.Close()
     End Sub
     ''' <summary>
     ''' Stores the choices for this trend position in the logger's trend settings and saves them
     ''' with the chosen loop; a loop that was trended here before and is no longer chosen is saved
-    ''' without a position. Hides the form like Cancel.
+    ''' without a position. Closes the form like Cancel.
     ''' </summary>
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         With moLogger.TrendSettings
@@ -105,7 +105,7 @@ Partial Public Class frmTrendSetup
             End If
         End With
         If miPrevSel <> miSelLp And miPrevSel >= 0 And miPrevSel < 32 Then ChangeTrendSettings(miUnit, miPrevSel, -1)
-        Me.Hide()
+        Me.Close()
     End Sub
     ''' <summary>
     ''' Loads the dialog for one unit and trend position: fills lstLoops with the unit's active

@@ -38,8 +38,7 @@ Partial Public Class frmLockInfo
     End Sub
 
     Private Sub btnOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnOK.Click
-        ' Hides rather than closes, so the instance can be shown again.
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class
 End Namespace
