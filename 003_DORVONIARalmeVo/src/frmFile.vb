@@ -345,7 +345,7 @@ Public Class frmFile
 
     End Sub
 
-    Private Sub frmFile_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmFile_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated, MyBase.Shown
 
         Try
 

@@ -82,7 +82,7 @@ Public Class CalError
 
     End Sub
 
-    Private Sub CalError_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub CalError_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated, Me.Shown
         If Not HookInstalled Then InstallHook()
     End Sub
 

@@ -7,10 +7,11 @@ Imports DORVONIA.RalmeVo
 ''' The trend screen's trace setup: frmTrend's loop buttons open frmTrendSetup modally, its OK saves the trace in
 ''' D:\Active\CONTROL0.CFG (ChangeTrendSettings), and the start reads it back with the unit's other loop settings
 ''' (SendFileDBtoDLL, for each loop, after frmMain made a new data logger). Unit 0 and its loops are those of
-''' ConfigFileTests.Program, on the B310 stand-in.
+''' ConfigFileTests.Program, on the B310 stand-in. Also the other modal dialogs that must give their owner back
+''' when they end, or act once shown, under Mono as on Windows.
 ''' </summary>
 <Collection("B310 stand-in")>
-Public Class TrendSetupTests
+Public Class TrendAndDialogTests
     Implements IClassFixture(Of ConfigFileTests.Program)
 
     Private Shared ReadOnly Globals As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals")
@@ -117,6 +118,26 @@ Public Class TrendSetupTests
         Module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, {0, 3})
 
         Assert.Equal(-1, Logger.TrendSettings.SelectedLoopNumber(0, 5))
+    End Sub
+
+    ''' <summary>The file screen as the setup screen's Load opens it: its OK button reads Load once shown.</summary>
+    <Fact>
+    Public Sub FileScreenForLoad_ShowsLoadOnItsOKButton()
+        Dim caption As String = Nothing
+        Using f As New frmFile, t As New Timer With {.Interval = 200}
+            AddHandler t.Tick, Sub()
+                                   t.Stop()
+                                   caption = Find(Of Button)(f, "cmdOK").Text
+                                   Find(Of Button)(f, "cmdCancel").PerformClick()
+                               End Sub
+            f.Visible = False
+            f.DirectoryName = "D:\Active\"
+            f.Mode = frmFile.MODE_LOAD
+            f.FillTextbox(New TextBox)
+            t.Start()
+            f.ShowDialog()
+        End Using
+        Assert.Equal("Load", caption)
     End Sub
 
     ''' <summary>frmMain's Setup button on a locked unit: the lock information, answered with OK.</summary>
