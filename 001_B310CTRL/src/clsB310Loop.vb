@@ -36,9 +36,10 @@ Public Class clsB310Loop
 
     ''' <summary>
     ''' Loop types, one number a kind. 0..9 are the operator program's LT_ codes (Globals), which
-    ''' also index its default-settings tables, and 10..16 the library's further LT_ kinds; the
-    ''' names from 18 on come from other versions and name kinds that no BF510 loop has (18, 19:
-    ''' the loops frmAddLoop adds). A kind of the unit is tested under its LT_ name only.
+    ''' also index its default-settings tables, and 10..16 the library's further LT_ kinds; a kind
+    ''' of the unit is tested under its LT_ name only. 18 and 19 are the kinds frmAddLoop gives the
+    ''' loops it adds; the other names come from other versions and name kinds that no loop of a
+    ''' BF510 unit has.
     ''' </summary>
     Public Enum LpType As Integer
         LT_NONE = -1
