@@ -292,9 +292,9 @@ Partial Public Class frmCasc1
         Try
             cboLpFrom.Items.Clear()
             For i = 0 To MINOUT
-                ' Remote_OA qualifies except for the loop named "ExhstHtr", and Stepper only when
-                ' its input is a setpoint program. The unit's own kinds that FillLp1 finds targets
-                ' for (pH, DO, flow) qualify as well.
+                ' An analog loop (LT_ANALOG, Remote_OA in another version) qualifies except for the
+                ' loop named "ExhstHtr", and Stepper only when its input is a setpoint program. The
+                ' unit's own kinds that FillLp1 finds targets for (pH, DO, flow) qualify as well.
                 If AllCasc(i).LoopType = CInt(clsB310Loop.LpType.LT_PH) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.LT_DO) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.LT_FLOW) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.PID) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Prop_Only) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Flow_Distrib) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Man_Chooser) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Lo_Wins) Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Hi_Wins) Or (AllCasc(i).LoopType = CInt(clsB310Loop.LpType.LT_ANALOG) And Not AllCasc(i).LoopName = "ExhstHtr") Or AllCasc(i).LoopType = CInt(clsB310Loop.LpType.SP_Prgm) Or (AllCasc(i).LoopType = CInt(clsB310Loop.LpType.Stepper) And AllCasc(i).InpType = clsB310Loop.InType.SetpointProgram) Then
                     udt = New SimpleLpItems
                     udt.LoopNumber = AllCasc(i).LoopNumber
