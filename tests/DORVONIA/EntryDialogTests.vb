@@ -126,6 +126,29 @@ Public Class EntryDialogTests
     End Sub
 
     <Fact>
+    Public Sub Pad_NewCascadeStartOutput_SendsTheGainTheCascadeScreenReadsBack()
+        ' As the cascade screen's CallNumber opens it for the start output (change item 31) of a cascade to the Air
+        ' loop whose outputs run 0..80.
+        OnUI(Sub(d) Press(d, "2", "0", "OK"),
+             Sub()
+                 Dim pad As New frmInNumber With {.Visible = False}
+                 pad.SetMasterCtl(New TextBox)
+                 pad.SetUnitLoop(0, 9)
+                 pad.IsPump(False)
+                 pad.SetExistingValue("@ Start Output", "0")
+                 pad.SetLimits(-100, 100)
+                 pad.SetCascOut(0, 80)
+                 pad.SetChangeItem(31)
+                 pad.Cascade(1, "DO-1 to Air")
+                 pad.ShowDialog()
+             End Sub)
+        Dim air As clsB310Loop = CType(G("goLoops"), clsB310Loop(,))(0, 9)
+        Assert.Equal(20.0F, air.CascadeOffset)
+        ' The cascade screen reads the end output back as 100 / gain + offset.
+        Assert.Equal(80.0, 100 / air.CascadeGain + air.CascadeOffset, 3)
+    End Sub
+
+    <Fact>
     Public Sub Keyboard_AddsAUser_LogsOnAndChangesThePassword_CancelLogsNobodyOn()
         Dim sec As Object = G("gSecurityObj")
         Dim main As Control = P.Main
