@@ -7,13 +7,11 @@ Imports System.Threading
 ''' mode it speaks Modbus TCP: each request (MBAP header, unit id, function, data) is handed to the
 ''' port object as an RTU frame (unit id as the address, CRC added), and the reply goes back with
 ''' the same header. In AFS mode the bytes up to a carriage return are one request, answered as is.
-''' Clients are served one at a time by a listener thread. The listener binds to ListenAddress,
-''' this machine (127.0.0.1) unless set otherwise.
+''' Clients are served one at a time by a listener thread. The listener takes every address of the
+''' machine, so a SCADA master on another computer reaches it.
 ''' </summary>
 Friend Class TCPSCADAComm
     Implements IDisposable
-
-    Friend Shared ListenAddress As String = "127.0.0.1"
 
     Private miPort As Integer
     Private msMode As String
@@ -22,6 +20,10 @@ Friend Class TCPSCADAComm
     Private mThread As Thread
     Private mbStop As Boolean
     Private moCRC As New clsB310ModbusSlv(Nothing)
+    ''' <summary>
+    ''' Set whenever a request is handed to the port object, cleared by the SCADA_Active getter.
+    ''' </summary>
+    Private CommActive As Boolean = False
 
     Public Sub New(ByVal Port As Integer, ByVal Mode As String, ByVal PortObj As clsSCADAPort)
         miPort = Port
@@ -37,6 +39,16 @@ Friend Class TCPSCADAComm
         Set(ByVal Value As String)
             msMode = Value
         End Set
+    End Property
+
+    ''' <summary>
+    ''' Read and clear, as SerialSCADAComm.SCADA_Active: True if a request came since the last read.
+    ''' </summary>
+    ReadOnly Property SCADA_Active() As Boolean
+        Get
+            SCADA_Active = CommActive
+            CommActive = False
+        End Get
     End Property
 
     ''' <summary>
@@ -58,7 +70,7 @@ Friend Class TCPSCADAComm
     Private Sub StartListener()
         Try
             mbStop = False
-            moListener = New TcpListener(IPAddress.Parse(ListenAddress), miPort)
+            moListener = New TcpListener(IPAddress.Any, miPort)
             moListener.Start()
             mThread = New Thread(AddressOf ListenThread)
             mThread.IsBackground = True
@@ -112,6 +124,7 @@ Friend Class TCPSCADAComm
                     moCRC.CalcCRC16(abReq, iLen, abCRC)
                     abReq(iLen) = abCRC(0)
                     abReq(iLen + 1) = abCRC(1)
+                    CommActive = True
                     abResp = moPortObj.ProcessModMsg(abReq)
                     If abResp IsNot Nothing Then
                         Dim abOut(abResp.Length + 3) As Byte
@@ -134,6 +147,7 @@ Friend Class TCPSCADAComm
                     If (abReq(0) = 85 Or abReq(0) = 117) And abReq.Length > 1 AndAlso (abReq(1) = 78 Or abReq(1) = 110) Then
                         moPortObj.UnLockAllControllers()
                     Else
+                        CommActive = True
                         abResp = moPortObj.ProcessAFSMsg(abReq)
                         If abResp IsNot Nothing Then oStream.Write(abResp, 0, abResp.Length)
                     End If

@@ -36,21 +36,17 @@ Partial Module Module1
 
                             sSCADAMode = "AFS"
                             sConnectionType = "Serial"
-                        Case 2
+                        Case 2, 3
                             ' TOKEN_ADJUST_PRIVILEGES is &H20, so only Modbus addresses 0 to 31
                             ' are copied; for example, 40 leaves the controller's address
-                            ' unchanged.
+                            ' unchanged. A socket request carries the same unit address.
                             If (UnitIni(icont).ModbusAddress < TOKEN_ADJUST_PRIVILEGES) Then
                                 objController(icont).ModbusAddress = UnitIni(icont).ModbusAddress
                             End If
 
                             sSCADAMode = "Modbus"
                             sConnectionType = "Serial"
-                        ' Socket mode copies no unit address; only the TCP port assigned below
-                        ' applies.
-                        Case 3
-                            sSCADAMode = "Modbus"
-                            sConnectionType = "Socket"
+                            If MainIni.SCADAMode = 3 Then sConnectionType = "Socket"
                         ' Any other stored mode, such as 0 or 7, runs as Modbus serial for this
                         ' call.
                         Case Else
