@@ -65,13 +65,15 @@ Public Class clsSCADAPort
     End Property
 
     ''' <summary>
-    ''' Only the serial link is consulted, so with a socket connection or no connection this is
-    ''' False.
+    ''' Whether the link in use (serial or socket) took a request since the last read; False with
+    ''' no connection.
     ''' </summary>
     Public ReadOnly Property SCADA_Active() As Boolean
         Get
             If Not mSerialSCADAComm Is Nothing Then
                 Return mSerialSCADAComm.SCADA_Active
+            ElseIf Not mTCPSCADAComm Is Nothing Then
+                Return mTCPSCADAComm.SCADA_Active
             Else
                 Return False
             End If

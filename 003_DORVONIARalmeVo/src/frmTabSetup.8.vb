@@ -443,7 +443,7 @@ Partial Public Class frmTabSetup
     ''' <summary>
     ''' Fills the four unit module lists (row 0 is the header the DrawItem handlers paint) with
     ''' "name|status|good|errors|" for modules 0 to 7 of each controller, and shows whether the
-    ''' SCADA link of this unit is active.
+    ''' SCADA link answered a master in the last minute.
     ''' </summary>
     Private Sub RefreshController()
         Dim lists() As ListBox = {Unit1Modules, Unit2Modules, Unit3Modules, Unit4Modules}
@@ -468,12 +468,9 @@ Partial Public Class frmTabSetup
             If iSel >= 0 And iSel < lists(iUnit).Items.Count Then lists(iUnit).SelectedIndex = iSel
             lists(iUnit).EndUpdate()
         Next
+        ' SCADA_Active is cleared when read: frmMain's timer reads it once a minute into ScadaPortActive.
         lblScadaActive.Text = "InActive"
-        If bHasHdw AndAlso Not objController(miUnitNumber) Is Nothing Then
-            If Not objController(miUnitNumber).SCADAPortObj Is Nothing AndAlso objController(miUnitNumber).SCADAPortObj.SCADA_Active Then
-                lblScadaActive.Text = "Active"
-            End If
-        End If
+        If ScadaPortActive Then lblScadaActive.Text = "Active"
     End Sub
 
     ''' <summary>
