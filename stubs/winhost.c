@@ -3,7 +3,8 @@
  *    $WINDRIVES/C/..., $WINDRIVES/D/..., turning backslashes into slashes. WINDRIVES is read on every call.
  *    Use it with MONO_IOMAP=all, which makes Mono treat \ as a path separator.
  * 2. Serial ports: lets Mono open a pty (made by socat) as a serial port; the modem-line ioctls that a pty
- *    refuses answer success.
+ *    refuses answer success, and so does a parity setting (a pty has none: glibc then may report the dropped
+ *    parity bit as EINVAL, seen when an even-parity port such as SCADA AFS 9600 8E1 was opened a second time).
  * Built and set up by stubs/env.sh. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
@@ -70,5 +71,11 @@ int ioctl(int fd, unsigned long req, ...) {
         if (req == TIOCMGET && arg) *(int *)arg = TIOCM_DSR | TIOCM_CTS | TIOCM_CD;
         return 0;
     }
+    return r;
+}
+#include <termios.h>
+int tcsetattr(int fd, int act, const struct termios *t) {
+    REAL(tcsetattr); int r = real(fd, act, t); char n[64];
+    if (r < 0 && errno == EINVAL && t && (t->c_cflag & PARENB) && ttyname_r(fd, n, sizeof n) == 0 && !strncmp(n, "/dev/pts/", 9)) return 0;
     return r;
 }
