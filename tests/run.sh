@@ -5,5 +5,7 @@
 set -e
 cd "$(dirname "$0")/.."
 . stubs/env.sh
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName!~SetupScreenTests"
+xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName!~SetupScreenTests&FullyQualifiedName!~ScadaLinkTests"
 xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~SetupScreenTests"
+# The SCADA link tests set up the library's one SCADA port from a fresh start.
+xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~ScadaLinkTests"
