@@ -3,9 +3,13 @@
 # The setup screen's tests open DORVONIA's main window as the start tests do, and a main window ends its process
 # when it goes (frmMain's Closing calls End), so they run in a test process of their own.
 # The number pad and keyboard tests (EntryDialogTests) open one likewise, in a process of their own.
+# The SCADA link tests (ScadaLinkTests) set up the library's one SCADA port from a fresh start.
 set -e
 cd "$(dirname "$0")/.."
 . stubs/env.sh
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName!~SetupScreenTests&FullyQualifiedName!~EntryDialogTests"
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~SetupScreenTests"
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~EntryDialogTests"
+own="SetupScreenTests EntryDialogTests ScadaLinkTests"
+rest=$(for c in $own; do printf '&FullyQualifiedName!~%s' "$c"; done)
+xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "${rest#&}"
+for c in $own; do
+    xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~$c"
+done
