@@ -39,8 +39,9 @@ Public Class TrendAndDialogTests
         End Set
     End Property
 
-    ''' <summary>A start: frmMain's new data logger, then each loop read from the unit file.</summary>
+    ''' <summary>A start: frmMain's new data logger (the last one goes, as with the program), then each loop read from the unit file.</summary>
     Private Shared Sub Start()
+        Logger?.Dispose()
         Logger = New clsDataLogger(CType(Globals.GetField("goLoops").GetValue(Nothing), clsB310Loop(,)))
         For i As Integer = 0 To 31
             Module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, {0, i})
