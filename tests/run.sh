@@ -7,7 +7,7 @@
 set -e
 cd "$(dirname "$0")/.."
 . stubs/env.sh
-own="SetupScreenTests EntryDialogTests ScadaLinkTests"
+own="SetupScreenTests EntryDialogTests ScadaLinkTests GaugeTests"
 rest=$(for c in $own; do printf '&FullyQualifiedName!~%s' "$c"; done)
 xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "${rest#&}"
 for c in $own; do
