@@ -1044,9 +1044,10 @@ Public Class clsB310Loop
     End Property
 
     ''' <summary>
-    ''' The serial driver configuration (.dcf) of a loop whose input is a serial device. Setting
-    ''' it starts the device on the port given by InputModule (24..31), reading the parameter given
-    ''' by InputDevice; an empty name stops it.
+    ''' The serial driver configuration (.dcf) of a serial loop. Setting it starts the device on
+    ''' the EdgePort port kept in PWMPeriod (24..31), with the driver's parameter index (0-based, the
+    ''' .dcf's [Param1] is index 0) kept in InputModule for a serial input, else in OutputModuleA, as
+    ''' the add-loop dialog stores them; an empty name stops it.
     ''' </summary>
     Public Property SerialConfigFile() As String
         Get
@@ -1059,14 +1060,18 @@ Public Class clsB310Loop
                 moSerialDev = Nothing
             End If
             If Value <> "" And moCtrlr.ControlBus IsNot Nothing Then
-                moSerialDev = New clsSerialDevice(Value, miInputDevice, miInputModule, moCtrlr.ControlBus.SerialDevMgr)
+                moSerialDev = New clsSerialDevice(Value, If(mInputType = InType.SER, miInputModule, miOutputModuleA) + 1, mPWMPeriod, moCtrlr.ControlBus.SerialDevMgr)
             End If
         End Set
     End Property
 
+    ''' <summary>
+    ''' True when the loop's serial device has stopped (no port, or no answer in three tries): the
+    ''' alarm scan (Module1.TestAlarm) raises the loop's comm alarm on True.
+    ''' </summary>
     Public ReadOnly Property SerialDriverStatus() As Boolean
         Get
-            Return moSerialDev IsNot Nothing AndAlso moSerialDev.Status = 0
+            Return moSerialDev IsNot Nothing AndAlso moSerialDev.Status <> 0
         End Get
     End Property
 

@@ -901,6 +901,11 @@ Partial Module Module1
             sVal = GetString(sLoopSection, "LoopType")
             If Not IsNumeric(sVal) Then
                 goLoops(iUnit, iLoop).LoopType = LT_NONE
+                ' A serial loop is saved with its driver file's name as its type (ChangeLoopType).
+                If sVal <> "" And System.IO.File.Exists("C:\DORVONIA\SERIALCFG\" & sVal) Then
+                    goLoops(iUnit, iLoop).LoopType = clsB310Loop.LpType.LT_SERIAL
+                    goLoops(iUnit, iLoop).SerialConfigFile = "C:\DORVONIA\SERIALCFG\" & sVal
+                End If
             Else
                 ' CType does not check that the number is a defined LpType member, so an
                 ' out-of-range value is stored as it is.

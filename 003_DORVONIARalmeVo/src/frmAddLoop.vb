@@ -45,7 +45,7 @@ Partial Public Class frmAddLoop
 		bEPConfigFlag = False
 
 		' The progress window is shown during construction and load, then hidden in
-		' frmAddLoop_Activated. Its value steps through 5, 10, 20 and 30.
+		' frmAddLoop_Shown. Its value steps through 5, 10, 20 and 30.
 		frmProg = New frmProgress
 		frmProg.Text = RM.Rs("USRLP")
 		frmProg.lblStatus.Text = RM.Rs("USRLD")
@@ -372,10 +372,10 @@ Partial Public Class frmAddLoop
 	''' Closes without writing anything to the controller.
 	''' </summary>
 	Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-		Me.Hide()
+		Me.Close()
 	End Sub
 
-	Private Sub frmAddLoop_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+	Private Sub frmAddLoop_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 		frmProg.pbProgress.Value = 30
 		frmProg.Refresh()
 		' Hides the load progress window once the form is shown.
@@ -1146,7 +1146,7 @@ Partial Public Class frmAddLoop
                 ChangeLoopOutputModule(m_Unit, m_Loop, 0, ParamNums(lstOut.SelectedIndex))
                 frmProg.pbProgress.Value += 1
                 frmProg.Refresh()
-                ChangeLoopOutputAssignment(m_Unit, m_Loop, 0, ParamNums(lstOut.SelectedIndex), -1, 6, False)
+                ChangeLoopOutputAssignment(m_Unit, m_Loop, 0, ParamNums(lstOut.SelectedIndex), -1, clsB310Loop.OutType.RS232Str, False)
                 frmProg.pbProgress.Value += 1
                 frmProg.Refresh()
             Else
@@ -1261,7 +1261,7 @@ Partial Public Class frmAddLoop
 			MainForm.ChangeScreen(0)
 		End If
 
-		Me.Hide()
+		Me.Close()
 	End Sub
 
 	Private Sub optVS420_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optVS420.Click
@@ -1845,7 +1845,7 @@ Partial Public Class frmAddLoop
             frmProg.pbProgress.Value = 31
             frmProg.Refresh()
             Call frmProg.Hide()
-            Me.Hide()
+            Me.Close()
             ' Removing a pump loop keeps the current screen. Removing any other loop returns to
             ' screen 0.
             If Not m_WasPump Then MainForm.ChangeScreen(0)

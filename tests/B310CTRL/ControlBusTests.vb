@@ -159,15 +159,16 @@ Public Class ControlBusTests
         Fx.StartProbe(Fx.PtyPair(25), "ascii value=7.25")
         Fx.StartProbe(Fx.PtyPair(26), "modbus value=3.5")
         Try
-            asciiLoop.InputModule = 25
-            asciiLoop.InputDevice = 1
+            ' as the add-loop dialog stores a serial input: the port in PWMPeriod, the parameter index in InputModule
+            asciiLoop.PWMPeriod = 25
+            asciiLoop.AssignInputDev(0, -1, clsB310Loop.InType.SER)
             asciiLoop.SerialConfigFile = DataFile("ProbeAscii.dcf")
-            modbusLoop.InputModule = 26
-            modbusLoop.InputDevice = 1
+            modbusLoop.PWMPeriod = 26
+            modbusLoop.AssignInputDev(0, -1, clsB310Loop.InType.SER)
             modbusLoop.SerialConfigFile = DataFile("ProbeModbus.dcf")
             Assert.True(B310Bench.WaitFor(Function() Math.Abs(asciiLoop.CurrValue - 7.25) < 0.1, 20), "ASCII " & asciiLoop.CurrValue)
             Assert.True(B310Bench.WaitFor(Function() Math.Abs(modbusLoop.CurrValue - 3.5) < 0.1, 20), "Modbus " & modbusLoop.CurrValue)
-            Assert.True(asciiLoop.SerialDriverStatus And modbusLoop.SerialDriverStatus)
+            Assert.False(asciiLoop.SerialDriverStatus Or modbusLoop.SerialDriverStatus)
         Finally
             asciiLoop.SerialConfigFile = ""
             modbusLoop.SerialConfigFile = ""

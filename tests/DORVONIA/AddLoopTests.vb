@@ -1,0 +1,208 @@
+Imports System.Reflection
+Imports System.Runtime.CompilerServices
+Imports System.Threading
+Imports System.Windows.Forms
+Imports B310CTRL
+Imports DORVONIA.RalmeVo
+
+''' <summary>
+''' Adding and removing loops as the program does it: the main window started against the B310 stand-in on the
+''' seeded drives, with the ASCII probe stand-in on EdgePort port COM24; the Summary's empty row opens the add-loop
+''' dialog (Formcolor.AddLoop), whose lists are set and whose buttons are clicked from a timer on the UI thread.
+''' </summary>
+<Collection("B310 stand-in")>
+Public Class AddLoopTests
+    Implements IClassFixture(Of AddLoopTests.Program)
+
+    Public Class Program
+        Implements IDisposable
+        Public ReadOnly Drives As New WinDrives()
+        Public ReadOnly Bench As B310Bench
+        Public Main As frmMain
+        Public Failed As Exception
+        Private ReadOnly mProcs As New List(Of Process)
+
+        Public Sub New()
+            Run("sh", """" & Repo("stubs", "seed-drives.sh") & """ """ & Drives.Root & """").WaitForExit()
+            Bench = New B310Bench(1, 2)
+            Run("socat", "pty,raw,echo=0,link=" & Path.Combine(Bench.Folder, "COM24") & " pty,raw,echo=0,link=" & Path.Combine(Bench.Folder, "SIM24"))
+            Assert.True(B310Bench.WaitFor(Function() File.Exists(Path.Combine(Bench.Folder, "SIM24")), 10))
+            Run("sh", "-c ""exec mono '" & Directory.GetFiles(Repo("stubs", "B310Sim"), "B310Sim.exe", SearchOption.AllDirectories)(0) & "' probe " & Path.Combine(Bench.Folder, "SIM24") & " ascii value=7.25 >/dev/null""")
+            Dim ready As New ManualResetEvent(False)
+            Dim ui As New Thread(Sub()
+                                     Environment.CurrentDirectory = Bench.Folder
+                                     AddHandler Application.ThreadException, Sub(o, e) Failed = e.Exception
+                                     Try
+                                         ' A first start tells of the settings it makes from the defaults (OK).
+                                         Answering(Nothing, Sub()
+                                                                Main = New frmMain()
+                                                                Main.Show()
+                                                            End Sub)
+                                     Catch ex As Exception
+                                         Failed = ex
+                                     End Try
+                                     ready.Set()
+                                     Application.Run()
+                                 End Sub)
+            ui.SetApartmentState(ApartmentState.STA)
+            ui.IsBackground = True
+            ui.Start()
+            Assert.True(ready.WaitOne(120000), "the main window did not start")
+            Assert.Null(Failed)
+        End Sub
+
+        Private Function Run(ByVal Exe As String, ByVal Args As String) As Process
+            Dim p As Process = Process.Start(New ProcessStartInfo(Exe, Args) With {.UseShellExecute = False})
+            mProcs.Add(p)
+            Return p
+        End Function
+
+        Private Shared Function Repo(ByVal A As String, ByVal B As String, <CallerFilePath> Optional ByVal Here As String = "") As String
+            Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Here), "..", "..", A, B))
+        End Function
+
+        ''' <summary>The main window stays open: its Closing ends the process.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            CType(Globals("objControlBus"), clsB310ControlBus)?.Dispose()
+            For Each p As Process In mProcs
+                If Not p.HasExited Then p.Kill()
+            Next
+            Bench.Dispose()
+            Drives.Dispose()
+        End Sub
+    End Class
+
+    Private Shared Function Globals(ByVal Name As String) As Object
+        Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(Name).GetValue(Nothing)
+    End Function
+
+    ''' <summary>Leaves the current screen (Globals.CurrentScreen = -1), so that ChangeScreen(0) opens the Summary again.</summary>
+    Private Shared Sub SetCurrentScreen()
+        GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("CurrentScreen").SetValue(Nothing, -1)
+    End Sub
+
+    Private Shared Function Loops() As clsB310Loop(,)
+        Return CType(Globals("goLoops"), clsB310Loop(,))
+    End Function
+
+    ''' <summary>
+    ''' Runs Act on the UI thread; each modal dialog it opens is handed once to Answer (the add-loop dialog) or, for a
+    ''' message box, answered with Yes, else OK.
+    ''' </summary>
+    Private Shared Sub Answering(ByVal Answer As Action(Of Form), ByVal Act As Action)
+        Dim answered As New HashSet(Of Form)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not answered.Contains(x))
+                               If f Is Nothing Then Exit Sub
+                               answered.Add(f)
+                               If TypeOf f Is frmAddLoop Then
+                                   ' after this tick, which would not come again while a message box of the dialog is up
+                                   f.BeginInvoke(Answer, f)
+                               ElseIf Not Button(f, "Yes") Then
+                                   Button(f, "OK")
+                               End If
+                           End Sub
+        t.Start()
+        Act()
+        t.Stop()
+    End Sub
+
+    Private Shared Function Button(ByVal f As Form, ByVal Text As String) As Boolean
+        Dim b As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = Text)
+        b?.PerformClick()
+        Return b IsNot Nothing
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
+        Return CType(f.Controls.Find(Name, True).First(), T)
+    End Function
+
+    Private ReadOnly P As Program
+
+    Public Sub New(ByVal Fixture As Program)
+        P = Fixture
+    End Sub
+
+    ''' <summary>
+    ''' Opens the add-loop dialog from the Summary's empty row, lets Fill set it and clicks OK; returns the slot the
+    ''' dialog worked on. The main window must take clicks again afterwards.
+    ''' </summary>
+    Private Function AddLoop(ByVal Fill As Action(Of Form)) As Integer
+        Dim slot As Integer = -1
+        P.Main.Invoke(Sub() Answering(Sub(f)
+                                          slot = CType(f, frmAddLoop).LoopNum
+                                          Find(Of TextBox)(f, "txtLpName").Text = "New" & slot
+                                          Fill(f)
+                                          Find(Of Button)(f, "cmdAdd").PerformClick()
+                                          If f.Visible Then f.Close() ' OK refused the settings
+                                      End Sub,
+                                      Sub()
+                                          ' as the row's click (LoopButtonClick) does
+                                          SetCurrentScreen()
+                                          GetType(Formcolor).GetMethod("AddLoop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Application.OpenForms.OfType(Of Formcolor)().First(), Nothing)
+                                      End Sub))
+        Assert.Null(P.Failed)
+        Assert.True(CBool(P.Main.Invoke(Function() P.Main.Enabled AndAlso Not Application.OpenForms.OfType(Of frmProgress)().Any(Function(x) x.Visible))), "the main window stays disabled or a progress window stays up")
+        Return slot
+    End Function
+
+    ''' <summary>Opens the dialog on a loop, as the Pumps screen's Settings does, and clicks Remove (Yes).</summary>
+    Private Sub RemoveLoop(ByVal Slot As Integer)
+        P.Main.Invoke(Sub() Answering(Sub(f) Find(Of Button)(f, "cmdRemove").PerformClick(),
+                                      Sub()
+                                          SetCurrentScreen()
+                                          Dim dlg As New frmAddLoop With {.Visible = False, .Unit = 0, .LoopNum = Slot}
+                                          dlg.ShowDialog()
+                                      End Sub))
+        Assert.False(Loops()(0, Slot).Active)
+        Assert.True(CBool(P.Main.Invoke(Function() P.Main.Enabled)), "the main window stays disabled after Remove")
+    End Sub
+
+    Private Function ControlFile() As String
+        Return File.ReadAllText(P.Drives.Real("D:\Active\CONTROL0.CFG"))
+    End Function
+
+    <Fact>
+    Public Sub AnAnalogLoopWithInputAndOutput2IsAddedSavedAndRemoved()
+        Dim slot As Integer = AddLoop(Sub(f)
+                                          Find(Of RadioButton)(f, "optAnalog").Checked = True
+                                          Find(Of ListBox)(f, "lstInp").SelectedIndex = 2
+                                          Find(Of ListBox)(f, "lstOut").SelectedIndex = 2
+                                      End Sub)
+        Dim lp As clsB310Loop = Loops()(0, slot)
+        Assert.True(lp.Active)
+        Assert.Equal(clsB310Loop.LpType.LT_ANALOG, lp.LoopType)
+        Assert.Equal(clsB310Loop.InType.IsUserAnalog, lp.InputType)
+        Assert.Equal(1, lp.InputDevice)
+        Assert.Equal(clsB310Loop.OutType.VS05, lp.OutputTypeA)
+        Assert.Equal(1, lp.OutputADevice)
+        Assert.Contains("Loopname=New" & slot & vbCrLf, ControlFile())
+        RemoveLoop(slot)
+    End Sub
+
+    <Fact>
+    Public Sub ASerialInputLoopReadsItsProbeAndIsReadBackAtStart()
+        Dim slot As Integer = AddLoop(Sub(f)
+                                          Find(Of RadioButton)(f, "optRS232In").Checked = True
+                                          Dim drivers As ListBox = Find(Of ListBox)(f, "lstInp")
+                                          drivers.SelectedIndex = drivers.Items.IndexOf("ASCII Probe")
+                                          Find(Of ListBox)(f, "lstOut").SelectedItem = "PV"
+                                          Find(Of ComboBox)(f, "cmbPort").SelectedItem = "Port 1"
+                                      End Sub)
+        Dim lp As clsB310Loop = Loops()(0, slot)
+        Assert.Equal(clsB310Loop.LpType.LT_SERIAL, lp.LoopType)
+        Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 7.25) < 0.1, 20), "PV " & lp.CurrValue)
+        Assert.False(lp.SerialDriverStatus)
+
+        ' The start's read of the unit file (SendFileDBtoDLL) makes it a serial loop on its probe again.
+        lp.LoopType = clsB310Loop.LpType.LT_NONE
+        lp.SerialConfigFile = ""
+        Dim module1 As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1")
+        P.Main.Invoke(Sub() module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, New Object() {0, slot}))
+        Assert.Equal(clsB310Loop.LpType.LT_SERIAL, lp.LoopType)
+        Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 7.25) < 0.1, 20), "PV after the read " & lp.CurrValue)
+        RemoveLoop(slot)
+    End Sub
+
+End Class
