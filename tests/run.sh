@@ -2,9 +2,16 @@
 # Runs the tests (README) under the stand-ins (stubs/env.sh) and Xvfb; build first (dotnet build DORVONIA.slnx).
 # The setup screen's tests open DORVONIA's main window as the start tests do, and a main window ends its process
 # when it goes (frmMain's Closing calls End), so they run in a test process of their own.
+# The number pad and keyboard tests (EntryDialogTests) open one likewise, in a process of their own.
+# The SCADA link tests (ScadaLinkTests) set up the library's one SCADA port from a fresh start.
+# The loop kind tests (LoopKindTests) open the main window too, in a process of their own.
+# The add-loop tests (AddLoopTests) open the main window too, in a process of their own.
 set -e
 cd "$(dirname "$0")/.."
 . stubs/env.sh
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName!~SetupScreenTests&FullyQualifiedName!~AddLoopTests"
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~SetupScreenTests"
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~AddLoopTests"
+own="SetupScreenTests EntryDialogTests ScadaLinkTests LoopKindTests AddLoopTests"
+rest=$(for c in $own; do printf '&FullyQualifiedName!~%s' "$c"; done)
+xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "${rest#&}"
+for c in $own; do
+    xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~$c"
+done

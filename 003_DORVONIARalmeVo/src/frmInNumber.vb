@@ -13,7 +13,7 @@ Public Class frmInNumber
     Private clrOKBack, clrOKFore As Object
     Private clrCancelBack, clrCancelFore As Object
     Private clrClearBack, clrClearFore As Object
-    Private sNum() As String
+    Private sNum(15) As String
     Private sFont As System.Drawing.Font
     Private m_Location As Point
     Private m_Control As System.Windows.Forms.Control
@@ -30,9 +30,9 @@ Public Class frmInNumber
     Private m_bIsPump As Boolean
 
     Private m_sLpName As String         'holds the loop name from the calling proceedure.
-    Private m_ICascade As Integer       'Index of the cascade Controller assigned priorly
-    Private m_HighLim As Double         'High limit that can be input for display on User Interface.
-    Private m_LowLim As Double          'Low limit ...
+    Private m_ICascade As Integer = -1  'Index of the cascade Controller assigned priorly
+    Private m_HighLim As Double = -1    'High limit that can be input for display on User Interface.
+    Private m_LowLim As Double = -1     'Low limit ...
     Private m_CascMin As Double         'Cascade outpu range minimum.  NOT SCALED!
     Private m_CascMax As Double         'Cascade outpu range maximum.  NOT SCALED!
 
@@ -207,6 +207,8 @@ Public Class frmInNumber
             iIndex = 0
 
             iCounter = 0
+            m_Location.X = 25
+            m_Location.Y = 140
 
             ' Builds 4 rows of 3 buttons from sNum(0..11): 7 8 9 / 4 5 6 / 1 2 3 / +/- 0 . The
             ' pitch is 94 px across and 64 px down.
@@ -354,15 +356,15 @@ Public Class frmInNumber
                             ChangeCascMinSet(m_Unit, m_Loop, Val(lblVal.Text))
 
                         Case 31
-                            ' New cascade minimum: offset is set to the minimum and gain to one
-                            ' hundredth of the span. Example: min 10, max 60 gives offset 10 and
-                            ' gain 0.5. The maximum comes from m_CascMax, so SetCascOut must be
-                            ' called first or a maximum of 0 is used.
+                            ' New cascade minimum: offset is set to the minimum and gain scales
+                            ' the span to 0-100, as the cascade screen's save does. Example: min 10,
+                            ' max 60 gives offset 10 and gain 2. The maximum comes from m_CascMax,
+                            ' so SetCascOut must be called first or a maximum of 0 is used.
                             dNewCascMin = CDbl(lblVal.Text)
                             dNewCascMax = m_CascMax
 
                             dCascOffset = dNewCascMin
-                            dCascGain = (dNewCascMax - dNewCascMin) / 100.0
+                            dCascGain = 100.0 / (dNewCascMax - dNewCascMin)
 
                             ' Offset and gain are sent as two separate calls, offset first, for
                             ' both cascade cases.
@@ -380,7 +382,7 @@ Public Class frmInNumber
                             dNewCascMax = CDbl(lblVal.Text)
 
                             dCascOffset = dNewCascMin
-                            dCascGain = (dNewCascMax - dNewCascMin) / 100.0
+                            dCascGain = 100.0 / (dNewCascMax - dNewCascMin)
 
                             ChangeCascOffset(m_Unit, m_Loop, dCascOffset)
                             ChangeCascGain(m_Unit, m_Loop, dCascGain)
