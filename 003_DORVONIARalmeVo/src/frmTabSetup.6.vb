@@ -336,9 +336,10 @@ Partial Public Class frmTabSetup
         ' loop back.
         For i = 0 To 31
             ' VB's And binds tighter than Or, so a loop is kept when it is an auto feed pump not
-            ' named "ExhstHtr", or any set-point pump, analyte or percent-O2 loop. All other loop
-            ' types are dropped from UserLoops.
-            If goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.LT_ANALOG And goLoops(miUnitNumber, i).LpName <> "ExhstHtr" _
+            ' named "ExhstHtr" or "Volume" (analog loops that BuildCfgInfo builds itself), or any
+            ' set-point pump, analyte or percent-O2 loop. All other loop types are dropped from
+            ' UserLoops.
+            If goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.LT_ANALOG And goLoops(miUnitNumber, i).LpName <> "ExhstHtr" And goLoops(miUnitNumber, i).LpName <> "Volume" _
                     Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.VarSpdLo _
                     Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.LT_SERIAL _
                     Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.ChtLp Then
