@@ -109,6 +109,11 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
+    ''' Each unit's default control file, as FillUnitIni picks it for the type the unit reports.
+    ''' </summary>
+    Public gsUnitDefFile(3) As String
+
+    ''' <summary>
     ''' Loads the settings of unit i into UnitIni(i): picks the default control file for the
     ''' detected unit type, creates CONTROLi.CFG from it or validates the existing one, brings the
     ''' calibration backups in step, then parses the [CONTROLLER] section. Non-numeric values fall
@@ -157,6 +162,7 @@ Partial Module Module1
                 MsgBox("Controller Object Not Found", vbExclamation)
                 gsDefFile = "C:\DORVONIA\Locked\BF310CONTROL.DEF"
             End If
+            gsUnitDefFile(i) = gsDefFile
 
 
             ' Example: unit 2 uses CONTROL2.CFG and CalibrationBackup2.dat, both in D:\Active\.

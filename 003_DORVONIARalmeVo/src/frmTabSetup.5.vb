@@ -406,7 +406,7 @@ Partial Public Class frmTabSetup
         Try
             Dim SourceFile As String
 
-            SourceFile = gsDefFile
+            SourceFile = gsUnitDefFile(miUnitNumber)
             lblRecipeFile.Text = ""
             lstRecipes.SelectedIndex = -1
             UnitIni(miUnitNumber).RecipeFile = "None"
@@ -483,7 +483,7 @@ Partial Public Class frmTabSetup
 
         Ans = MsgBox("Are you sure you want to write the current configuration to the Controller Factory Default file?", 4 + 256, "Set Factory Default")
         If Ans = vbNo Then Exit Sub
-        SourceFile = gsDefFile
+        SourceFile = gsUnitDefFile(miUnitNumber)
         DestinationFile = "D:\Active\CONTROL" & miUnitNumber & ".CFG"
         If Dir(SourceFile) <> "" Then
             DeleteFile(SourceFile)

@@ -442,7 +442,7 @@ Partial Public Class frmTabSetup
 
     ''' <summary>
     ''' Fills the four unit module lists (row 0 is the header the DrawItem handlers paint) with
-    ''' "name|status|good|errors|" for modules 0 to 7 of each controller, and shows whether the
+    ''' "name|status|good|errors|" for the modules 0 to 7 each controller has named, and shows whether the
     ''' SCADA link of this unit is active.
     ''' </summary>
     Private Sub RefreshController()
@@ -459,7 +459,7 @@ Partial Public Class frmTabSetup
             If bHasHdw AndAlso Not objController(iUnit) Is Nothing Then
                 For iMod = 0 To 7
                     oMod = objController(iUnit).HdwModules(iMod)
-                    If Not oMod Is Nothing Then
+                    If Not oMod Is Nothing AndAlso oMod.ModuleName <> "" Then
                         If oMod.Active Then sStatus = "OK" Else sStatus = "Missing"
                         lists(iUnit).Items.Add(oMod.ModuleName & "|" & sStatus & "|" & CStr(oMod.GoodCount) & "|" & CStr(oMod.ErrorCount) & "|")
                     End If
@@ -548,12 +548,14 @@ Partial Public Class frmTabSetup
     End Sub
 
     ''' <summary>
-    ''' Loads a configuration file (the factory default one) into this unit and, with hardware,
-    ''' sends every loop of it to the controller, as the file screen's load does.
+    ''' Loads a configuration file (the unit's factory default one) into this unit as the start
+    ''' does: copies it over the unit's D:\Active\CONTROLn.CFG, reads that (FillUnitIni) and, with
+    ''' hardware, sends the unit settings and every loop of it to the controller.
     ''' </summary>
     Private Sub LoadFile(ByVal sFile As String)
         Dim i As Integer
         Dim frmWaiter As New frmProgress
+        Dim sCfg As String = "D:\Active\CONTROL" & CStr(miUnitNumber) & ".CFG"
 
         frmWaiter.Text = RM.Rs("LD")
         frmWaiter.pbProgress.Minimum = 0
@@ -562,8 +564,11 @@ Partial Public Class frmTabSetup
         frmWaiter.Refresh()
         bNewCfgUnit = miUnitNumber
         Try
-            LoadConfigFile(sFile, miUnitNumber, frmWaiter.pbProgress)
+            FileCopy(sFile, sCfg)
+            FlushFileToDisk(sCfg)
+            FillUnitIni(miUnitNumber)
             If bHasHdw Then
+                SendUnitIniToDLL(miUnitNumber)
                 For i = 0 To 31
                     goLoops(miUnitNumber, i) = objController(miUnitNumber).Loops(i)
                     SendFileDBtoDLL(miUnitNumber, i)
