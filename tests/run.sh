@@ -5,5 +5,6 @@
 set -e
 cd "$(dirname "$0")/.."
 . stubs/env.sh
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName!~SetupScreenTests"
+xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName!~SetupScreenTests&FullyQualifiedName!~FactoryDefaultsTests"
 xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~SetupScreenTests"
+xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~FactoryDefaultsTests"

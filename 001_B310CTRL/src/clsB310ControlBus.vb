@@ -12,6 +12,9 @@ Imports System.Threading
 ''' Each unit has 16640 holding registers; Singles take two, high word first.
 '''   0 UnitType (0 BF310, 1 BF415, 2 BF510, 3 CGBLU), 1 number of loops, 2 firmware version * 100
 '''     (these three are the unit's own); 16..22 unit settings (clsB310Controller).
+'''   Module table at 128 + M * 8 for the board modules M 0..15 (the unit's own): +0 1 while the
+'''     module answers the unit, else 0; +1..+7 its name, ASCII, two characters a register, high
+'''     byte first, padded with 0 (no name: no module at M).
 '''   Loop L block at 256 + L * 64: +0 CurrValue (unit's), +2 SetPoint, +4 OutPercent (unit's; the
 '''     bus writes it in manual mode), +6 ControlMode, +7 LoopType, +8..+47 tuning, limits and
 '''     calibration Singles, +48..+63 device assignments, types, action, cascade, flags, PWM,
@@ -19,7 +22,8 @@ Imports System.Threading
 '''   Module M block at 4352 + M * 128: per device D (0..31) at +D * 4 override flag, period, on-time (ms).
 ''' Each pass the thread probes absent units (at start and when ScanFlag is set), sends the queued
 ''' writes, reads registers 0..7 of every loop of each unit found, and every ControlThreadRate ms
-''' runs each controller's ControlPass.
+''' reads each found unit's module table (clsB310HdwModule counts the reads) and runs each
+''' controller's ControlPass.
 ''' </summary>
 Public Class clsB310ControlBus
     Implements IDisposable
@@ -29,6 +33,9 @@ Public Class clsB310ControlBus
     Friend Const MODULE_BASE As Integer = 4352
     Friend Const MODULE_SIZE As Integer = 128
     Private Const POLL_REGS As Integer = 8
+    Private Const MODULE_TABLE As Integer = 128
+    Private Const MODULE_TABLE_SIZE As Integer = 8
+    Private Const NUM_BOARD_MODULES As Integer = 16
 
     Private Class PendingWrite
         Public Unit As Integer
@@ -169,6 +176,9 @@ Public Class clsB310ControlBus
                 If swControl.ElapsedMilliseconds >= lNextPass Then
                     lNextPass = swControl.ElapsedMilliseconds + ControlThreadRate
                     For u = 0 To 3
+                        If maCtrlrs(u).UnitType <> -1 Then PollModules(u)
+                    Next
+                    For u = 0 To 3
                         maCtrlrs(u).ControlPass(Math.Max(1, ControlThreadRate \ 1000))
                     Next
                 End If
@@ -197,6 +207,21 @@ Public Class clsB310ControlBus
             With oCtrlr.Loops(l)
                 If .HasUnsentSettings Then QueueWrite(Unit, LOOP_BASE + l * LOOP_SIZE + 2, .GetSettingsBlock(), Nothing)
             End With
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Reads the unit's module table, eight modules a request, and hands each module its entry
+    ''' (Nothing when the unit did not answer).
+    ''' </summary>
+    Private Sub PollModules(ByVal Unit As Integer)
+        Dim regs() As Integer
+        Dim m As Integer
+        For iFirst As Integer = 0 To NUM_BOARD_MODULES - 1 Step 8
+            regs = ReadRegisters(Unit, MODULE_TABLE + iFirst * MODULE_TABLE_SIZE, 8 * MODULE_TABLE_SIZE)
+            For m = iFirst To iFirst + 7
+                maCtrlrs(Unit).HdwModules(m).UpdateFromPoll(regs, (m - iFirst) * MODULE_TABLE_SIZE)
+            Next
         Next
     End Sub
 

@@ -102,6 +102,27 @@ Public Class clsB310HdwModule
         End Set
     End Property
 
+    ''' <summary>
+    ''' Takes the unit's entry for this module from the bus poll (its 8 registers from Index of Regs,
+    ''' see clsB310ControlBus; Regs is Nothing when the unit did not answer): the name, and Active
+    ''' while the module answers the unit. For a named module each poll counts as good when it
+    ''' answers, else as an error.
+    ''' </summary>
+    Friend Sub UpdateFromPoll(ByVal Regs() As Integer, ByVal Index As Integer)
+        Dim sName As String = ""
+        Dim i As Integer
+        If Regs IsNot Nothing Then
+            For i = Index + 1 To Index + 7
+                sName &= Chr(Regs(i) \ 256) & Chr(Regs(i) And 255)
+            Next
+            sName = sName.Replace(Chr(0), "")
+            If sName <> "" Then ModuleName = sName
+        End If
+        Active = Regs IsNot Nothing AndAlso Regs(Index) = 1 AndAlso ModuleName <> ""
+        If ModuleName = "" Then Exit Sub
+        If Active Then GoodCount += 1 Else ErrorCount += 1
+    End Sub
+
     Public Function GetInputDevices() As InpDev()
         Return CType(maInpDevs.Clone(), InpDev())
     End Function

@@ -4,6 +4,9 @@
 '   Loop L block at 256 + L*64: +0/+1 CurrValue (Single, unit), +2/+3 SetPoint (Single),
 '   +4/+5 OutPercent (Single), +6 ControlMode (0 Off, 1 Auto, 2 Manual, other = running),
 '   +7 LoopType, +8..+63 other settings, stored only.
+'   Module table at 128 + M*8 (M 0..15) - owned by the unit: +0 1 = module answers, +1..+7 name
+'   (ASCII, two characters a register, high byte first). Every unit has the boards its loops use:
+'   0 outputs, 1 pH/DO inputs, 2 probe inputs, 3 gas solenoids, 4 analog outputs (MODULE_NAMES).
 '   Hardware module M block at 4352 + M*128: stored only.
 ' Every register written is stored and read back, except the unit-owned ones. Each 100 ms every loop
 ' moves: running -> CurrValue 10% toward SetPoint (plus jitter), OutPercent = 50 + 5*(SP-PV) in 0..100;
@@ -24,6 +27,9 @@ Friend Class ControllerSim
     Const LP_CONTMODE As Integer = 6
     Const MODE_OFF As Integer = 0
     Const MODE_MANUAL As Integer = 2
+    Const MODULE_TABLE As Integer = 128
+    Const MODULE_TABLE_END As Integer = 255
+    ReadOnly MODULE_NAMES() As String = {"Outputs", "pH/DO In", "Probes", "Gas Sol.", "Analog Out"}
 
     Private mRegs()() As UShort                 'Holding registers per unit
     Private mNumUnits As Integer
@@ -39,6 +45,13 @@ Friend Class ControllerSim
             mRegs(iUnit)(0) = CUShort(UnitType)
             mRegs(iUnit)(1) = NUM_LOOPS
             mRegs(iUnit)(2) = 100
+            For iMod As Integer = 0 To MODULE_NAMES.Length - 1
+                mRegs(iUnit)(MODULE_TABLE + iMod * 8) = 1
+                Dim sName As String = MODULE_NAMES(iMod).PadRight(14, Chr(0))
+                For iReg As Integer = 0 To 6
+                    mRegs(iUnit)(MODULE_TABLE + iMod * 8 + 1 + iReg) = CUShort(Asc(sName(iReg * 2)) * 256 + Asc(sName(iReg * 2 + 1)))
+                Next
+            Next
             For iLoop As Integer = 0 To NUM_LOOPS - 1
                 SetLoopSingle(iUnit, iLoop, LP_CURRVALUE, StartValue(iLoop))
                 SetLoopSingle(iUnit, iLoop, LP_SETPOINT, StartValue(iLoop))
@@ -67,6 +80,7 @@ Friend Class ControllerSim
 
     Protected Overrides Sub WriteRegister(ByVal SlaveAddr As Integer, ByVal RegAddr As Integer, ByVal Value As UShort)
         If RegAddr <= 2 Then Exit Sub                                   'Unit information
+        If RegAddr >= MODULE_TABLE And RegAddr <= MODULE_TABLE_END Then Exit Sub  'Module table
         If RegAddr >= LOOP_BASE And RegAddr < LOOP_BASE + NUM_LOOPS * LOOP_SIZE Then
             If (RegAddr - LOOP_BASE) Mod LOOP_SIZE <= LP_CURRVALUE + 1 Then Exit Sub  'Measured by the unit
         End If
