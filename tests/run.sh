@@ -4,10 +4,12 @@
 # when it goes (frmMain's Closing calls End), so they run in a test process of their own.
 # The number pad and keyboard tests (EntryDialogTests) open one likewise, in a process of their own.
 # The SCADA link tests (ScadaLinkTests) set up the library's one SCADA port from a fresh start.
+# The loop kind tests (LoopKindTests) open the main window too, in a process of their own.
+# The gauge tests (GaugeTests) likewise.
 set -e
 cd "$(dirname "$0")/.."
 . stubs/env.sh
-own="SetupScreenTests EntryDialogTests ScadaLinkTests GaugeTests"
+own="SetupScreenTests EntryDialogTests ScadaLinkTests LoopKindTests GaugeTests"
 rest=$(for c in $own; do printf '&FullyQualifiedName!~%s' "$c"; done)
 xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "${rest#&}"
 for c in $own; do
