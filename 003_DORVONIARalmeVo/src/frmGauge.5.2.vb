@@ -227,7 +227,7 @@ Partial Public Class frmGauge
 
             ' Use % as the unit in manual output mode unless this is a timed loop,
             ' else use the loop's own units
-            If ((ctlmd = clsB310Loop.ContMode.CM_MANUAL) And Not (LpType = clsB310Loop.LpType.LT_VSPUMP)) Then
+            If ((ctlmd = clsB310Loop.ContMode.CM_MANUAL) And Not (LpType = clsB310Loop.LpType.MANUAL_LOOP)) Then
                 unitlbl = "%"
             Else
                 unitlbl = lblUnits.Text
@@ -248,7 +248,7 @@ Partial Public Class frmGauge
             txtlabel = RM.Rs("SP") & " " & unitlbl
             setptfrm.SetExistingValue(txtlabel, txtSetpoint.Text)
             setptfrm.SetChangeItem(0)
-            If (ctlmd = clsB310Loop.ContMode.CM_MANUAL) And Not (LpType = clsB310Loop.LpType.LT_VSPUMP) Then
+            If (ctlmd = clsB310Loop.ContMode.CM_MANUAL) And Not (LpType = clsB310Loop.LpType.MANUAL_LOOP) Then
                 setptfrm.SetLimits(CDbl(lblOutLowLim.Text), CDbl(lblOutHighLim.Text))
             Else
                 setptfrm.SetLimits(CLimit, HLimit)
