@@ -474,9 +474,9 @@ Partial Public Class frmAddLoop
             If IsNumeric(OutA) Then
                 ' Turns the number in the output label back into a device index. The setup
                 ' routines never list index 3, and they label indexes 4 and up with their own
-                ' number, so results above 3 move up one. Label 2 gives 1, and label 6 gives 6.
+                ' number, so results from 3 up move up one. Label 2 gives 1, and label 4 gives 4.
                 J = CInt(OutA) - 1
-                If J > 3 Then J += 1
+                If J >= 3 Then J += 1
                 ChangeLoopOutputType(m_Unit, m_Loop, 0, clsB310Loop.OutType.VS05, False)
                 frmProg.pbProgress.Value += 1
                 frmProg.Refresh()
@@ -520,7 +520,7 @@ Partial Public Class frmAddLoop
             End If
             If IsNumeric(InA) Then
                 J = CInt(InA) - 1
-                If J > 3 Then J += 1
+                If J >= 3 Then J += 1
                 ChangeLoopInputType(m_Unit, m_Loop, clsB310Loop.InType.IsUserAnalog, False)
                 frmProg.pbProgress.Value += 1
                 frmProg.Refresh()
@@ -652,7 +652,7 @@ Partial Public Class frmAddLoop
             frmProg.pbProgress.Value += 1
             frmProg.Refresh()
             J = CInt(OutA) - 1
-            If J > 3 Then J += 1
+            If J >= 3 Then J += 1
             ' Same as in the analog branch: serial assignments are cleared before the type
             ' changes.
             If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_SERIAL Then
@@ -793,7 +793,7 @@ Partial Public Class frmAddLoop
 			frmProg.Refresh()
 
 			J = CInt(OutA) - 1
-			If J > 3 Then J += 1
+			If J >= 3 Then J += 1
 
 			If goLoops(m_Unit, m_Loop).LoopType = clsB310Loop.LpType.LT_SERIAL Then
 

@@ -164,11 +164,11 @@ Public Class AddLoopTests
     End Function
 
     <Fact>
-    Public Sub AnAnalogLoopWithInputAndOutput2IsAddedSavedAndRemoved()
+    Public Sub AnAnalogLoopOnInput2AndOutput4IsAddedSavedAndRemoved()
         Dim slot As Integer = AddLoop(Sub(f)
                                           Find(Of RadioButton)(f, "optAnalog").Checked = True
-                                          Find(Of ListBox)(f, "lstInp").SelectedIndex = 2
-                                          Find(Of ListBox)(f, "lstOut").SelectedIndex = 2
+                                          Find(Of ListBox)(f, "lstInp").SelectedItem = "Input Ch 2"
+                                          Find(Of ListBox)(f, "lstOut").SelectedItem = "Output Ch 4"
                                       End Sub)
         Dim lp As clsB310Loop = Loops()(0, slot)
         Assert.True(lp.Active)
@@ -176,7 +176,7 @@ Public Class AddLoopTests
         Assert.Equal(clsB310Loop.InType.IsUserAnalog, lp.InputType)
         Assert.Equal(1, lp.InputDevice)
         Assert.Equal(clsB310Loop.OutType.VS05, lp.OutputTypeA)
-        Assert.Equal(1, lp.OutputADevice)
+        Assert.Equal(4, lp.OutputADevice) ' the lists leave out device 3
         Assert.Contains("Loopname=New" & slot & vbCrLf, ControlFile())
         RemoveLoop(slot)
     End Sub
