@@ -91,6 +91,8 @@ Public Class clsB310Loop
         MANUAL_LOOP = 47
         EXT_OUTPUT_LOOP = 48
         OHHAL_LOOP = 49
+        PIDBatch = 50
+        Intergrator = 51
     End Enum
 
     ''' <summary>

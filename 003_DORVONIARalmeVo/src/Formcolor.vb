@@ -391,9 +391,9 @@ Partial Public Class Formcolor
                    goLoops(iunit, n).LoopType = -1 Then
                 Else
                     '  filter out the user selected loops
-                    If UnitIni(iunit).ControlMode = "Fermentation" And goLoops(iunit, n).LoopType = clsB310Loop.LpType.LT_GAS And goLoops(iunit, n).OutputADevice = 1 Then
+                    If UnitIni(iunit).ControlMode = "Fermentation" And goLoops(iunit, n).LoopType = clsB310Loop.LpType.PIDBatch And goLoops(iunit, n).OutputADevice = 1 Then
                         ' do nothing
-                    ElseIf goLoops(iunit, n).LoopType = clsB310Loop.LpType.LT_ANALOG And Not (goLoops(iunit, n).OutputADevice = 4) Then
+                    ElseIf goLoops(iunit, n).LoopType = clsB310Loop.LpType.Intergrator And Not (goLoops(iunit, n).OutputADevice = 4) Then
                         ' do nothing
                     Else
                         ' Example: if only raw loops 0, 3 and 5 pass the filters, they land in
