@@ -688,8 +688,8 @@ Partial Module Module1
         Dim sect(), sFilename, sSearch, sEndSearch As String
         Try
 
-            ' Only loops up to 15 are loaded.
-            If iLoop > 15 Then Exit Sub
+            ' Loop slots 0 to 31 are loaded, as the callers send all 32.
+            If iLoop > 31 Then Exit Sub
 
             ib = 0              'Device. ex. Thermocouple A
             ic = 0              'Module. ex. 4-20 mA Input.

@@ -178,6 +178,21 @@ Public Class AddLoopTests
         Assert.Equal(clsB310Loop.OutType.VS05, lp.OutputTypeA)
         Assert.Equal(4, lp.OutputADevice) ' the lists leave out device 3
         Assert.Contains("Loopname=New" & slot & vbCrLf, ControlFile())
+
+        ' A second loop takes the next slot, past the BF510's sixteen; the start's read of the unit file (run for all
+        ' 32 slots) loads it back.
+        Dim slot2 As Integer = AddLoop(Sub(f)
+                                           Find(Of RadioButton)(f, "optAnalog").Checked = True
+                                           Find(Of ListBox)(f, "lstInp").SelectedItem = "Input Ch 3"
+                                           Find(Of ListBox)(f, "lstOut").SelectedItem = "Output Ch 5"
+                                       End Sub)
+        Assert.True(slot2 > 15, "slot " & slot2)
+        Dim lp2 As clsB310Loop = Loops()(0, slot2)
+        lp2.LoopType = clsB310Loop.LpType.LT_NONE
+        Dim module1 As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1")
+        P.Main.Invoke(Sub() module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, New Object() {0, slot2}))
+        Assert.Equal(clsB310Loop.LpType.LT_ANALOG, lp2.LoopType)
+        RemoveLoop(slot2)
         RemoveLoop(slot)
     End Sub
 
