@@ -279,6 +279,23 @@ Partial Module Module1
 	Public Function RegCloseKey(ByVal hKey As Integer) As Integer
 	End Function
 	
+    ''' <summary>
+    ''' Makes RM, the screen texts, in the language of the main settings (MainIni.Language).
+    ''' </summary>
+    Public Sub MakeResMgr()
+        RM = New clsResMgr
+        Select Case MainIni.Language
+            Case "English"
+                RM.Language = clsResMgr.Lang.English
+            Case "German"
+                RM.Language = clsResMgr.Lang.German
+            Case "French"
+                RM.Language = clsResMgr.Lang.French
+            Case "Spanish"
+                RM.Language = clsResMgr.Lang.Spanish
+        End Select
+    End Sub
+
     '=====================================================================================================================
     'Change in Screen Resolution Messege Counter
     Private MsgFlag As Boolean = False

@@ -104,17 +104,7 @@ Public Class frmMain
                 SynopticOn(iUnit) = False
             Next iUnit
 
-            RM = New clsResMgr
-            Select Case MainIni.Language
-                Case "English"
-                    RM.Language = clsResMgr.Lang.English
-                Case "German"
-                    RM.Language = clsResMgr.Lang.German
-                Case "French"
-                    RM.Language = clsResMgr.Lang.French
-                Case "Spanish"
-                    RM.Language = clsResMgr.Lang.Spanish
-            End Select
+            MakeResMgr()
 
             bRunning = False
             ' If another instance is already running, this one closes itself and skips all further

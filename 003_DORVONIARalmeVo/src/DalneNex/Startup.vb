@@ -240,19 +240,9 @@ Module Startup
         End Try
 
         ' frmCalWait shows its texts through RM, which frmMain makes only after this: made here in the
-        ' language of the main settings (English for a language with no texts of its own).
+        ' language of the main settings, as frmMain makes it.
         FillMainIni()
-        RM = New clsResMgr
-        Select Case MainIni.Language
-            Case "German"
-                RM.Language = clsResMgr.Lang.German
-            Case "French"
-                RM.Language = clsResMgr.Lang.French
-            Case "Spanish"
-                RM.Language = clsResMgr.Lang.Spanish
-            Case Else
-                RM.Language = clsResMgr.Lang.English
-        End Select
+        MakeResMgr()
 
         Dim TSDone As Boolean = False
         Dim CalWait As frmCalWait
