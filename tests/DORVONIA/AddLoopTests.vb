@@ -1,76 +1,18 @@
 Imports System.Reflection
 Imports System.Runtime.CompilerServices
-Imports System.Threading
 Imports System.Windows.Forms
 Imports B310CTRL
 Imports DORVONIA.RalmeVo
 
 ''' <summary>
 ''' Adding and removing loops as the program does it: the main window started against the B310 stand-in on the
-''' seeded drives, with the ASCII probe stand-in on EdgePort port COM24; the Summary's empty row opens the add-loop
-''' dialog (Formcolor.AddLoop), whose lists are set and whose buttons are clicked from a timer on the UI thread.
+''' seeded drives (SetupScreenTests.Program), the serial test with the ASCII probe stand-in on EdgePort port COM24;
+''' the Summary's empty row opens the add-loop dialog (Formcolor.AddLoop), whose lists are set and whose buttons are
+''' clicked from a timer on the UI thread.
 ''' </summary>
 <Collection("B310 stand-in")>
 Public Class AddLoopTests
-    Implements IClassFixture(Of AddLoopTests.Program)
-
-    Public Class Program
-        Implements IDisposable
-        Public ReadOnly Drives As New WinDrives()
-        Public ReadOnly Bench As B310Bench
-        Public Main As frmMain
-        Public Failed As Exception
-        Private ReadOnly mProcs As New List(Of Process)
-
-        Public Sub New()
-            Run("sh", """" & Repo("stubs", "seed-drives.sh") & """ """ & Drives.Root & """").WaitForExit()
-            Bench = New B310Bench(1, 2)
-            Run("socat", "pty,raw,echo=0,link=" & Path.Combine(Bench.Folder, "COM24") & " pty,raw,echo=0,link=" & Path.Combine(Bench.Folder, "SIM24"))
-            Assert.True(B310Bench.WaitFor(Function() File.Exists(Path.Combine(Bench.Folder, "SIM24")), 10))
-            Run("sh", "-c ""exec mono '" & Directory.GetFiles(Repo("stubs", "B310Sim"), "B310Sim.exe", SearchOption.AllDirectories)(0) & "' probe " & Path.Combine(Bench.Folder, "SIM24") & " ascii value=7.25 >/dev/null""")
-            Dim ready As New ManualResetEvent(False)
-            Dim ui As New Thread(Sub()
-                                     Environment.CurrentDirectory = Bench.Folder
-                                     AddHandler Application.ThreadException, Sub(o, e) Failed = e.Exception
-                                     Try
-                                         ' A first start tells of the settings it makes from the defaults (OK).
-                                         Answering(Nothing, Sub()
-                                                                Main = New frmMain()
-                                                                Main.Show()
-                                                            End Sub)
-                                     Catch ex As Exception
-                                         Failed = ex
-                                     End Try
-                                     ready.Set()
-                                     Application.Run()
-                                 End Sub)
-            ui.SetApartmentState(ApartmentState.STA)
-            ui.IsBackground = True
-            ui.Start()
-            Assert.True(ready.WaitOne(120000), "the main window did not start")
-            Assert.Null(Failed)
-        End Sub
-
-        Private Function Run(ByVal Exe As String, ByVal Args As String) As Process
-            Dim p As Process = Process.Start(New ProcessStartInfo(Exe, Args) With {.UseShellExecute = False})
-            mProcs.Add(p)
-            Return p
-        End Function
-
-        Private Shared Function Repo(ByVal A As String, ByVal B As String, <CallerFilePath> Optional ByVal Here As String = "") As String
-            Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Here), "..", "..", A, B))
-        End Function
-
-        ''' <summary>The main window stays open: its Closing ends the process.</summary>
-        Public Sub Dispose() Implements IDisposable.Dispose
-            CType(Globals("objControlBus"), clsB310ControlBus)?.Dispose()
-            For Each p As Process In mProcs
-                If Not p.HasExited Then p.Kill()
-            Next
-            Bench.Dispose()
-            Drives.Dispose()
-        End Sub
-    End Class
+    Implements IClassFixture(Of SetupScreenTests.Program)
 
     Private Shared Function Globals(ByVal Name As String) As Object
         Return GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField(Name).GetValue(Nothing)
@@ -114,13 +56,9 @@ Public Class AddLoopTests
         Return b IsNot Nothing
     End Function
 
-    Private Shared Function Find(Of T As Control)(ByVal f As Form, ByVal Name As String) As T
-        Return CType(f.Controls.Find(Name, True).First(), T)
-    End Function
+    Private ReadOnly P As SetupScreenTests.Program
 
-    Private ReadOnly P As Program
-
-    Public Sub New(ByVal Fixture As Program)
+    Public Sub New(ByVal Fixture As SetupScreenTests.Program)
         P = Fixture
     End Sub
 
@@ -196,28 +134,45 @@ Public Class AddLoopTests
         RemoveLoop(slot)
     End Sub
 
+    ''' <summary>Starts the ASCII probe stand-in (reading 7.25) on COM24 in the program's folder.</summary>
+    Private Function StartProbe(<CallerFilePath> Optional ByVal Here As String = "") As List(Of Process)
+        Dim com As String = Path.Combine(P.Bench.Folder, "COM24"), sim As String = Path.Combine(P.Bench.Folder, "SIM24")
+        Dim procs As New List(Of Process) From {Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & com & " pty,raw,echo=0,link=" & sim) With {.UseShellExecute = False})}
+        Assert.True(B310Bench.WaitFor(Function() File.Exists(sim), 10))
+        Dim exe As String = Directory.GetFiles(Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Here), "..", "..", "stubs", "B310Sim")), "B310Sim.exe", SearchOption.AllDirectories)(0)
+        procs.Add(Process.Start(New ProcessStartInfo("sh", "-c ""exec mono '" & exe & "' probe " & sim & " ascii value=7.25 >/dev/null""") With {.UseShellExecute = False}))
+        Return procs
+    End Function
+
     <Fact>
     Public Sub ASerialInputLoopReadsItsProbeAndIsReadBackAtStart()
-        Dim slot As Integer = AddLoop(Sub(f)
-                                          Find(Of RadioButton)(f, "optRS232In").Checked = True
-                                          Dim drivers As ListBox = Find(Of ListBox)(f, "lstInp")
-                                          drivers.SelectedIndex = drivers.Items.IndexOf("ASCII Probe")
-                                          Find(Of ListBox)(f, "lstOut").SelectedItem = "PV"
-                                          Find(Of ComboBox)(f, "cmbPort").SelectedItem = "Port 1"
-                                      End Sub)
-        Dim lp As clsB310Loop = Loops()(0, slot)
-        Assert.Equal(clsB310Loop.LpType.LT_SERIAL, lp.LoopType)
-        Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 7.25) < 0.1, 20), "PV " & lp.CurrValue)
-        Assert.False(lp.SerialDriverStatus)
+        Dim probe As List(Of Process) = StartProbe()
+        Try
+            Dim slot As Integer = AddLoop(Sub(f)
+                                              Find(Of RadioButton)(f, "optRS232In").Checked = True
+                                              Dim drivers As ListBox = Find(Of ListBox)(f, "lstInp")
+                                              drivers.SelectedIndex = drivers.Items.IndexOf("ASCII Probe")
+                                              Find(Of ListBox)(f, "lstOut").SelectedItem = "PV"
+                                              Find(Of ComboBox)(f, "cmbPort").SelectedItem = "Port 1"
+                                          End Sub)
+            Dim lp As clsB310Loop = Loops()(0, slot)
+            Assert.Equal(clsB310Loop.LpType.LT_SERIAL, lp.LoopType)
+            Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 7.25) < 0.1, 20), "PV " & lp.CurrValue)
+            Assert.False(lp.SerialDriverStatus)
 
-        ' The start's read of the unit file (SendFileDBtoDLL) makes it a serial loop on its probe again.
-        lp.LoopType = clsB310Loop.LpType.LT_NONE
-        lp.SerialConfigFile = ""
-        Dim module1 As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1")
-        P.Main.Invoke(Sub() module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, New Object() {0, slot}))
-        Assert.Equal(clsB310Loop.LpType.LT_SERIAL, lp.LoopType)
-        Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 7.25) < 0.1, 20), "PV after the read " & lp.CurrValue)
-        RemoveLoop(slot)
+            ' The start's read of the unit file (SendFileDBtoDLL) makes it a serial loop on its probe again.
+            lp.LoopType = clsB310Loop.LpType.LT_NONE
+            lp.SerialConfigFile = ""
+            Dim module1 As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1")
+            P.Main.Invoke(Sub() module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, New Object() {0, slot}))
+            Assert.Equal(clsB310Loop.LpType.LT_SERIAL, lp.LoopType)
+            Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 7.25) < 0.1, 20), "PV after the read " & lp.CurrValue)
+            RemoveLoop(slot)
+        Finally
+            For Each pr As Process In probe
+                If Not pr.HasExited Then pr.Kill()
+            Next
+        End Try
     End Sub
 
 End Class

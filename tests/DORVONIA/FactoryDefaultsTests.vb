@@ -46,10 +46,6 @@ Public Class FactoryDefaultsTests
         Find(Of Button)(s, Name).PerformClick()
     End Sub
 
-    Private Shared Function Find(Of T As Control)(ByVal Parent As Control, ByVal Name As String) As T
-        Return CType(Parent.Controls.Find(Name, True).First(), T)
-    End Function
-
     ''' <summary>The names of the loops in the unit's configuration file, in slot order.</summary>
     Private Function CfgLoops() As String()
         Return File.ReadAllLines(P.Drives.Real("D:\Active\CONTROL0.CFG")).Where(Function(l) l.StartsWith("Loopname=") And l <> "Loopname=None").ToArray()

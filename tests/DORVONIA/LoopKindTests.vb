@@ -35,10 +35,6 @@ Public Class LoopKindTests
         Return f
     End Function
 
-    Private Shared Function Find(Of T As Control)(ByVal Parent As Control, ByVal Name As String) As T
-        Return CType(Parent.Controls.Find(Name, True).First(), T)
-    End Function
-
     Private Shared Sub Pick(ByVal Box As ComboBox, ByVal Item As String)
         Box.SelectedIndex = Box.Items.Cast(Of Object)().ToList().FindIndex(Function(x) x.ToString() = Item)
     End Sub

@@ -48,10 +48,6 @@ Public Class TrendAndDialogTests
         Next
     End Sub
 
-    Private Shared Function Find(Of T As Control)(ByVal Parent As Control, ByVal Name As String) As T
-        Return CType(Parent.Controls.Find(Name, True).First(), T)
-    End Function
-
     ''' <summary>
     ''' Opens unit 0's trend screen as ChangeScreen(3) does and clicks the setup button of trace Position;
     ''' Answer works the setup dialog from a timer inside its modal loop. Returns whether the trend screen takes
