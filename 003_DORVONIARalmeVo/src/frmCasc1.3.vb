@@ -62,6 +62,27 @@ Partial Public Class frmCasc1
         End Try
     End Sub
     ''' <summary>
+    ''' A span under 1 in either direction is widened to 1 so the gain stays finite, e.g. MinOut 50
+    ''' and MaxOut 50.5 become 50 and 51, giving gain 100. SaveCasc and the number pad use it.
+    ''' </summary>
+    Friend Shared Sub WidenCascSpan(ByRef dMinOut As Double, ByRef maxout As Double)
+        Dim difference As Single
+        If maxout > dMinOut Then
+            difference = CSng(maxout - dMinOut)
+        Else
+            difference = CSng(dMinOut - maxout)
+        End If
+        If difference < 1 Then 'differnce is Zero
+            maxout = dMinOut + 1
+            ' Near the top the span is moved down instead of past 100, e.g. MinOut
+            ' 99.5 becomes 99 to 100, gain 100.
+            If maxout > 100 Then
+                maxout = 100
+                dMinOut = 99  ' Added because people could not save their data
+            End If
+        End If
+    End Sub
+    ''' <summary>
     ''' idx is the row number 1 to 5. Builds the cascade settings for that row's target loop from
     ''' AllCasc and sends them to the unit.
     ''' </summary>
@@ -71,7 +92,6 @@ Partial Public Class frmCasc1
         Dim gain As Double
         Dim i, indx, linear, cascenable As Integer
         Dim udtLoop As LpItems = New LpItems
-        Dim difference As Single
 
         sel = False
         linear = 0
@@ -109,22 +129,7 @@ Partial Public Class frmCasc1
                     dMaxSet = AllCasc(i).MaxSet
                     dMinOut = AllCasc(i).MinOut
                     maxout = AllCasc(i).MaxOut
-                    If maxout > dMinOut Then
-                        difference = CSng(maxout - dMinOut)
-                    Else
-                        difference = CSng(dMinOut - maxout)
-                    End If
-                    ' A span under 1 in either direction is widened to 1 so the gain stays finite,
-                    ' e.g. MinOut 50 and MaxOut 50.5 become 50 and 51, giving gain 100.
-                    If difference < 1 Then 'differnce is Zero
-                        maxout = dMinOut + 1
-                        ' Near the top the span is moved down instead of past 100, e.g. MinOut
-                        ' 99.5 becomes 99 to 100, gain 100.
-                        If maxout > 100 Then
-                            maxout = 100
-                            dMinOut = 99  ' Added because people could not save their data
-                        End If
-                    End If
+                    WidenCascSpan(dMinOut, maxout)
                     ' Gain scales the output span to 0-100 and offset is its start, e.g. MinOut 20
                     ' and MaxOut 80 give gain 100 / 60 = 1.667 and offset 20. A MaxOut below
                     ' MinOut gives a negative gain.

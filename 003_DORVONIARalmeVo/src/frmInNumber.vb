@@ -359,9 +359,11 @@ Public Class frmInNumber
                             ' New cascade minimum: offset is set to the minimum and gain scales
                             ' the span to 0-100, as the cascade screen's save does. Example: min 10,
                             ' max 60 gives offset 10 and gain 2. The maximum comes from m_CascMax,
-                            ' so SetCascOut must be called first or a maximum of 0 is used.
+                            ' so SetCascOut must be called first or a maximum of 0 is used. A span
+                            ' under 1 is widened as there (WidenCascSpan): 100 to 100 gives gain 100.
                             dNewCascMin = CDbl(lblVal.Text)
                             dNewCascMax = m_CascMax
+                            frmCasc1.WidenCascSpan(dNewCascMin, dNewCascMax)
 
                             dCascOffset = dNewCascMin
                             dCascGain = 100.0 / (dNewCascMax - dNewCascMin)
@@ -377,9 +379,10 @@ Public Class frmInNumber
                         Case 33
                             dNewCascMin = m_CascMin
                             ' Mirror of case 31. The new maximum is paired with the stored
-                            ' m_CascMin, so offset stays at the old minimum and only the gain
-                            ' changes. Example: min 10, new max 110 gives gain 1.0.
+                            ' m_CascMin, so offset stays at the old minimum (99 when widened at the
+                            ' top) and the gain changes. Example: min 10, new max 110 gives gain 1.0.
                             dNewCascMax = CDbl(lblVal.Text)
+                            frmCasc1.WidenCascSpan(dNewCascMin, dNewCascMax)
 
                             dCascOffset = dNewCascMin
                             dCascGain = 100.0 / (dNewCascMax - dNewCascMin)

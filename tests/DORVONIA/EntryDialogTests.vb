@@ -125,27 +125,41 @@ Public Class EntryDialogTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Pad_NewCascadeStartOutput_SendsTheGainTheCascadeScreenReadsBack()
-        ' As the cascade screen's CallNumber opens it for the start output (change item 31) of a cascade to the Air
-        ' loop whose outputs run 0..80.
-        OnUI(Sub(d) Press(d, "2", "0", "OK"),
+    ''' <summary>
+    ''' The pad as the cascade screen's CallNumber opens it for a cascade to the Air loop whose outputs run
+    ''' MinOut..MaxOut, for the start (change item 31) or end output (33): Keys typed, then OK. Returns the Air loop.
+    ''' </summary>
+    Private Function CascadePad(ByVal Item As Integer, ByVal MinOut As Double, ByVal MaxOut As Double, ByVal Keys As String) As clsB310Loop
+        OnUI(Sub(d) Press(d, Keys.Select(Function(ch) CStr(ch)).Concat({"OK"}).ToArray()),
              Sub()
                  Dim pad As New frmInNumber With {.Visible = False}
                  pad.SetMasterCtl(New TextBox)
                  pad.SetUnitLoop(0, 9)
                  pad.IsPump(False)
-                 pad.SetExistingValue("@ Start Output", "0")
+                 pad.SetExistingValue(If(Item = 31, "@ Start Output", "@ End Output"), CStr(If(Item = 31, MinOut, MaxOut)))
                  pad.SetLimits(-100, 100)
-                 pad.SetCascOut(0, 80)
-                 pad.SetChangeItem(31)
+                 pad.SetCascOut(MinOut, MaxOut)
+                 pad.SetChangeItem(Item)
                  pad.Cascade(1, "DO-1 to Air")
                  pad.ShowDialog()
              End Sub)
-        Dim air As clsB310Loop = CType(G("goLoops"), clsB310Loop(,))(0, 9)
+        Return CType(G("goLoops"), clsB310Loop(,))(0, 9)
+    End Function
+
+    <Fact>
+    Public Sub Pad_NewCascadeStartOutput_SendsTheGainTheCascadeScreenReadsBack()
+        Dim air As clsB310Loop = CascadePad(31, 0, 80, "20")
         Assert.Equal(20.0F, air.CascadeOffset)
         ' The cascade screen reads the end output back as 100 / gain + offset.
         Assert.Equal(80.0, 100 / air.CascadeGain + air.CascadeOffset, 3)
+    End Sub
+
+    <Fact>
+    Public Sub Pad_EndOutputEqualToTheStart_SendsAFiniteGain()
+        ' The span 100..100 is widened to 99..100 as the cascade screen's save does, instead of sending 100 / 0.
+        Dim air As clsB310Loop = CascadePad(33, 100, 80, "100")
+        Assert.Equal(100.0F, air.CascadeGain)
+        Assert.Equal(99.0F, air.CascadeOffset)
     End Sub
 
     <Fact>
