@@ -2008,7 +2008,7 @@ Public Class frmMain
         iVer = UnitIni(0).UnitType
         If Not objController(0) Is Nothing Then
             objController(0).BF415VesselLight(iVer) = Not objController(0).BF415VesselLight(iVer)
-            If objController(0).BF415VesselLight(1) Then
+            If objController(0).BF415VesselLight(iVer) Then
                 picLampON.Visible = True
                 picLampOff.Visible = False
                 VesselLightTimer = 10 * 60
