@@ -307,6 +307,7 @@ Partial Module Module1
 
             iResolution = 0
 
+            oForm.FormBorderStyle = Windows.Forms.FormBorderStyle.None
             ' The form is sized to 800 x 472 pixels; with Left at -2 its right edge lands at 798
             ' and its bottom at 74 + 472 = 546.
             oForm.Width = 800
