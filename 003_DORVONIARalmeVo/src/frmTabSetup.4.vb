@@ -582,16 +582,16 @@ Partial Public Class frmTabSetup
             ' The IP address fields are shown, and RefreshIPAddr is called, only when gSBCType
             ' matches the one board string tested here; otherwise all six controls are hidden.
             If gSBCType = "PCM-9562" Then
-                Me.Label7.Visible = True
-                Me.Label11.Visible = True
+                Me.Label24.Visible = True
+                Me.Label21.Visible = True
                 Me.Label19.Visible = True
                 Me.txtIP.Visible = True
                 Me.txtDG.Visible = True
                 Me.txtSN.Visible = True
                 RefreshIPAddr()
             Else
-                Me.Label7.Visible = False
-                Me.Label11.Visible = False
+                Me.Label24.Visible = False
+                Me.Label21.Visible = False
                 Me.Label19.Visible = False
                 Me.txtIP.Visible = False
                 Me.txtDG.Visible = False
