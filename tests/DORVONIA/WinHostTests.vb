@@ -84,7 +84,7 @@ Public Class WinHostTests
                       End Sub,
                       Sub() res = GetType(frmMain).Assembly.GetType("DalneNex.Startup").GetMethod("CheckTSCalibration").Invoke(Nothing, Nothing))
 
-            Assert.Equal("Touch the screen to start the touch screen calibration.", prompt)
+            Assert.Equal("The touch screen needs calibrating.", prompt)
             Assert.True(File.Exists(d.Real("D:\elova.ran")))
             Assert.Equal(1, CInt(res))
             Assert.True(File.Exists(d.Real("D:\ACTIVE\TSCalDone.txt")))
