@@ -37,9 +37,9 @@ Public Class clsB310Loop
     ''' <summary>
     ''' Loop types, one number a kind. 0..9 are the operator program's LT_ codes (Globals), which
     ''' also index its default-settings tables, and 10..16 the library's further LT_ kinds; a kind
-    ''' of the unit is tested under its LT_ name only. 18 and 19 are the kinds frmAddLoop gives the
-    ''' loops it adds; the other names come from other versions and name kinds that no loop of a
-    ''' BF510 unit has.
+    ''' of the unit is tested under its LT_ name only. VarSpdLo, the variable-speed pump frmAddLoop
+    ''' adds, is LT_VSPUMP under another name, and ChtLp (19) the aux output loop it adds; the other
+    ''' names come from other versions and name kinds that no loop of a BF510 unit has.
     ''' </summary>
     Public Enum LpType As Integer
         LT_NONE = -1
@@ -60,7 +60,7 @@ Public Class clsB310Loop
         LT_PRESSURE = 14
         LT_REDOX = 15
         LT_FLOW = 16
-        VarSpdLo = 18
+        VarSpdLo = LT_VSPUMP
         ChtLp = 19
         CALC = 20
         REALCALC = 21

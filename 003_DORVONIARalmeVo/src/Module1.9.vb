@@ -910,6 +910,7 @@ Partial Module Module1
                 ' CType does not check that the number is a defined LpType member, so an
                 ' out-of-range value is stored as it is.
                 goLoops(iUnit, iLoop).LoopType = CType(CInt(sVal), clsB310Loop.LpType)  'casting integer as enum value
+                goLoops(iUnit, iLoop).SerialConfigFile = ""
             End If
 
 

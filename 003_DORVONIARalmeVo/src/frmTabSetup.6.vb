@@ -335,12 +335,12 @@ Partial Public Class frmTabSetup
         ' settings are kept, and its settings are copied out first so BuildCfgInfo can add the
         ' loop back.
         For i = 0 To 31
-            ' VB's And binds tighter than Or, so a loop is kept when it is an auto feed pump not
-            ' named "ExhstHtr" or "Volume" (analog loops that BuildCfgInfo builds itself), or any
-            ' set-point pump, analyte or percent-O2 loop. All other loop types are dropped from
-            ' UserLoops.
+            ' VB's And binds tighter than Or, so a loop is kept when it is an analog loop not
+            ' named "ExhstHtr" or "Volume" (analog loops that BuildCfgInfo builds itself), a pump
+            ' past slots 2 to 4 (where BuildCfgInfo builds Pump1 to Pump3), or any serial or aux
+            ' output loop. All other loop types are dropped from UserLoops.
             If goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.LT_ANALOG And goLoops(miUnitNumber, i).LpName <> "ExhstHtr" And goLoops(miUnitNumber, i).LpName <> "Volume" _
-                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.VarSpdLo _
+                    Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.VarSpdLo And i > 4 _
                     Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.LT_SERIAL _
                     Or goLoops(miUnitNumber, i).LoopType = clsB310Loop.LpType.ChtLp Then
                 ' UserLpCount is reset to 0 above and raised once per kept loop, so UserLoops

@@ -8,7 +8,7 @@ Imports DORVONIA.RalmeVo
 ''' Adding and removing loops as the program does it: the main window started against the B310 stand-in on the
 ''' seeded drives (SetupScreenTests.Program), the serial test with the ASCII probe stand-in on EdgePort port COM24;
 ''' the Summary's empty row opens the add-loop dialog (Formcolor.AddLoop), whose lists are set and whose buttons are
-''' clicked from a timer on the UI thread.
+''' clicked from a timer on the UI thread; the Pumps screen as ChangeScreen(4) opens it.
 ''' </summary>
 <Collection("B310 stand-in")>
 Public Class AddLoopTests
@@ -132,6 +132,43 @@ Public Class AddLoopTests
         Assert.Equal(clsB310Loop.LpType.LT_ANALOG, lp2.LoopType)
         RemoveLoop(slot2)
         RemoveLoop(slot)
+    End Sub
+
+    <Fact>
+    Public Sub AnAddedVariableSpeedPumpIsOnThePumpsScreenRunsAndOpensItsSettings()
+        Dim slot As Integer = AddLoop(Sub(f)
+                                          Find(Of RadioButton)(f, "optVSPump").Checked = True
+                                          Find(Of ListBox)(f, "lstOut").SelectedItem = "Output Ch 3"
+                                      End Sub)
+        Try
+            ' The Pumps screen (ChangeScreen(4)) shows three pumps a page, the BF510's Pump1 to Pump3 first; Next
+            ' moves on by one.
+            Dim pumps As Form = CType(P.Main.Invoke(Function()
+                                                        SetCurrentScreen()
+                                                        P.Main.ChangeScreen(4)
+                                                        Dim s As Form = Application.OpenForms.OfType(Of frmPump)().First()
+                                                        Find(Of Button)(s, "cmdNext").PerformClick()
+                                                        Return s
+                                                    End Function), Form)
+            Assert.Equal("New" & slot, CStr(P.Main.Invoke(Function() Find(Of Label)(pumps, "lblLoop3").Text)))
+            ' On runs it in manual: the loop's ControlMode register (loop block 256 + 64 * slot, + 6) is sent 2.
+            P.Main.Invoke(Sub() Find(Of Button)(pumps, "cmdManual3").PerformClick())
+            Assert.True(B310Bench.WaitFor(Function() P.Bench.SimOutput().Contains("unit 0 reg " & (256 + 64 * slot + 6) & " = 2"), 10))
+            ' Its Settings open the add-loop dialog on the pump option with its output chosen.
+            Dim chosen As String = Nothing
+            P.Main.Invoke(Sub() Answering(Sub(f)
+                                              If Find(Of RadioButton)(f, "optVSPump").Checked Then chosen = CStr(Find(Of ListBox)(f, "lstOut").SelectedItem)
+                                              f.Close()
+                                          End Sub,
+                                          Sub() Find(Of Button)(pumps, "cmdRmv3").PerformClick()))
+            Assert.Equal("Output Ch 3", chosen)
+            RemoveLoop(slot)
+        Finally
+            P.Main.Invoke(Sub()
+                              SetCurrentScreen()
+                              P.Main.ChangeScreen(0)
+                          End Sub)
+        End Try
     End Sub
 
     ''' <summary>Starts the ASCII probe stand-in (reading 7.25) on COM24 in the program's folder.</summary>
