@@ -1105,13 +1105,13 @@ Partial Module Module1
             If Not IsNumeric(sVal) Then sVal = "0"
             goLoops(iUnit, iLoop).SetPoint = CDbl(sVal)
 
-            sVal = GetString(sLoopSection, "ABSLow")
-            If Not IsNumeric(sVal) Then sVal = "0"
-            Call ChangeAlarmABSLowLimit(iUnit, iLoop, CDbl(sVal))
-
             sVal = GetString(sLoopSection, "ABSHigh")
             If Not IsNumeric(sVal) Then sVal = "0"
             Call ChangeAlarmABSHighLimit(iUnit, iLoop, CDbl(sVal))
+
+            sVal = GetString(sLoopSection, "ABSLow")
+            If Not IsNumeric(sVal) Then sVal = "0"
+            Call ChangeAlarmABSLowLimit(iUnit, iLoop, CDbl(sVal))
 
             ' The trend position 0 to 7 the loop was saved at (ChangeTrendSettings, SaveConfigFile);
             ' 255 means no position, and a position still holding this loop is freed.
