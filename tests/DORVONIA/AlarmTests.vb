@@ -7,7 +7,8 @@ Imports DORVONIA.RalmeVo
 ''' <summary>
 ''' The alarms as the program opens them, in the main window that SetupScreenTests.Program starts against the B310
 ''' stand-in: the main window's Alarm button opens the alarm summary (FrmAlarmMain), whose row of a loop opens that
-''' loop's alarm settings (Frmalarm), whose limits are typed on the number pad. A test process of its own (tests/run.sh).
+''' loop's alarm settings (Frmalarm); limits are typed on the number pad, the main window's timer scans the alarms
+''' (TestAlarm) and shows them in its message line. A test process of its own (tests/run.sh).
 ''' </summary>
 <Collection("B310 stand-in")>
 Public Class AlarmTests
@@ -96,6 +97,25 @@ Public Class AlarmTests
         Assert.Equal({"10", "40"}, {Saved("ABSLow"), Saved("ABSHigh")})
         s = AlarmSettings("Temp")
         Assert.Equal({10.0, 40.0}, {Val(Shows(s, "txtLowLimitA")), Val(Shows(s, "txtHighLimitA"))})
+    End Sub
+
+    <Fact>
+    Public Sub AReadingPastItsAbsoluteLimitRaisesTheAlarmAndAcknowledgeMovesItToTheHistory()
+        Dim alarms As String = P.Drives.Real("D:\Active\NBSALM00.txt"), history As String = P.Drives.Real("D:\Active\NBSHIS00.txt")
+        Dim s As Frmalarm = AlarmSettings("Temp")
+        ' Temp reads about 37, its setpoint, on the stand-in.
+        TypeOn(s, "txtHighLimitA", "15")
+        OnUi(Sub() Find(Of CheckBox)(s, "chkEnableA").Checked = True)
+
+        Assert.True(B310Bench.WaitFor(Function() Regex.IsMatch(File.ReadAllText(alarms), "\|1\|Temp\|[^|]+\|1\|ABS High Alarm\|\|"), 20), "no alarm in the alarm file")
+        Assert.True(B310Bench.WaitFor(Function() Shows(P.Main, "P2LabelErrMsg").EndsWith("Temp --- ABS High Alarm"), 20), "no alarm in the message line: " & Shows(P.Main, "P2LabelErrMsg"))
+        Assert.True(B310Bench.WaitFor(Function() OnUi(Function() Find(Of Button)(s, "cmdAck").Visible), 10), "no Acknowledge on the alarm settings")
+
+        OnUi(Sub() Find(Of Button)(s, "cmdAck").PerformClick())
+        Assert.DoesNotContain("|Temp|", File.ReadAllText(alarms))
+        Assert.Matches("\|1\|Temp\|[^|]+\|1\|ABS High Alarm\|[^|]+\|", File.ReadAllText(history))
+        Assert.True(B310Bench.WaitFor(Function() Not Shows(P.Main, "P2LabelErrMsg").Contains("Temp"), 20), "the message line still shows the alarm")
+        OnUi(Sub() Find(Of CheckBox)(s, "chkEnableA").Checked = False)
     End Sub
 
 End Class
