@@ -74,6 +74,7 @@ Partial Public Class frmPump
                         fCalWait.lblCalPump.Text = "Calibrating " & lblLoop3.Text & " - please wait."
                 End Select
                 'Show the calibartion time
+                dCalMinute = Now.AddMinutes(1)
                 fCalWait.ShowDialog()
                 'Check to see if the user exited the CalWAit from
                 If fCalWait.Canceled = True Then

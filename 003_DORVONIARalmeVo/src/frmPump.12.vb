@@ -19,9 +19,10 @@ Partial Public Class frmPump
     ''' + 1 and iDisplay + 2) from goLoops. It fills that panel's setpoint, current value,
     ''' calibrated flow and total flow labels, then colors the Off, Prime and Manual buttons to
     ''' match the loop's ControlMode. After that, the slot named by iRunCal (0, 1 or 2) counts
-    ''' iCalMinutes down by one per call, steps the fCalWait progress bar and keeps priming through
-    ''' StartPrime1/2/3. When the count runs out, StopPrime resets the pump and the slot's buttons,
-    ''' and iRunCal goes back to 255, which means no calibration is running.
+    ''' iCalMinutes down by one each minute that has passed, steps the fCalWait progress bar with it
+    ''' and keeps priming through StartPrime1/2/3 on every call. When the count runs out, StopPrime
+    ''' resets the pump and the slot's buttons, and iRunCal goes back to 255, which means no
+    ''' calibration is running.
     ''' </summary>
     Public Sub PumpUpdate()
         ' The same three variables are reused for every slot, so each slot's values are
@@ -163,16 +164,19 @@ Partial Public Class frmPump
             ' This block runs after the panel refresh, so StartPrime's blue Prime button overrides
             ' the mode color just painted for the pump being calibrated.
             If iRunCal <> 255 Then
+                ' Each call is one tick of the 1-second timer; a minute counts once the clock has
+                ' passed dCalMinute (StartHandler sets it a minute after the start). With
+                ' iCalMinutes = 15 the fifteenth minute reaches 0, primes once more and then stops,
+                ' so ProgVal is advanced fifteen times, once a minute.
+                Dim iMinute As Integer = If(Now >= dCalMinute, 1, 0)
+                If iMinute = 1 Then dCalMinute = dCalMinute.AddMinutes(1)
                 Select Case iRunCal
-                    ' Each call is one tick. With iCalMinutes = 15, calls one to fourteen leave 14
-                    ' down to 1. The fifteenth call reaches 0, primes once more and then stops, so
-                    ' ProgVal is advanced fifteen times in all.
                     Case 0
-                        iCalMinutes = iCalMinutes - 1
+                        iCalMinutes = iCalMinutes - iMinute
                         ' The progress window is optional; the countdown and priming go on even
                         ' when fCalWait is Nothing.
                         If Not fCalWait Is Nothing Then
-                            fCalWait.ProgVal = fCalWait.ProgVal + 1
+                            fCalWait.ProgVal = fCalWait.ProgVal + iMinute
                         End If
                         ' Prime is set True on every tick, not only the first, so the flag is set
                         ' again on the next call if it was cleared in between.
@@ -199,9 +203,9 @@ Partial Public Class frmPump
                         End If
                     ' Same countdown for slot 2, priming through StartPrime2 and StopPrime2.
                     Case 1
-                        iCalMinutes = iCalMinutes - 1
+                        iCalMinutes = iCalMinutes - iMinute
                         If Not fCalWait Is Nothing Then
-                            fCalWait.ProgVal = fCalWait.ProgVal + 1
+                            fCalWait.ProgVal = fCalWait.ProgVal + iMinute
                         End If
                         StartPrime2()
                         If iCalMinutes < 1 Then
@@ -223,9 +227,9 @@ Partial Public Class frmPump
                     ' Slot 3 version. An iRunCal value other than 0, 1, 2 or 255 matches no case,
                     ' so nothing counts down and nothing stops.
                     Case 2
-                        iCalMinutes = iCalMinutes - 1
+                        iCalMinutes = iCalMinutes - iMinute
                         If Not fCalWait Is Nothing Then
-                            fCalWait.ProgVal = fCalWait.ProgVal + 1
+                            fCalWait.ProgVal = fCalWait.ProgVal + iMinute
                         End If
                         StartPrime3()
                         If iCalMinutes < 1 Then

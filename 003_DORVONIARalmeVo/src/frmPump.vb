@@ -98,6 +98,8 @@ Partial Public Class frmPump
 	Private iPanel As Integer = 255
 	Private iRunCal As Integer = 255
 	Private iCalMinutes As Integer = 0
+	''' <summary>When the running calibration's present minute ends (PumpUpdate counts it then).</summary>
+	Private dCalMinute As Date
 	Private iDispSeconds As Integer = 255
 	''' <summary>
 	''' Stays Nothing until a calibration form is assigned, so any use of it needs a prior
