@@ -7,10 +7,11 @@
 # The loop kind tests (LoopKindTests) open the main window too, in a process of their own.
 # The add-loop tests (AddLoopTests) open the main window too, in a process of their own.
 # The setup screen's Save, Load Default and hardware list tests (FactoryDefaultsTests) likewise.
+# The Calibrate and Pumps screens' tests (CalibrationTests, PumpTests) likewise.
 set -e
 cd "$(dirname "$0")/.."
 . stubs/env.sh
-own="SetupScreenTests EntryDialogTests ScadaLinkTests LoopKindTests GaugeTests AddLoopTests FactoryDefaultsTests"
+own="SetupScreenTests EntryDialogTests ScadaLinkTests LoopKindTests GaugeTests AddLoopTests FactoryDefaultsTests CalibrationTests PumpTests"
 rest=$(for c in $own; do printf '&FullyQualifiedName!~%s' "$c"; done)
 xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "${rest#&}"
 for c in $own; do

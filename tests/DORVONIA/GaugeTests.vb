@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports B310CTRL
 Imports DORVONIA.RalmeVo
@@ -13,91 +12,45 @@ Public Class GaugeTests
     Implements IClassFixture(Of SetupScreenTests.Program)
 
     Private ReadOnly P As SetupScreenTests.Program
-    ''' <summary>The button captions still to press on the modal dialogs that open (message boxes: OK).</summary>
-    Private ReadOnly Keys As New Queue(Of String)
+    Private ReadOnly S As Screens
 
     Public Sub New(ByVal Fixture As SetupScreenTests.Program)
         P = Fixture
-        OnUi(Sub()
-                 Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
-                 AddHandler t.Tick, AddressOf PressKeys
-                 t.Start()
-             End Sub)
+        S = New Screens(Fixture)
     End Sub
-
-    ''' <summary>On the UI thread's timer: presses on the topmost modal dialog the next queued caption it shows, or OK.</summary>
-    Private Sub PressKeys(ByVal sender As Object, ByVal e As EventArgs)
-        Dim f As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
-        If f Is Nothing Then Exit Sub
-        Dim caption As String = If(Keys.Count > 0 AndAlso Find(f, Keys.Peek()) IsNot Nothing, Keys.Dequeue(), "OK")
-        Find(f, caption)?.PerformClick()
-    End Sub
-
-    Private Shared Function Find(ByVal Parent As Control, ByVal Text As String) As Button
-        For Each c As Control In Parent.Controls
-            If TypeOf c Is Button AndAlso c.Visible AndAlso c.Text.Replace("&", "") = Text Then Return CType(c, Button)
-            Dim b As Button = Find(c, Text)
-            If b IsNot Nothing Then Return b
-        Next
-        Return Nothing
-    End Function
 
     Private Shared Function Ctl(ByVal g As Form, ByVal Name As String) As Control
         Return g.Controls.Find(Name, True).First()
     End Function
 
-    Private Sub OnUi(ByVal a As Action)
-        P.Main.Invoke(a)
-        Assert.Null(P.Failed)
-    End Sub
-
-    Private Function OnUi(Of T)(ByVal f As Func(Of T)) As T
-        Dim res As T = CType(P.Main.Invoke(f), T)
-        Assert.Null(P.Failed)
-        Return res
-    End Function
-
     ''' <summary>Opens the gauge of loop Lp as the program does (CallGauge); returns it once it shows the loop's name.</summary>
     Private Function Gauge(ByVal Lp As Integer, ByVal Name As String) As Form
-        Dim g As Form = OnUi(Function()
-                                 P.Main.CallGauge(Lp)
-                                 Return P.Main.MdiChildren.Single(Function(f) f.GetType().Name = "frmGauge" AndAlso f.Visible)
-                             End Function)
+        Dim g As Form = S.OnUi(Function()
+                                   P.Main.CallGauge(Lp)
+                                   Return P.Main.MdiChildren.Single(Function(f) f.GetType().Name = "frmGauge" AndAlso f.Visible)
+                               End Function)
         Assert.True(B310Bench.WaitFor(Function() Shows(g, "lblLpName") = Name, 10), "the gauge does not show " & Name)
         Return g
     End Function
 
     ''' <summary>Presses a button of the gauge, as a touch can only where it lies within the gauge.</summary>
     Private Sub Press(ByVal g As Form, ByVal Name As String)
-        OnUi(Sub()
-                 Dim b As Control = Ctl(g, Name)
-                 Assert.True(g.ClientRectangle.Contains(g.RectangleToClient(b.RectangleToScreen(b.ClientRectangle))), Name & " lies outside the gauge")
-                 CType(b, Button).PerformClick()
-             End Sub)
+        S.OnUi(Sub()
+                   Dim b As Control = Ctl(g, Name)
+                   Assert.True(g.ClientRectangle.Contains(g.RectangleToClient(b.RectangleToScreen(b.ClientRectangle))), Name & " lies outside the gauge")
+                   CType(b, Button).PerformClick()
+               End Sub)
     End Sub
 
     ''' <summary>Touches the gauge's setpoint box, which opens the number pad, and types Value on it.</summary>
     Private Sub TypeSetpoint(ByVal g As Form, ByVal Value As String)
-        For Each c As Char In Value
-            Keys.Enqueue(CStr(c))
-        Next
-        Keys.Enqueue("OK")
         ' The box takes a touch once the gauge's refresh shows it enabled (white, not grey).
-        Assert.True(B310Bench.WaitFor(Function() OnUi(Function() Ctl(g, "txtSetpoint").BackColor <> Drawing.Color.LightGray), 10), "the setpoint box stays grey")
-        Dim click As MethodInfo = GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance)
-        OnUi(Sub() click.Invoke(Ctl(g, "txtSetpoint"), {EventArgs.Empty}))
-        Assert.Empty(Keys)
+        Assert.True(B310Bench.WaitFor(Function() S.OnUi(Function() Ctl(g, "txtSetpoint").BackColor <> Drawing.Color.LightGray), 10), "the setpoint box stays grey")
+        S.TypeOn(Ctl(g, "txtSetpoint"), Value)
     End Sub
 
     Private Function Shows(ByVal g As Form, ByVal Name As String) As String
-        Return OnUi(Function() Ctl(g, Name).Text)
-    End Function
-
-    ''' <summary>A value of loop Lp's section in the unit's saved settings (D:\Active\CONTROL0.CFG).</summary>
-    Private Function Saved(ByVal Lp As Integer, ByVal Key As String) As String
-        Dim lines As String() = File.ReadAllLines(P.Drives.Real("D:\Active\CONTROL0.CFG"))
-        Dim start As Integer = Array.IndexOf(lines, "[" & Lp.ToString("00") & "]")
-        Return lines.Skip(start + 1).TakeWhile(Function(l) Not l.StartsWith("[")).First(Function(l) l.StartsWith(Key & "=")).Substring(Key.Length + 1)
+        Return S.OnUi(Function() Ctl(g, Name).Text)
     End Function
 
     <Fact>
@@ -109,15 +62,15 @@ Public Class GaugeTests
         ' Off: the stand-in stops the output and the temperature falls; the gauge follows it.
         Press(g, "cmdOFF")
         Assert.Equal(clsB310Loop.ContMode.CM_OFF, temp.ControlMode)
-        Assert.Equal("0", Saved(1, "ControlMode"))
+        Assert.Equal("0", S.Saved(1, "ControlMode"))
         Assert.True(B310Bench.WaitFor(Function() Val(Shows(g, "lblCurrVal")) < 33, 20), "the gauge did not follow the falling PV")
 
         ' Auto with a new setpoint typed on the pad: the stand-in drives the temperature up to it.
         Press(g, "cmdAuto")
         TypeSetpoint(g, "45")
         Assert.Equal(45.0F, temp.SetPoint)
-        Assert.Equal("45", Saved(1, "Setpoint"))
-        Assert.Equal("1", Saved(1, "ControlMode"))
+        Assert.Equal("45", S.Saved(1, "Setpoint"))
+        Assert.Equal("1", S.Saved(1, "ControlMode"))
         Assert.True(B310Bench.WaitFor(Function() Val(Shows(g, "lblCurrVal")) > 43, 20), "the gauge did not follow the PV up to the new setpoint")
 
         ' Reopened, the gauge shows what was set.
@@ -130,8 +83,8 @@ Public Class GaugeTests
         Assert.Equal(clsB310Loop.ContMode.CM_MANUAL, loops(0, 9).ControlMode)
         TypeSetpoint(g, "30")
         Assert.Equal(30.0F, loops(0, 9).SetPoint)
-        Assert.Equal("2", Saved(9, "ControlMode"))
-        Assert.Equal("30", Saved(9, "Setpoint"))
+        Assert.Equal("2", S.Saved(9, "ControlMode"))
+        Assert.Equal("30", S.Saved(9, "Setpoint"))
     End Sub
 
 End Class
