@@ -30,7 +30,7 @@ Public Class ScadaLinkTests
         ''' <summary>The master's end of the pty pair whose other end is COM2.</summary>
         Public ReadOnly Master As String
         Public ReadOnly TcpPort As Integer
-        ''' <summary>The shipped BF510 unit settings (AFSAddress=1, ModbusAddress=1).</summary>
+        ''' <summary>The shipped BF510 unit settings (AFSAddress=2, ModbusAddress=1).</summary>
         Public ReadOnly Unit As String
         Private ReadOnly mCwd As String = Environment.CurrentDirectory
         Private ReadOnly mSocat As Process
@@ -77,13 +77,13 @@ Public Class ScadaLinkTests
 
     ''' <summary>
     ''' Stores SCADAMode (1 AFS serial, 2 Modbus serial, 3 Modbus socket) with comm port 2 and the test's TCP
-    ''' port in the main settings file, AFS address 2 and the Modbus address in the unit's, reads them back and
-    ''' sets the unit's SCADA link up, as the program does.
+    ''' port in the main settings file, the Modbus address in the unit's (beside its shipped AFS address 2), reads
+    ''' them back and sets the unit's SCADA link up, as the program does.
     ''' </summary>
     Private Sub Link(ByVal Mode As Integer, Optional ByVal ModbusAddress As Integer = 1)
         P.Drives.Put("D:\Active\DORVONIA.CFG", "[NBSMAIN]" & vbCrLf & "Language=English" & vbCrLf & "SCADAMode=" & Mode & vbCrLf &
                      "SCADACommPort=2" & vbCrLf & "SCADATCPPort=" & P.TcpPort & vbCrLf & "[END]" & vbCrLf)
-        P.Drives.Put("D:\Active\CONTROL0.CFG", P.Unit.Replace("AFSAddress=1" & vbCrLf, "AFSAddress=2" & vbCrLf).Replace("ModbusAddress=1" & vbCrLf, "ModbusAddress=" & ModbusAddress & vbCrLf))
+        P.Drives.Put("D:\Active\CONTROL0.CFG", P.Unit.Replace("ModbusAddress=1" & vbCrLf, "ModbusAddress=" & ModbusAddress & vbCrLf))
         Module1.GetMethod("FillMainIni").Invoke(Nothing, Nothing)
         Module1.GetMethod("FillUnitIni").Invoke(Nothing, {0})
         Module1.GetMethod("SetBioCmd").Invoke(Nothing, {0})
