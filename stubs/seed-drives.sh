@@ -5,6 +5,8 @@
 # D:\Active\TSCalDone.txt) and the English screen texts BF310Eng.resources that the 003 build makes from
 # drives/C/DORVONIA/BF310Eng.txt, to C:\DORVONIA\BF310Eng.resources. Files already in the folder (those the
 # program wrote itself, e.g. D:\Active\CONTROL0.CFG) are left as they are; seed an empty folder for a first start.
+# The panel's drive D holds the recipe folder D:\RECIPES from the start (empty until a recipe is saved; the backup
+# copies it).
 # The code names the same folders in two spellings (D:\Active and D:\ACTIVE, C:\DORVONIA and C:\dorvonia),
 # which are one folder on Windows; the second spelling is made a link to the first.
 # It also puts the built updater (004_FenneRio) at C:\DORVONIA\FENNERIO.EXE, where a software update takes it
@@ -20,7 +22,7 @@ res=${2:-$(find "$here/003_DORVONIARalmeVo/src/bin" -name BF310Eng.resources 2>/
 # loader asks for the touch-screen calibration as on a first boot.
 cal=$dest/D/Active/TSCalDone.txt
 [ -e "$cal" ] || [ ! -d "$dest/D/Active" ] || nocal=1
-mkdir -p "$dest/C" "$dest/D"
+mkdir -p "$dest/C" "$dest/D/RECIPES"
 cp -R "$here/003_DORVONIARalmeVo/drives/C/." "$dest/C/"
 cp -R "$here/003_DORVONIARalmeVo/drives/D/." "$dest/D/"
 rm -f "$dest/C/DORVONIA/BF310Eng.txt"

@@ -52,14 +52,23 @@ Public Class WinHostTests
     <Fact>
     Public Sub TrendExport_WritesItsFileToTheUsbDriveThatTheFileScreenLists()
         Using d As New WinDrives(), bench As New B310Bench()
-            Seed(d.Root)
-            Directory.CreateDirectory(d.Real("E:\"))
-
-            Dim out As String = RunJob("TrendExportJob", bench)
+            Dim out As String = RunWithUsb(d, "TrendExportJob", bench)
 
             Assert.StartsWith("BF510 Trend Data Export", File.ReadAllText(d.Real("E:\run1.xls")))
             Assert.Contains("drives: E:\" & vbLf, out)
             Assert.Contains("files: run1.xls" & vbLf, out)
+        End Using
+    End Sub
+
+    ''' <summary>A new panel (no recipe saved yet): the backup still writes both folders and its window goes.</summary>
+    <Fact>
+    Public Sub UsbBackup_OnANewPanel_WritesRecipesAndSettingsAndClosesItsWindow()
+        Using d As New WinDrives(), bench As New B310Bench()
+            Dim out As String = RunWithUsb(d, "BackupJob", bench)
+            Assert.True(Directory.Exists(d.Real("E:\RECIPES")) And File.Exists(d.Real("E:\ACTIVECFG\DORVONIA.CFG")))
+            ' the windows still open after the backup
+            Dim windows As String = out.Split({vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("windows: "))
+            Assert.DoesNotContain("Saving Backup Files", windows)
         End Using
     End Sub
 
@@ -110,6 +119,7 @@ Public Class WinHostTests
                                Click(setup, "tabRegional", "cmdBkSav")
                                Click(setup, "tabRegional", "cmdMaint")
                            End Sub)
+        Console.WriteLine("windows: " & String.Join(",", Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).Select(Function(f) f.Text)))
     End Sub
 
     Public Shared Sub TrendExportJob()
@@ -186,6 +196,13 @@ Public Class WinHostTests
             Assert.True(p.HasExited AndAlso p.ExitCode = 0, Job & " did not end by itself: " & out.Result & err.Result)
             Return out.Result & err.Result
         End Using
+    End Function
+
+    ''' <summary>Seeds the drives, plugs the USB drive E:\ in and runs the job (RunJob).</summary>
+    Private Shared Function RunWithUsb(ByVal d As WinDrives, ByVal Job As String, ByVal Bench As B310Bench) As String
+        Seed(d.Root)
+        Directory.CreateDirectory(d.Real("E:\"))
+        Return RunJob(Job, Bench)
     End Function
 
     Private Shared Function Stubs(ByVal Name As String, <CallerFilePath> Optional ByVal Here As String = "") As String
