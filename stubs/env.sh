@@ -4,7 +4,7 @@
 STUBS=$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)
 mkdir -p "$STUBS/out"
 gcc -shared -fPIC -O2 -o "$STUBS/out/winhost.so" "$STUBS/winhost.c" -ldl
-gcc -shared -fPIC -O2 -o "$STUBS/out/win32.so" "$STUBS/win32.c"
+gcc -shared -fPIC -O2 -o "$STUBS/out/win32.so" "$STUBS/win32.c" -ldl -pthread
 for n in Kernel32.dll kernel32 kernel32.dll User32.dll user32.dll Advapi32.dll Shell32.dll ewfapi.dll susi.dll; do
     ln -sf win32.so "$STUBS/out/$n"
 done

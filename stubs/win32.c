@@ -5,7 +5,8 @@
  * name, screen saver) print one line on stderr saying what was asked and answer success; the rest does the work:
  * RtlMoveMemory copies, FlushFileBuffers syncs, GetComputerName and GetDriveTypeA look at this machine and
  * $WINDRIVES, the private-profile calls read and write the INI file; SetLocalTime records the clock it was asked
- * for (GetLocalTime reads it). The registry here holds no keys. */
+ * for (GetLocalTime reads it); the low-level mouse hook is handed the left-button presses on the X display.
+ * The registry here holds no keys. */
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
@@ -13,6 +14,8 @@
 #include <unistd.h>
 #include <sys/stat.h>
 #include <time.h>
+#include <dlfcn.h>
+#include <pthread.h>
 
 #define SAY(...) (fprintf(stderr, __VA_ARGS__), fputc('\n', stderr), fflush(stderr))
 static const char *s(const char *p) { return p ? p : ""; }
@@ -93,9 +96,72 @@ int SystemParametersInfo(int action, int param, int pv, int winini) { (void)pv; 
 /* DEVMODE: dmPelsWidth at byte 108, dmPelsHeight at 112; the display stands at 800 x 600 */
 int EnumDisplaySettings(int dev, int mode, char *dm) { (void)dev; (void)mode; *(int *)(dm + 108) = 800; *(int *)(dm + 112) = 600; return 1; }
 int ChangeDisplaySettings(char *dm, int flags) { SAY("ChangeDisplaySettings %d x %d flags=%d", *(int *)(dm + 108), *(int *)(dm + 112), flags); return 0; }
-/* The low-level mouse hook is accepted; no global mouse events reach it here. */
-void *SetWindowsHookExW(int id, void *proc, void *mod, int thread) { (void)proc; (void)mod; (void)thread; SAY("SetWindowsHookExW id=%d", id); return (void *)1; }
-int UnhookWindowsHookEx(void *hook) { (void)hook; return 1; }
+/* The low-level mouse hook (WH_MOUSE_LL, 14): a thread watches the X display's button presses (XInput 2 raw
+ * events on the root window, which come for every click whichever window takes it; libX11 and libXi are loaded
+ * when the hook is set) and hands each left-button press to the hook procedure, as WM_LBUTTONDOWN with an
+ * MSLLHOOKSTRUCT (the pointer's screen point, mouse data, flags, time in ms, extra info). One hook at a time;
+ * unhooked, the thread ends. Other hook kinds are accepted and never called. */
+typedef struct { int x, y, mouseData, flags, time; void *extra; } MSLLHOOKSTRUCT;
+typedef int (*HOOKPROC)(int code, long w, MSLLHOOKSTRUCT *l);
+/* Xlib's XGenericEventCookie (in a 192-byte XEvent), XIRawEvent's head and XIEventMask */
+typedef union { struct { int type; unsigned long serial; int send_event; void *dpy; int extension, evtype; unsigned cookie; void *data; } c; long pad[24]; } XEV;
+typedef struct { int type; unsigned long serial; int send_event; void *dpy; int extension, evtype; unsigned long time; int deviceid, sourceid, detail, flags; } XIRAW;
+typedef struct { int deviceid, mask_len; unsigned char *mask; } XIMASK;
+static HOOKPROC mouse_proc;
+static int mouse_watching;
+static pthread_mutex_t mouse_lock = PTHREAD_MUTEX_INITIALIZER;
+#define X(lib, ret, name, ...) ret (*name)(__VA_ARGS__) = lib ? dlsym(lib, #name) : NULL
+static void *mouse_watch(void *arg) {
+    void *x11 = dlopen("libX11.so.6", RTLD_NOW), *xi = dlopen("libXi.so.6", RTLD_NOW), *dpy = NULL;
+    X(x11, void *, XOpenDisplay, const char *); X(x11, unsigned long, XDefaultRootWindow, void *);
+    X(x11, int, XQueryExtension, void *, const char *, int *, int *, int *); X(x11, int, XPending, void *);
+    X(x11, int, XNextEvent, void *, XEV *); X(x11, int, XGetEventData, void *, XEV *); X(x11, void, XFreeEventData, void *, XEV *);
+    X(x11, int, XQueryPointer, void *, unsigned long, unsigned long *, unsigned long *, int *, int *, int *, int *, unsigned *);
+    X(x11, int, XCloseDisplay, void *); X(xi, int, XIQueryVersion, void *, int *, int *); X(xi, int, XISelectEvents, void *, unsigned long, XIMASK *, int);
+    unsigned char bits[2] = { 0, 0x80 };  /* XI_RawButtonPress (15) */
+    XIMASK mask = { 1, 2, bits };         /* XIAllMasterDevices */
+    int op, e1, e2, major = 2, minor = 2, x, y, wx, wy; unsigned long r, c; unsigned m; XEV ev; (void)arg;
+    if (XOpenDisplay && XDefaultRootWindow && XQueryExtension && XPending && XNextEvent && XGetEventData && XFreeEventData && XQueryPointer &&
+        XCloseDisplay && XIQueryVersion && XISelectEvents && (dpy = XOpenDisplay(NULL)) &&
+        (!XQueryExtension(dpy, "XInputExtension", &op, &e1, &e2) || XIQueryVersion(dpy, &major, &minor) != 0))
+        XCloseDisplay(dpy), dpy = NULL;
+    if (dpy) XISelectEvents(dpy, XDefaultRootWindow(dpy), &mask, 1);
+    else SAY("SetWindowsHookExW: no X display with XInput 2 (libX11, libXi), the mouse hook is never called");
+    pthread_mutex_lock(&mouse_lock);
+    while (dpy && mouse_proc) {
+        while (mouse_proc && XPending(dpy)) {
+            XNextEvent(dpy, &ev);
+            if (ev.c.type != 35 || ev.c.extension != op || !XGetEventData(dpy, &ev)) continue;  /* GenericEvent */
+            XIRAW *raw = ev.c.data;
+            if (ev.c.evtype == 15 && raw->detail == 1 && XQueryPointer(dpy, XDefaultRootWindow(dpy), &r, &c, &x, &y, &wx, &wy, &m)) {
+                MSLLHOOKSTRUCT hs = { x, y, 0, 0, (int)raw->time, NULL };
+                mouse_proc(0, 0x201, &hs);  /* HC_ACTION, WM_LBUTTONDOWN */
+            }
+            XFreeEventData(dpy, &ev);
+        }
+        pthread_mutex_unlock(&mouse_lock);
+        usleep(10000);
+        pthread_mutex_lock(&mouse_lock);
+    }
+    mouse_watching = 0;
+    pthread_mutex_unlock(&mouse_lock);
+    if (dpy) XCloseDisplay(dpy);
+    return NULL;
+}
+void *SetWindowsHookExW(int id, void *proc, void *mod, int thread) {
+    pthread_t t;
+    (void)mod; (void)thread; SAY("SetWindowsHookExW id=%d", id);
+    if (id != 14) return (void *)1;
+    pthread_mutex_lock(&mouse_lock);
+    mouse_proc = (HOOKPROC)proc;
+    if (!mouse_watching && pthread_create(&t, NULL, mouse_watch, NULL) == 0) { mouse_watching = 1; pthread_detach(t); }
+    pthread_mutex_unlock(&mouse_lock);
+    return (void *)2;
+}
+int UnhookWindowsHookEx(void *hook) {
+    if (hook == (void *)2) { pthread_mutex_lock(&mouse_lock); mouse_proc = NULL; pthread_mutex_unlock(&mouse_lock); }
+    return 1;
+}
 int CallNextHookEx(int id, int code, void *w, void *l) { (void)id; (void)code; (void)w; (void)l; return 0; }
 
 /* advapi32: the shutdown privilege is always granted; the registry holds no keys */
