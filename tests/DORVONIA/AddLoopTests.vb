@@ -50,12 +50,6 @@ Public Class AddLoopTests
         t.Stop()
     End Sub
 
-    Private Shared Function Button(ByVal f As Form, ByVal Text As String) As Boolean
-        Dim b As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = Text)
-        b?.PerformClick()
-        Return b IsNot Nothing
-    End Function
-
     Private ReadOnly P As SetupScreenTests.Program
 
     Public Sub New(ByVal Fixture As SetupScreenTests.Program)

@@ -21,10 +21,6 @@ Public Class AlarmTests
         S = New Screens(Fixture)
     End Sub
 
-    Private Shared Function Temp() As clsB310Loop
-        Return CType(GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("goLoops").GetValue(Nothing), clsB310Loop(,))(0, 1)
-    End Function
-
     ''' <summary>Presses Alarm on the main window and then the summary's row of loop Name; returns its alarm settings.</summary>
     Private Function AlarmSettings(ByVal Name As String) As Frmalarm
         Dim summary As FrmAlarmMain = S.OnUi(Function()
@@ -41,26 +37,22 @@ Public Class AlarmTests
                     End Function)
     End Function
 
-    Private Function Shows(ByVal f As Form, ByVal Name As String) As String
-        Return S.OnUi(Function() f.Controls.Find(Name, True).First().Text)
-    End Function
-
     <Fact>
     Public Sub AbsoluteLimitsTypedOnTheAlarmScreenAreKeptOverARestart()
         Dim settings As Frmalarm = AlarmSettings("Temp")
         S.TypeOn(Find(Of TextBox)(settings, "txtLowLimitA"), "10")
         S.TypeOn(Find(Of TextBox)(settings, "txtHighLimitA"), "40")
-        Assert.Equal({10.0F, 40.0F}, {Temp().ABSLowLimit, Temp().ABSHighLimit})
+        Assert.Equal({10.0F, 40.0F}, {Screens.UnitLoop(1).ABSLowLimit, Screens.UnitLoop(1).ABSHighLimit})
         Assert.Equal({"10", "40"}, {S.Saved(1, "ABSLow"), S.Saved(1, "ABSHigh")})
 
         ' A restart: the loop as a new controller's holds it (no limits), then the start's read of the unit file.
-        Temp().ABSLowLimit = 0
-        Temp().ABSHighLimit = 0
+        Screens.UnitLoop(1).ABSLowLimit = 0
+        Screens.UnitLoop(1).ABSHighLimit = 0
         S.OnUi(Sub() GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod("SendFileDBtoDLL").Invoke(Nothing, {0, 1}))
-        Assert.Equal({10.0F, 40.0F}, {Temp().ABSLowLimit, Temp().ABSHighLimit})
+        Assert.Equal({10.0F, 40.0F}, {Screens.UnitLoop(1).ABSLowLimit, Screens.UnitLoop(1).ABSHighLimit})
         Assert.Equal({"10", "40"}, {S.Saved(1, "ABSLow"), S.Saved(1, "ABSHigh")})
         settings = AlarmSettings("Temp")
-        Assert.Equal({10.0, 40.0}, {Val(Shows(settings, "txtLowLimitA")), Val(Shows(settings, "txtHighLimitA"))})
+        Assert.Equal({10.0, 40.0}, {Val(S.Shows(settings, "txtLowLimitA")), Val(S.Shows(settings, "txtHighLimitA"))})
     End Sub
 
     <Fact>
@@ -72,13 +64,13 @@ Public Class AlarmTests
         S.OnUi(Sub() Find(Of CheckBox)(settings, "chkEnableA").Checked = True)
 
         Assert.True(B310Bench.WaitFor(Function() Regex.IsMatch(File.ReadAllText(alarms), "\|1\|Temp\|[^|]+\|1\|ABS High Alarm\|\|"), 20), "no alarm in the alarm file")
-        Assert.True(B310Bench.WaitFor(Function() Shows(P.Main, "P2LabelErrMsg").EndsWith("Temp --- ABS High Alarm"), 20), "no alarm in the message line: " & Shows(P.Main, "P2LabelErrMsg"))
+        Assert.True(B310Bench.WaitFor(Function() S.Shows(P.Main, "P2LabelErrMsg").EndsWith("Temp --- ABS High Alarm"), 20), "no alarm in the message line: " & S.Shows(P.Main, "P2LabelErrMsg"))
         Assert.True(B310Bench.WaitFor(Function() S.OnUi(Function() Find(Of Button)(settings, "cmdAck").Visible), 10), "no Acknowledge on the alarm settings")
 
         S.OnUi(Sub() Find(Of Button)(settings, "cmdAck").PerformClick())
         Assert.DoesNotContain("|Temp|", File.ReadAllText(alarms))
         Assert.Matches("\|1\|Temp\|[^|]+\|1\|ABS High Alarm\|[^|]+\|", File.ReadAllText(history))
-        Assert.True(B310Bench.WaitFor(Function() Not Shows(P.Main, "P2LabelErrMsg").Contains("Temp"), 20), "the message line still shows the alarm")
+        Assert.True(B310Bench.WaitFor(Function() Not S.Shows(P.Main, "P2LabelErrMsg").Contains("Temp"), 20), "the message line still shows the alarm")
         S.OnUi(Sub() Find(Of CheckBox)(settings, "chkEnableA").Checked = False)
     End Sub
 

@@ -19,7 +19,7 @@ Public Class CalibrationTests
 
     <Fact>
     Public Sub APh1ZeroAndSpanTypedOnThePadReachTheUnitAndItsFile()
-        Dim ph As clsB310Loop = CType(GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("goLoops").GetValue(Nothing), clsB310Loop(,))(0, 5)
+        Dim ph As clsB310Loop = Screens.UnitLoop(5)
         Dim c As frmCalib = S.OnUi(Function()
                                        S.P.Main.ChangeScreen(1)
                                        Return S.P.Main.MdiChildren.OfType(Of frmCalib)().Single(Function(x) Not x.IsDisposed)

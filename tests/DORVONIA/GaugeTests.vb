@@ -19,24 +19,20 @@ Public Class GaugeTests
         S = New Screens(Fixture)
     End Sub
 
-    Private Shared Function Ctl(ByVal g As Form, ByVal Name As String) As Control
-        Return g.Controls.Find(Name, True).First()
-    End Function
-
     ''' <summary>Opens the gauge of loop Lp as the program does (CallGauge); returns it once it shows the loop's name.</summary>
     Private Function Gauge(ByVal Lp As Integer, ByVal Name As String) As Form
         Dim g As Form = S.OnUi(Function()
                                    P.Main.CallGauge(Lp)
                                    Return P.Main.MdiChildren.Single(Function(f) f.GetType().Name = "frmGauge" AndAlso f.Visible)
                                End Function)
-        Assert.True(B310Bench.WaitFor(Function() Shows(g, "lblLpName") = Name, 10), "the gauge does not show " & Name)
+        Assert.True(B310Bench.WaitFor(Function() S.Shows(g, "lblLpName") = Name, 10), "the gauge does not show " & Name)
         Return g
     End Function
 
     ''' <summary>Presses a button of the gauge, as a touch can only where it lies within the gauge.</summary>
     Private Sub Press(ByVal g As Form, ByVal Name As String)
         S.OnUi(Sub()
-                   Dim b As Control = Ctl(g, Name)
+                   Dim b As Control = Find(Of Control)(g, Name)
                    Assert.True(g.ClientRectangle.Contains(g.RectangleToClient(b.RectangleToScreen(b.ClientRectangle))), Name & " lies outside the gauge")
                    CType(b, Button).PerformClick()
                End Sub)
@@ -45,25 +41,20 @@ Public Class GaugeTests
     ''' <summary>Touches the gauge's setpoint box, which opens the number pad, and types Value on it.</summary>
     Private Sub TypeSetpoint(ByVal g As Form, ByVal Value As String)
         ' The box takes a touch once the gauge's refresh shows it enabled (white, not grey).
-        Assert.True(B310Bench.WaitFor(Function() S.OnUi(Function() Ctl(g, "txtSetpoint").BackColor <> Drawing.Color.LightGray), 10), "the setpoint box stays grey")
-        S.TypeOn(Ctl(g, "txtSetpoint"), Value)
+        Assert.True(B310Bench.WaitFor(Function() S.OnUi(Function() Find(Of Control)(g, "txtSetpoint").BackColor <> Drawing.Color.LightGray), 10), "the setpoint box stays grey")
+        S.TypeOn(Find(Of Control)(g, "txtSetpoint"), Value)
     End Sub
-
-    Private Function Shows(ByVal g As Form, ByVal Name As String) As String
-        Return S.OnUi(Function() Ctl(g, Name).Text)
-    End Function
 
     <Fact>
     Public Sub GaugeShowsTheLoopAndSendsModeAndSetpointToTheController()
-        Dim loops As clsB310Loop(,) = CType(GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("goLoops").GetValue(Nothing), clsB310Loop(,))
-        Dim temp As clsB310Loop = loops(0, 1)
+        Dim temp As clsB310Loop = Screens.UnitLoop(1)
         Dim g As Form = Gauge(1, "Temp")
 
         ' Off: the stand-in stops the output and the temperature falls; the gauge follows it.
         Press(g, "cmdOFF")
         Assert.Equal(clsB310Loop.ContMode.CM_OFF, temp.ControlMode)
         Assert.Equal("0", S.Saved(1, "ControlMode"))
-        Assert.True(B310Bench.WaitFor(Function() Val(Shows(g, "lblCurrVal")) < 33, 20), "the gauge did not follow the falling PV")
+        Assert.True(B310Bench.WaitFor(Function() Val(S.Shows(g, "lblCurrVal")) < 33, 20), "the gauge did not follow the falling PV")
 
         ' Auto with a new setpoint typed on the pad: the stand-in drives the temperature up to it.
         Press(g, "cmdAuto")
@@ -71,18 +62,18 @@ Public Class GaugeTests
         Assert.Equal(45.0F, temp.SetPoint)
         Assert.Equal("45", S.Saved(1, "Setpoint"))
         Assert.Equal("1", S.Saved(1, "ControlMode"))
-        Assert.True(B310Bench.WaitFor(Function() Val(Shows(g, "lblCurrVal")) > 43, 20), "the gauge did not follow the PV up to the new setpoint")
+        Assert.True(B310Bench.WaitFor(Function() Val(S.Shows(g, "lblCurrVal")) > 43, 20), "the gauge did not follow the PV up to the new setpoint")
 
         ' Reopened, the gauge shows what was set.
         g = Gauge(1, "Temp")
-        Assert.Equal(45.0, Val(Shows(g, "txtSetpoint")))
+        Assert.Equal(45.0, Val(S.Shows(g, "txtSetpoint")))
 
         ' Manual (a gas loop offers it outside maintenance mode) takes an output on the pad.
         g = Gauge(9, "Air   (1)")
         Press(g, "cmdManual")
-        Assert.Equal(clsB310Loop.ContMode.CM_MANUAL, loops(0, 9).ControlMode)
+        Assert.Equal(clsB310Loop.ContMode.CM_MANUAL, Screens.UnitLoop(9).ControlMode)
         TypeSetpoint(g, "30")
-        Assert.Equal(30.0F, loops(0, 9).SetPoint)
+        Assert.Equal(30.0F, Screens.UnitLoop(9).SetPoint)
         Assert.Equal("2", S.Saved(9, "ControlMode"))
         Assert.Equal("30", S.Saved(9, "Setpoint"))
     End Sub

@@ -18,7 +18,7 @@ Public Class PumpTests
 
     Public Sub New(ByVal Fixture As SetupScreenTests.Program)
         S = New Screens(Fixture)
-        Pump1 = CType(GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("goLoops").GetValue(Nothing), clsB310Loop(,))(0, 2)
+        Pump1 = Screens.UnitLoop(2)
     End Sub
 
     ''' <summary>The Pumps screen, opened with the Pumps button unless it is open already; its first panel shows Pump1.</summary>

@@ -106,13 +106,6 @@ Public Class SetupScreenTests
         Assert.Null(P.Failed)
     End Sub
 
-    ''' <summary>Clicks the button of a message box that reads Text.</summary>
-    Private Shared Function Button(ByVal f As Form, ByVal Text As String) As Boolean
-        Dim b As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = Text)
-        b?.PerformClick()
-        Return b IsNot Nothing
-    End Function
-
     Private Function Text(ByVal Name As String) As String
         Return CStr(P.Main.Invoke(Function() Find(P.Setup, Name).Text))
     End Function

@@ -1,5 +1,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports B310CTRL
+Imports DORVONIA.RalmeVo
 
 ''' <summary>
 ''' An operator at the main window that SetupScreenTests.Program starts: runs steps on its UI thread, touches
@@ -50,6 +52,16 @@ Public Class Screens
         Dim res As T = CType(P.Main.Invoke(f), T)
         Assert.Null(P.Failed)
         Return res
+    End Function
+
+    ''' <summary>The text that the control of that name inside f shows.</summary>
+    Public Function Shows(ByVal f As Control, ByVal Name As String) As String
+        Return OnUi(Function() Controls.Find(Of Control)(f, Name).Text)
+    End Function
+
+    ''' <summary>Loop Lp of unit 0 as the program holds it (Globals.goLoops).</summary>
+    Public Shared Function UnitLoop(ByVal Lp As Integer) As clsB310Loop
+        Return CType(GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("goLoops").GetValue(Nothing), clsB310Loop(,))(0, Lp)
     End Function
 
     ''' <summary>Touches a box or label, which raises its Click as a touch does.</summary>
