@@ -9,12 +9,24 @@
 # The setup screen's Save, Load Default and hardware list tests (FactoryDefaultsTests) likewise.
 # The alarm tests (AlarmTests) open the main window too, in a process of their own.
 # The Calibrate and Pumps screens' tests (CalibrationTests, PumpTests) likewise.
-set -e
+set -eo pipefail
 cd "$(dirname "$0")/.."
 . stubs/env.sh
 own="SetupScreenTests EntryDialogTests ScadaLinkTests LoopKindTests GaugeTests AddLoopTests FactoryDefaultsTests AlarmTests CalibrationTests PumpTests"
 rest=$(for c in $own; do printf '&FullyQualifiedName!~%s' "$c"; done)
-xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "${rest#&}"
+# A group in which no test ends for 5 minutes is stopped and named (vstest's blame); a group stopped so is run
+# once more, a failing test is not.
+group() {
+    local log
+    log=$(mktemp)
+    for try in 1 2; do
+        xvfb-run -a dotnet test DORVONIA.slnx --no-build --blame-hang-timeout 5m --blame-hang-dump-type none --filter "$1" 2>&1 | tee "$log" && break
+        [ $try = 1 ] && grep -q "inactivity time" "$log" || { rm -f "$log"; return 1; }
+        echo "run.sh: the group $1 stopped with a test that did not end; once more"
+    done
+    rm -f "$log"
+}
+group "${rest#&}"
 for c in $own; do
-    xvfb-run -a dotnet test DORVONIA.slnx --no-build --filter "FullyQualifiedName~$c"
+    group "FullyQualifiedName~$c"
 done
