@@ -14,14 +14,16 @@ cd "$(dirname "$0")/.."
 . stubs/env.sh
 own="SetupScreenTests EntryDialogTests ScadaLinkTests LoopKindTests GaugeTests AddLoopTests FactoryDefaultsTests AlarmTests CalibrationTests PumpTests"
 rest=$(for c in $own; do printf '&FullyQualifiedName!~%s' "$c"; done)
-# A group in which no test ends for 5 minutes is stopped and named (vstest's blame); a group stopped so is run
-# once more, a failing test is not.
+# A group in which no test ends for 5 minutes is stopped and the test named (vstest's blame), and one still running
+# after 15 minutes is stopped too; a group stopped so runs once more, while a failing test fails the run.
 group() {
     local log
     log=$(mktemp)
     for try in 1 2; do
-        xvfb-run -a dotnet test DORVONIA.slnx --no-build --blame-hang-timeout 5m --blame-hang-dump-type none --filter "$1" 2>&1 | tee "$log" && break
-        [ $try = 1 ] && grep -q "inactivity time" "$log" || { rm -f "$log"; return 1; }
+        if timeout -k 30 900 xvfb-run -a dotnet test DORVONIA.slnx --no-build --blame-hang-timeout 5m --blame-hang-dump-type none --filter "$1" 2>&1 | tee "$log"; then
+            break
+        fi
+        [ "${PIPESTATUS[0]}" = 124 ] || grep -q "inactivity time" "$log" && [ $try = 1 ] || { rm -f "$log"; return 1; }
         echo "run.sh: the group $1 stopped with a test that did not end; once more"
     done
     rm -f "$log"
