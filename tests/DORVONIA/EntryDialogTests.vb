@@ -25,7 +25,7 @@ Public Class EntryDialogTests
     End Function
 
     Private Shared Function Temp() As clsB310Loop
-        Return CType(G("goLoops"), clsB310Loop(,))(0, 1)
+        Return Screens.UnitLoop(1)
     End Function
 
     ''' <summary>
@@ -143,7 +143,7 @@ Public Class EntryDialogTests
                  pad.Cascade(1, "DO-1 to Air")
                  pad.ShowDialog()
              End Sub)
-        Return CType(G("goLoops"), clsB310Loop(,))(0, 9)
+        Return Screens.UnitLoop(9)
     End Function
 
     <Fact>

@@ -82,7 +82,7 @@ Public Class LoopKindTests
                                   Find(Of Button)(ster, "cmdStart").PerformClick()
                               End Sub)
         Dim seq As clsSequencer = CType(Globals("gobjSeq"), clsSequencer())(0)
-        Dim temp As clsB310Loop = CType(Globals("goLoops"), clsB310Loop(,))(0, 1)
+        Dim temp As clsB310Loop = Screens.UnitLoop(1)
         Assert.Equal("Temp", temp.LpName)
         Dim steril As Integer = Enumerable.Range(1, seq.GetNumPhases).First(Function(n) seq.Phase(n).Name = "Steril")
         Try
