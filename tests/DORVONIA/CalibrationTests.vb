@@ -28,10 +28,14 @@ Public Class CalibrationTests
         S.OnUi(Sub() list.SelectedIndex = list.FindStringExact("pH-1"))
         Assert.True(B310Bench.WaitFor(Function() S.OnUi(Function() Find(Of Button)(c, "cmdZero").Visible), 5), "the zero and span panel does not show")
 
-        ' The zero: the reading becomes the value typed, by the zero standard the unit and the file get.
-        Dim reading As Single = ph.CurrValue, zero As Single = ph.ZeroStandard
+        ' The zero: the reading becomes the value typed, by the zero standard the unit and the file get. The reading
+        ' still moves (the stand-in controls pH), so it is taken as Zero is pressed, not before the typing.
+        Dim reading As Single, zero As Single = ph.ZeroStandard
         S.TypeOn(Find(Of TextBox)(c, "txtZero"), "6.5")
-        S.OnUi(Sub() Find(Of Button)(c, "cmdZero").PerformClick())
+        S.OnUi(Sub()
+                   reading = ph.CurrValue
+                   Find(Of Button)(c, "cmdZero").PerformClick()
+               End Sub)
         Assert.InRange(ph.ZeroStandard, zero + 6.5F - reading - 0.1F, zero + 6.5F - reading + 0.1F)
         Assert.True(S.UnitGot(5, 40, ph.ZeroStandard), "the unit was not sent the zero standard") ' ZeroStandard: register 40 of the loop
         Assert.Equal(ph.ZeroStandard, CSng(S.Saved(5, "ZeroStandard")), 4)
