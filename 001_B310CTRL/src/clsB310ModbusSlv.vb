@@ -630,6 +630,8 @@ Friend Class clsB310ModbusSlv
                 bLen = 6
             ElseIf Fcn = 16 Then
                 bLen = 7 + Msg(6)
+            Else
+                bLen = UBound(Msg) - 1
             End If
 
             CalcCRC16(Msg, bLen, bCRC)
