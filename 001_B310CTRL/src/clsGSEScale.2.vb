@@ -204,7 +204,7 @@ Public Class clsGSEScale
         Dim lngDiff As Long = 0
 
         mWriteReq = REG_DECIMAL_PLACES & ":" & Hex(Num)
-        mDecMult = Num
+        mDecMult = 10 ^ Num
         mdWaitStart = DateTime.Now()
         ' Waits up to about 5 seconds for the thread to take the request, spinning without
         ' sleeping. If no thread runs, the request is still pending after the wait.
@@ -217,8 +217,8 @@ Public Class clsGSEScale
     Public Sub SetFullScale(ByVal FS As Single)
         Dim lngDiff As Long = 0
 
-        ' With mDecMult at 2, a full scale of 50 is sent as 5000, hex 1388.
-        mWriteReq = REG_FULLSCALE & ":" & Hex(CInt(FS * (10 ^ mDecMult)))
+        ' With mDecMult at 100, a full scale of 50 is sent as 5000, hex 1388.
+        mWriteReq = REG_FULLSCALE & ":" & Hex(CInt(FS * mDecMult))
         mdWaitStart = DateTime.Now()
         Do While mWriteReq <> "" And lngDiff < 5
             lngDiff = DateDiff(DateInterval.Second, mdWaitStart, DateTime.Now)
@@ -576,7 +576,7 @@ Public Class clsGSEScale
         End If
 
         If intTmp > 9 Then
-            strAdr = strAdr & Chr(intTmp + Asc("A") - 9)
+            strAdr = strAdr & Chr(intTmp + Asc("A") - 10)
         Else
             strAdr = strAdr & Chr(intTmp + Asc("0"))
         End If
@@ -734,6 +734,7 @@ Public Class clsGSEScale
         Dim rStr As String
 
         rStr = ""
+        Raw = Raw.PadRight(16)
 
         For i = 1 To 6
             chStr = Mid(Raw, 1 + (i * 2), 1)
