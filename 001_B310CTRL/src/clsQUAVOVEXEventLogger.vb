@@ -6,8 +6,8 @@ Imports System.Threading
 ''' </summary>
 Public Class clsQUAVOVEXEventLogger
     ''' <summary>
-    ''' LogTargets values are powers of two, but LogEvent compares EvTarget by equality, so a
-    ''' combined value such as FILE Or CONSOLE (9) writes nothing; only FILE or ALL reach the file.
+    ''' LogTargets values are powers of two, and LogEvent tests the FILE bit of EvTarget, so a
+    ''' combined value such as FILE Or CONSOLE (9) also reaches the file, as do FILE and ALL.
     ''' </summary>
     Public Enum LogTargets As Integer
         NONE = 0
@@ -94,7 +94,7 @@ Public Class clsQUAVOVEXEventLogger
 
         Dim sOutEvent As String
 
-        If EvTarget = LogTargets.FILE Or EvTarget = LogTargets.ALL Then
+        If (EvTarget And LogTargets.FILE) = LogTargets.FILE Then
             Dim sBuf As String
             Dim fi As FileInfo
             Dim sr As StreamReader
