@@ -685,7 +685,8 @@ Public Class clsSerialDevice
                                 If msProtocol = "ASCII" Or msProtocol = "Modbus" Then
 
                                     ' Wait for RS232 mutex from device manager
-                                    If moSerDevMgr.WaitForCommMutex(msCommPort) Then
+                                    If Not bResult Then bResult = moSerDevMgr.WaitForCommMutex(msCommPort)
+                                    If bResult Then
                                         ' close port if open
                                         moRS232.Close()
                                         ' Now setup and open the port
@@ -730,6 +731,7 @@ Public Class clsSerialDevice
                                         ScadaPort.mEdgePortMutex.ReleaseMutex()         ' Need to free EdgePort mutex if in use
 
                                         moSerDevMgr.ReleaseCommMutex(msCommPort)
+                                        bResult = False
                                     End If
                                 End If
 
@@ -773,7 +775,7 @@ Public Class clsSerialDevice
                             If msProtocol = "ASCII" Or msProtocol = "Modbus" Then
 
                                 ' Wait for RS232 mutex from device manager
-                                bResult = moSerDevMgr.WaitForCommMutex(msCommPort)
+                                If Not bResult Then bResult = moSerDevMgr.WaitForCommMutex(msCommPort)
                                 ' The comm mutex taken here stays held, and the port stays open,
                                 ' through the 100 ms pause below until the reply has been read.
                                 If bResult Then
@@ -923,6 +925,10 @@ Public Class clsSerialDevice
                     Catch ei As Exception
 
                     End Try
+                    If bResult Then
+                        moSerDevMgr.ReleaseCommMutex(msCommPort)
+                        bResult = False
+                    End If
                     ' A failed pass retries after one second instead of waiting the update
                     ' interval.
                     System.Threading.Thread.Sleep(1000)      ' Sleep a second before trying again.
@@ -1272,7 +1278,7 @@ Public Class clsSerialDevice
             ' add the numeric value to the end pos
             iEndPos = iEndPos + CInt(msEndOffset)      ' Add to base value 
         End If
-        If iEndPos > UBound(baInnerResp) Then iEndPos = UBound(Resp)
+        If iEndPos > UBound(baInnerResp) Then iEndPos = UBound(baInnerResp)
         If iEndPos < 0 Then
             'This is because our string follows a single location format of 01. It is a bad read in other cases.
             If Not ActivityLog.Logger Is Nothing Then
@@ -1665,13 +1671,13 @@ Public Class clsSerialDevice
             ' CInt rounds halves to even: 2.5 gives 2 and 3.5 gives 4.
             iData = CInt(mfCmdValue)            ' Round to integer value
             ' Store data in the integer array
-            Temp(0) = iData Mod 65536
+            Temp(0) = ((iData And &HFFFF) Xor &H8000) - &H8000
             ' Example: 70000 splits into Temp(1)=1 and Temp(0)=4464, sent as 00 01 11 70.
-            Temp(1) = iData \ 65536
+            Temp(1) = (((iData >> 16) And &HFFFF) Xor &H8000) - &H8000
         Else
             iCnt = 1
             iData = CInt(mfCmdValue)            ' Round to integer value
-            Temp(0) = iData Mod 65536
+            Temp(0) = ((iData And &HFFFF) Xor &H8000) - &H8000
         End If
 
         ' Build message buffer
@@ -1690,17 +1696,17 @@ Public Class clsSerialDevice
         Result(6) = iCnt * 2                ' no of bytes to be written
 
         If iCnt = 2 Then
-            Result(7) = Temp(1) \ 256          ' Byte for high register high byte
-            Result(8) = Temp(1) Mod 256        ' Byte for high register low byte
-            Result(9) = Temp(0) \ 256        ' Byte for low register high byte
-            Result(10) = Temp(0) Mod 256        ' Byte for low register low byte
+            Result(7) = (Temp(1) >> 8) And &HFF          ' Byte for high register high byte
+            Result(8) = Temp(1) And &HFF        ' Byte for high register low byte
+            Result(9) = (Temp(0) >> 8) And &HFF        ' Byte for low register high byte
+            Result(10) = Temp(0) And &HFF        ' Byte for low register low byte
             ' The CRC covers bytes 0 to 10. baCRC(0) goes first on the wire.
             CalcCRC16(Result, 11, baCRC)
             Result(11) = baCRC(0)
             Result(12) = baCRC(1)
         Else
-            Result(7) = Temp(0) \ 256          'Register number (high byte)
-            Result(8) = Temp(0) Mod 256        'Register number (low byte)
+            Result(7) = (Temp(0) >> 8) And &HFF          'Register number (high byte)
+            Result(8) = Temp(0) And &HFF        'Register number (low byte)
             CalcCRC16(Result, 9, baCRC)
             Result(9) = baCRC(0)
             Result(10) = baCRC(1)
@@ -1842,10 +1848,12 @@ Public Class clsSerialDevice
             mfReadValue = fData
         Else
             ' Example: registers 0001 1170 give 70000. A single register is read as 0 to 65535.
-            iData = CInt(Temp(1)) * 65536
+            iData = CInt(Temp(1)) << 16
             iData = iData + CInt(Temp(0))
             mfReadValue = iData
         End If
+        ' Good reading, record it.
+        miRetries = 0
 
     End Sub
 
@@ -1914,17 +1922,24 @@ Public Class clsSerialDevice
     Private Sub EmptyReceiveBuffer(ByVal objPort As clsRS232)
         ' Empties the receive buffer by reading until a buffer is read that has no data.
         Dim baWorkStr() As Byte
+        Dim bHeld As Boolean = False
 
         Try
             Do
                 ScadaPort.mEdgePortMutex.WaitOne()
+                bHeld = True
                 objPort.Bytes2Read = 100   'was 23 but the Edge sensor responded with more.
                 objPort.ReadUARTBuffer()
                 baWorkStr = objPort.ReceiveData
                 ScadaPort.mEdgePortMutex.ReleaseMutex()
+                bHeld = False
             Loop Until baWorkStr Is Nothing
 
         Catch exI As Exception
+            If bHeld Then
+                ScadaPort.mEdgePortMutex.ReleaseMutex()
+                bHeld = False
+            End If
             MsgBox("Empty Receive Buffer " & exI.ToString)
         End Try
 
