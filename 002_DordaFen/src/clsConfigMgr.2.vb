@@ -64,7 +64,7 @@ Public Class clsConfigMgr
             sRequest = False
             sCommand = False
             i = InStr(sFileText, "Protocol=")
-            If i > 1 Then
+            If i > 0 Then
                 ' This drops everything through the "=" of "Protocol=": with the key at position
                 ' 5, the first 13 characters go.
                 sFileText = Right(sFileText, Len(sFileText) - (i + 8))
