@@ -654,7 +654,9 @@ Partial Public Class BF510Synoptic
         End If
 
         ' Update the levels
-        If objController(Unit).HdwModules(2).DigitalIn(0) > 0 Then
+        oMod = Nothing
+        If Not objController(Unit) Is Nothing Then oMod = objController(Unit).HdwModules(2)
+        If Not oMod Is Nothing AndAlso oMod.DigitalIn(0) > 0 Then
             lblLv1.BackColor = Color.LimeGreen
             lblLv1.ForeColor = Color.Black
         Else
@@ -662,7 +664,7 @@ Partial Public Class BF510Synoptic
             lblLv1.ForeColor = Color.White
         End If
 
-        If objController(Unit).HdwModules(2).DigitalIn(1) > 0 Then
+        If Not oMod Is Nothing AndAlso oMod.DigitalIn(1) > 0 Then
             lblLv2.BackColor = Color.LimeGreen
             lblLv2.ForeColor = Color.Black
         Else
@@ -677,12 +679,14 @@ Partial Public Class BF510Synoptic
         If Timer1Flag Then Exit Sub
         Timer1Flag = True
 
-        ' Check if priming and update status
-        Call UpdatePrime()
-        ' Update the form 
-        UpdateForm()
-
-        Timer1Flag = False
+        Try
+            ' Check if priming and update status
+            Call UpdatePrime()
+            ' Update the form 
+            UpdateForm()
+        Finally
+            Timer1Flag = False
+        End Try
 
     End Sub
 
