@@ -207,13 +207,17 @@ Public Class ClsTrend
         Dim i As Integer = 0
         Dim j As Integer = 0
 
-        For i = 0 To 19
-            For j = 0 To 148
+        For i = 0 To 20
+            For j = 0 To 599
                 goArry0(i, j) = goArry0(i, j + 1)
                 goArry1(i, j) = goArry1(i, j + 1)
                 goArry2(i, j) = goArry2(i, j + 1)
                 goArry3(i, j) = goArry3(i, j + 1)
             Next
+            goArry0(i, 600) = New clsItem()
+            goArry1(i, 600) = New clsItem()
+            goArry2(i, 600) = New clsItem()
+            goArry3(i, 600) = New clsItem()
         Next
     End Sub
 
