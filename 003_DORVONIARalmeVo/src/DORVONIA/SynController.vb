@@ -96,11 +96,12 @@ Partial Public Class SynValve
 	''' which spans x=4 to 36.
 	''' </summary>
 	Private Sub SynValve_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-		Dim p As New Pen(Color.Black, 3)
-		With e.Graphics
-			.DrawLine(p, 0, 20, 4, 20)
-			.DrawLine(p, 36, 20, 40, 20)
-		End With
+		Using p As New Pen(Color.Black, 3)
+			With e.Graphics
+				.DrawLine(p, 0, 20, 4, 20)
+				.DrawLine(p, 36, 20, 40, 20)
+			End With
+		End Using
 	End Sub
 
 	Private Sub SynValve_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
