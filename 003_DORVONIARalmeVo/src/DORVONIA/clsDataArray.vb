@@ -86,13 +86,13 @@ Friend Class clsDataArray
                 ' 3: slot position-1 takes position-3, and 2880 samples survive. Ascending ii
                 ' always reads further back than any slot written so far, so no source is
                 ' overwritten before it is read.
-                For ii As Integer = 1 To 8640 \ Scale
+                For ii As Integer = 1 To CInt(8640L * miLogInterval \ IncrVal)
                     ToIndex = miLogPosition - ii
                     If ToIndex < 0 Then
                         ToIndex = ToIndex + 8640
                     End If
 
-                    FromIndex = miLogPosition - ii * Scale
+                    FromIndex = miLogPosition - CInt(ii * CLng(IncrVal) \ miLogInterval)
                     If FromIndex < 0 Then
                         FromIndex = FromIndex + 8640
                     End If
@@ -100,7 +100,7 @@ Friend Class clsDataArray
                 Next
 
                 ' Older slots no longer covered by the kept samples become empty.
-                For ii As Integer = 8640 \ Scale + 1 To 8639
+                For ii As Integer = CInt(8640L * miLogInterval \ IncrVal) + 1 To 8639
                     ToIndex = miLogPosition - ii
                     If ToIndex < 0 Then
                         ToIndex = ToIndex + 8640
@@ -122,7 +122,7 @@ Friend Class clsDataArray
                         ToIndex = ToIndex + 8640
                     End If
 
-                    FromIndex = miLogPosition - (8640 - ii) \ Scale
+                    FromIndex = miLogPosition - CInt((8640 - ii - 1) * CLng(IncrVal) \ miLogInterval) - 1
                     If FromIndex < 0 Then
                         FromIndex = FromIndex + 8640
                     End If
