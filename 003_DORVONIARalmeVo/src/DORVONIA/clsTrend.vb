@@ -201,6 +201,10 @@ Public Class ClsTrend
                 goArry2(i, x) = goArry2(i, x + 1)
                 goArry3(i, x) = goArry3(i, x + 1)
             Next
+            goArry0(i, 149) = New clsItem
+            goArry1(i, 149) = New clsItem
+            goArry2(i, 149) = New clsItem
+            goArry3(i, 149) = New clsItem
         Next
 
     End Sub
