@@ -23,8 +23,8 @@ Public Class CalError
     Private Const WM_LBUTTONDOWN As Integer = 513
     Private Const WM_RBUTTONDOWN As Integer = 516
     ''' <summary>
-    ''' Shared and never cleared in this class, so after one click any later CalError in the same
-    ''' process closes on its first timer tick.
+    ''' Shared, and cleared when a notice closes so a later CalError in the same process waits for
+    ''' its own click.
     ''' </summary>
     Private Shared LeftButtonPressed As Boolean = False
     Private Shared HookInstalled As Boolean = False
@@ -76,7 +76,9 @@ Public Class CalError
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         If LeftButtonPressed Then
+            LeftButtonPressed = False
             RemoveHook()
+            HookInstalled = False
             Me.Close()
         End If
 
