@@ -158,6 +158,7 @@ Module Startup
                     ' Only the first line is used, as a file name under C:\dorvonia\; e.g.
                     ' "app.exe" opens C:\dorvonia\app.exe.
                     Dim tempdirpath As String = sr1.ReadLine
+                    sr1.Close()
                     res = ShellExecute(0, "open", "C:\dorvonia\" + tempdirpath, "", "C:\dorvonia\", 1)
                 Else
                     MsgBox("No startup file found.", , "RPCLoader")
@@ -426,8 +427,8 @@ Module Startup
     Private Function IsUSBDevicePresent(ByVal Name As String) As Boolean
 
         ' Name should be part of the name or description of the device (TouchKit)
-        Dim mos As New System.Management.ManagementObjectSearcher("Select * from Win32_USBControllerDevice")
-        Dim moc As System.Management.ManagementObjectCollection = mos.Get
+        Using mos As New System.Management.ManagementObjectSearcher("Select * from Win32_USBControllerDevice")
+        Using moc As System.Management.ManagementObjectCollection = mos.Get
 
         Dim mo As System.Management.ManagementObject
         Dim UsbMO As System.Management.ManagementObject
@@ -438,8 +439,8 @@ Module Startup
             Dim USBdependent As String = mo.Item("Dependent").ToString.Replace("""", "")
             Dim USBDeviceID As String = USBdependent.Substring(USBdependent.IndexOf("=") + 1)
 
-            Dim USBMOS As New System.Management.ManagementObjectSearcher("Select * From Win32_PnPEntity Where DeviceID = '" & USBDeviceID & "'")
-            Dim USBMoc As System.Management.ManagementObjectCollection = USBMOS.Get
+            Using USBMOS As New System.Management.ManagementObjectSearcher("Select * From Win32_PnPEntity Where DeviceID = '" & USBDeviceID & "'")
+            Using USBMoc As System.Management.ManagementObjectCollection = USBMOS.Get
             For Each UsbMO In USBMoc
                 If InStr(UCase(CStr(UsbMO.Item("Name"))), UCase(Name)) > 0 Then
                     Return True
@@ -451,8 +452,12 @@ Module Startup
                     Return True
                 End If
             Next
+            End Using
+            End Using
 
         Next
+        End Using
+        End Using
         Return False
     End Function
 
@@ -548,6 +553,7 @@ Module Startup
             ' Only the first two integers are read. A nonzero second one is the only case reported
             ' as not protected.
             Runtime.InteropServices.Marshal.Copy(configPtr, ConfigInts, 0, 2)
+            Runtime.InteropServices.Marshal.FreeHGlobal(configPtr)
             If ConfigInts(1) = 0 Then
                 boolresult = EwfMgrClose(hEwfDevice)
                 Return True
