@@ -182,8 +182,8 @@ Partial Public Class Formcolor
         ' the click with no action.
         If Globals.CurrentPrivilegeLevel > Globals.PL_OPER Then Exit Sub
 
-        ' From here on, any exception is caught and discarded with no message or log entry, unlike
-        ' the other handlers in this form.
+        ' From here on, any exception is caught, shown and logged, the same as in the other
+        ' handlers in this form.
         Try
             ' Not binds tighter than Or, so this exits when the controller is inactive or when its
             ' OIT lock is set.
@@ -210,6 +210,8 @@ Partial Public Class Formcolor
                 Globals.MainForm.CallGauge(iLoopNum)
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR - LoopButtonClick")
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
@@ -299,6 +301,7 @@ Partial Public Class Formcolor
             ' Hard cap: with ten rows, a top row of 22 puts the last row at 31, the highest slot
             ' AddLoop scans.
             If (iRec > 22) Then iRec = 22
+            If iRec < 0 Then iRec = 0
 
             Globals.MainForm.TopLoopNum(Globals.UnitNumber) = iRec
 
@@ -541,6 +544,7 @@ Partial Public Class Formcolor
         MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
         newLoop.ShowDialog()
         MainForm.ChangeScreenDisp(RM.Rs("MAIN"))
+        newLoop.Dispose()
 
     End Sub
 
