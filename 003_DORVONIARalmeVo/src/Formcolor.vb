@@ -285,7 +285,7 @@ Partial Public Class Formcolor
                         ' The scan covers all 32 raw loops in goLoops, not just the filtered list,
                         ' so a filtered-out or inactive loop that cascades from this one still
                         ' makes it show "Source".
-                        If goLoops(iunit, i).CascadeFrom = Loops(iunit, n + ERecNo).LpNumber Then ESTemp = "Source"
+                        If Not (goLoops(iunit, i) Is Nothing) AndAlso goLoops(iunit, i).CascadeFrom = Loops(iunit, n + ERecNo).LpNumber Then ESTemp = "Source"
                     Next
                 Else
                     ' For a cascaded loop, the source loop's name is looked up in goLoops under
