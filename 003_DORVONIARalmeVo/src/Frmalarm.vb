@@ -415,6 +415,7 @@ Partial Public Class Frmalarm
             ' with its textbox.
             fNum.SetChangeItem(40)
             fNum.ShowDialog()
+            fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-textLowLimitA")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
@@ -435,6 +436,7 @@ Partial Public Class Frmalarm
             fNum.SetExistingValue(lblHighLimitA.Text, txtHighLimitA.Text)
             fNum.SetChangeItem(41)
             fNum.ShowDialog()
+            fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitA")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
@@ -453,6 +455,7 @@ Partial Public Class Frmalarm
             fNum.SetExistingValue(lblLowLimitD.Text, txtLowLimitD.Text)
             fNum.SetChangeItem(42)
             fNum.ShowDialog()
+            fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextLowLimitD")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
@@ -471,6 +474,7 @@ Partial Public Class Frmalarm
             fNum.SetExistingValue(lblHighLimitD.Text, txtHighLimitD.Text)
             fNum.SetChangeItem(43)
             fNum.ShowDialog()
+            fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitD")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
@@ -648,9 +652,9 @@ Partial Public Class Frmalarm
         If tmp = "255" Then
         Else
             ' A number only counts once a "|" follows it, so "3|12|" marks loops 3 and 12. Reading
-            ' stops at the first missing character or after 61 characters, and numbers with no
+            ' covers the whole string, and numbers with no
             ' matching button are ignored.
-            For cnt1 = 0 To 60
+            For cnt1 = 0 To Len(tmp) - 1
                 tmpStr = Mid(tmp, cnt1 + 1, 1)
                 If tmpStr = "" Then
                     Exit For
@@ -742,6 +746,7 @@ Partial Public Class Frmalarm
         ' Entry is bounded by the loop's own setpoint low and high limits.
         fNum.SetLimits(sDn, sUp)
         fNum.ShowDialog()
+        fNum.Dispose()
     End Sub
     Public Sub ChangeUnitUpdate(ByVal NewUnit As Integer)
         ' Closes this instance before asking the main form for the alarm screen.
