@@ -487,8 +487,8 @@ skipline:
                 numrecs = GetFileHisAlarms(c1, 200, ActiveAlarms)
                 If numrecs > 0 Then
                     For c = 0 To numrecs - 1
-                        If IsDate(ActiveAlarms(c).TimeOfAlarm) Then
-                            sNow = ActiveAlarms(c).TimeOfAlarm
+                        ' The alarm times are written in the invariant culture (SetNewFileAlarm).
+                        If Date.TryParse(ActiveAlarms(c).TimeOfAlarm, System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None, sNow) OrElse Date.TryParse(ActiveAlarms(c).TimeOfAlarm, sNow) Then
                             ' DateDiff counts whole day boundaries crossed. An alarm 31 days old
                             ' is removed, and one exactly 30 days old is kept.
                             If DateDiff(DateInterval.Day, sNow, VB.Now) > 30 Then
@@ -713,7 +713,7 @@ skipline:
                 sTiSt = ""
                 sTiSt = AlarmStructToString(RecArray(x))
                 ' add to string "per SDD"
-                tmpstr = tmpstr & sTiSt
+                tmpstr = tmpstr & sTiSt & ControlChars.CrLf
             Next x
 
             ' The file is rewritten through WriteTextFile using only the kept records. Lines
