@@ -1427,6 +1427,7 @@ Partial Module Module1
             ' update) is skipped. The error is shown to the user and not rethrown.
             MsgBox("Error In BuildConfig Info - " & ex.ToString & ". Stack trace= " & ex.StackTrace)
         End Try
+        Return UnitCfgInfo
 
     End Function
 
