@@ -92,6 +92,8 @@ Partial Module Module1
         bRet = ExitWindowsEx(6, 0)
         If bRet = Nothing Then
             MsgBox("Reboot failed")
+            bRet = CloseHandle(hToken)
+            bRet = CloseHandle(hProcess)
         End If
     End Sub
 
@@ -267,6 +269,8 @@ Partial Module Module1
                 If Not (TSKey Is Nothing) Then TSKey.Flush()
                 If Not (TZKey Is Nothing) Then TZKey.Flush()
             End If
+            If Not (TSKey Is Nothing) Then TSKey.Close()
+            If Not (TZKey Is Nothing) Then TZKey.Close()
 
 
             ' The volume name is passed as a null-terminated wide string. vol(40) leaves enough
@@ -296,6 +300,7 @@ Partial Module Module1
             ' Only the first two 32-bit fields of the returned configuration are read, and the
             ' second one decides the branch below.
             System.Runtime.InteropServices.Marshal.Copy(VolStatus, EwfInt, 0, 2)
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(VolStatus)
             VolConfig = EwfInt(1)
             ' Registry edits are committed through the write filter before the reboot so they
             ' survive it. Because every edit above is skipped once it is in place, the next start
@@ -466,12 +471,14 @@ Partial Module Module1
         Dim sRet As String
         Dim iEqPos As Integer
         Dim bValidCfg As Boolean
+        Dim sDefText As String
 
         bValidCfg = True
 
         sFile = "CONTROL" & CStr(iUnit) & ".CFG"
         sAct = "D:\Active\" & sFile
         sDef = gsDefFile
+        sDefText = vbLf & System.IO.File.ReadAllText(sDef)
 
         fAct = New System.IO.StreamReader(sAct)
         fDef = New System.IO.StreamReader(sDef)
@@ -488,6 +495,11 @@ Partial Module Module1
                 bValidCfg = False
                 GoTo SkipItem
             End If
+            ' An active key that the default template does not have at all is dropped.
+            Do While InStr(sBufAct, "=") > 0 AndAlso InStr(sDefText, vbLf & Microsoft.VisualBasic.Left(sBufAct, InStr(sBufAct, "="))) = 0
+                sBufAct = fAct.ReadLine()
+                bValidCfg = False
+            Loop
             iEqPos = InStr(sBufDef, "=")
             If iEqPos = 0 Then
                 'This line in the default file does not contain an '=' sign, must be a section name
