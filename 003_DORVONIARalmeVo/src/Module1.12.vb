@@ -1688,8 +1688,7 @@ Partial Module Module1
                         .DispNum = NextLp + 1
                         .Active = 1
                         ' The CO2 range here is 0.737 times the unit range, with no 510 override.
-                        ' OutputMult is not assigned in this block, so it keeps the constructor's
-                        ' value.
+                        ' OutputMult is 20, as for the other CO2 loops.
                         SetGasFloParams(loops(NextLp), UnitIni(Unit).TMFCRange * 0.737)
                         .EnableCalibration = 1
                         .PGain = 1
@@ -1705,6 +1704,7 @@ Partial Module Module1
                         .OutputAction = clsB310Loop.Action.AC_REVERSE
                         .OutputModuleA = 5
                         .OutputADevice = 7
+                        .OutputMult = 20
                         .OutputTypeA = clsB310Loop.OutType.DPR9000
                         .SetpointLowLimit = 0
                         .CascadeLowLimit = 0
