@@ -131,6 +131,7 @@ Partial Module Module1
         Dim Search As New System.Management.ManagementObjectSearcher("Select * from Win32_USBControllerDevice")
         QueryCollection1 = Search.Get
 
+        Try
         For Each USBControllerDevice In QueryCollection1
             ' Dependent is a WMI object path such as Win32_PnPEntity.DeviceID="...". With the
             ' quotes removed, everything after the first "=" is the device ID.
@@ -143,6 +144,7 @@ Partial Module Module1
             Query = New ManagementObjectSearcher("Select * From Win32_PnPEntity Where DeviceID = '" & DeviceID & "'")
             QueryCollection2 = Query.Get()
 
+            Try
             For Each PhysicalObj In QueryCollection2
                 ' A missing property becomes an empty string through CStr, so it never matches a
                 ' non-empty Name.
@@ -150,7 +152,15 @@ Partial Module Module1
                 If InStr(UCase(CStr(PhysicalObj("Description"))), UCase(Name)) > 0 Then Return True
                 If InStr(UCase(CStr(PhysicalObj("Manufacturer"))), UCase(Name)) > 0 Then Return True
             Next
+            Finally
+                QueryCollection2.Dispose()
+                Query.Dispose()
+            End Try
         Next
+        Finally
+            QueryCollection1.Dispose()
+            Search.Dispose()
+        End Try
 
         Return False
     End Function
@@ -169,6 +179,7 @@ Partial Module Module1
             SKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\New Brunswick Scientific\\CGBLU\\SBC", False)
 
             If Not SKey Is Nothing Then SBCType = CStr(SKey.GetValue("SBC Type", ""))
+            If Not SKey Is Nothing Then SKey.Close()
 
             Return SBCType
         Catch ex As Exception
