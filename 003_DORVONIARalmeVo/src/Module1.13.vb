@@ -456,6 +456,7 @@ Partial Module Module1
                 ' Copies the first two Int32 fields of that configuration into Counts; only
                 ' Counts(1) is used below.
                 Marshal.Copy(p, Counts, 0, 2)
+                Marshal.FreeHGlobal(p)
                 ' Pending settings are committed from the overlay before any filter-state
                 ' handling, and the reboot makes them take effect. The state check then happens on
                 ' the next start.
@@ -566,6 +567,7 @@ Partial Module Module1
             'Query DevicePath key value
             result = RegQueryValueEx(SubKey, KeyString, 0, SubKeyType, Value(0), ValueLength)
             If result <> ERROR_SUCCESS Then
+                RegCloseKey(SubKey)
                 Return False
             End If
             ValString = ""
@@ -577,19 +579,20 @@ Partial Module Module1
             Next
             If InStr(ValString, """C:\Edgeport Drivers""") > 0 And SubKeyType = REG_EXPAND_SZ Then
                 'OK
+                RegCloseKey(SubKey)
             Else
                 'Write new DevicePath value
                 ValString = "%SystemRoot%\inf;""C:\Edgeport Drivers"""
                 ' ValueLength is the character count, one byte per character. The array gets one
-                ' extra slot for a zero terminator, but only ValueLength bytes are passed to
-                ' RegSetValueEx.
+                ' extra slot for a zero terminator, and ValueLength + 1 bytes are passed to
+                ' RegSetValueEx so the terminator is stored too.
                 ValueLength = Len(ValString)
                 ReDim Value(ValueLength)
                 For j = 0 To ValueLength - 1
                     Value(j) = Asc(Mid(ValString, j + 1, 1))
                 Next j
                 Value(ValueLength) = 0
-                result = RegSetValueEx(SubKey, KeyString, 0, REG_EXPAND_SZ, Value(0), ValueLength)
+                result = RegSetValueEx(SubKey, KeyString, 0, REG_EXPAND_SZ, Value(0), ValueLength + 1)
                 'Close RegistryKey
                 RegCloseKey(SubKey)
                 If result <> ERROR_SUCCESS Then
@@ -673,6 +676,7 @@ Partial Module Module1
                     If InStr(ConfigString, Port7) > 0 Then Found += 1
                     If InStr(ConfigString, Port8) > 0 Then Found += 1
                 End While
+                EPConfig.Close()
 
                 'A device name with command characters is not passed to the batch files
                 If DeviceString.IndexOfAny(New Char() {"&"c, "|"c, "<"c, ">"c, "^"c, """"c, "%"c}) >= 0 Then
