@@ -1,6 +1,7 @@
 Option Strict Off
 Option Explicit On
 Imports System.Management
+Imports System.Collections.Generic
 
 
 Partial Module Module1
@@ -23,8 +24,11 @@ Partial Module Module1
         Dim strDItem As String
         Dim sngIndex As Integer
 
-        Dim sthActive As IO.StreamReader
-        Dim sthDefault As IO.StreamReader
+        Dim sthActive As IO.StreamReader = Nothing
+        Dim sthDefault As IO.StreamReader = Nothing
+        Dim lstActive As New List(Of String)
+        Dim iASect As Integer = 0
+        Dim iFound As Integer
         Dim sthOut As IO.StreamWriter
 
         Dim strTemp As String
@@ -36,23 +40,29 @@ Partial Module Module1
         strActive = "D:\Active\CONTROL" & iUnit & ".CFG"
         strDefault = gsDefFile
 
+        Try
         'Open the active and default files for reading
         sthActive = New IO.StreamReader(strActive)
         sthDefault = New IO.StreamReader(strDefault)
 
         strTemp = ""
-        ' The active file is read with a single forward cursor (strAItem) that advances only on a
-        ' match. Default lines drive the loop, and active lines are consumed strictly in order.
+        ' The active file is read up to its end or first blank line into lstActive. Default lines
+        ' drive the loop, and each one is looked up in the matching active section, after the
+        ' last line kept.
         strDItem = sthDefault.ReadLine()
 
         strAItem = sthActive.ReadLine()
+        While strAItem <> ""
+            lstActive.Add(strAItem)
+            strAItem = sthActive.ReadLine()
+        End While
         ' ReadLine returns Nothing at end of file, and VB treats Nothing as equal to "". The walk
-        ' therefore stops at the end of the default file or at its first blank line. Any active
-        ' lines not yet consumed at that point are not written back.
+        ' therefore stops at the end of the default file or at its first blank line. Active
+        ' lines that no default line matched are not written back.
         While strDItem <> ""
-            ' Once the active file runs out (or hits a blank line), every remaining default line
+            ' When the active file is empty (or starts with a blank line), every default line
             ' is copied as-is and flagged as a replacement.
-            If strAItem = "" Then
+            If lstActive.Count = 0 Then
                 strTemp &= strDItem & vbCrLf
                 bGood = False
             Else
@@ -68,24 +78,27 @@ Partial Module Module1
                     If sngIndex > 1 Then
                         ' Compares up to and including the "]", so "[PID]" matches an active
                         ' "[PID]" line regardless of anything after the bracket.
-                        If Left(strDItem, sngIndex) = Left(strAItem, sngIndex) Then
+                        iFound = FindActiveLine(lstActive, Left(strDItem, sngIndex), 0, False)
+                        If iFound >= 0 Then
                             'Just save the found value
-                            strTemp &= strAItem & vbCrLf
-                            strAItem = sthActive.ReadLine()
+                            strTemp &= lstActive(iFound) & vbCrLf
+                            iASect = iFound + 1
                         Else
                             strTemp &= strDItem & vbCrLf
+                            iASect = lstActive.Count
                             bGood = False
                         End If
                     End If
                 Else
                     ' The prefix includes the "=", so "Gain=" will not match "GainHi=5". Example:
-                    ' default "A=1","B=2" against active "B=5". "A=" does not match "B=", so "A=1"
-                    ' is written and the cursor stays on "B=5". Next, "B=" matches and "B=5" is
-                    ' kept.
-                    If Left(strDItem, sngIndex) = Left(strAItem, sngIndex) Then
+                    ' default "A=1","B=2" against active "B=5". No "A=" line follows in the section,
+                    ' so "A=1" is written. Next, "B=" is found and "B=5" is kept. The search goes on
+                    ' after the line kept, so a key that a section holds twice (Dispnum) keeps both.
+                    iFound = FindActiveLine(lstActive, Left(strDItem, sngIndex), iASect, True)
+                    If iFound >= 0 Then
                         'Save the existing item
-                        strTemp &= strAItem & vbCrLf
-                        strAItem = sthActive.ReadLine()
+                        strTemp &= lstActive(iFound) & vbCrLf
+                        iASect = iFound + 1
                     Else
                         strTemp &= strDItem & vbCrLf
                         bGood = False
@@ -95,9 +108,11 @@ Partial Module Module1
             strDItem = sthDefault.ReadLine()
         End While
 
+        Finally
         ' Both readers must be closed before the active file is deleted and reopened for writing.
-        sthActive.Close()
-        sthDefault.Close()
+        If sthActive IsNot Nothing Then sthActive.Close()
+        If sthDefault IsNot Nothing Then sthDefault.Close()
+        End Try
 
         'Delete the active file
         DeleteFile(strActive)
@@ -116,6 +131,20 @@ Partial Module Module1
             MsgFlag = True
         End If
     End Sub
+
+    ''' <summary>
+    ''' Returns the index of the first line from iStart that begins with strPrefix, or -1. When
+    ''' bInSection is set, the search stops at the next section header.
+    ''' </summary>
+    Private Function FindActiveLine(ByVal lstLines As List(Of String), ByVal strPrefix As String, _
+        ByVal iStart As Integer, ByVal bInSection As Boolean) As Integer
+        Dim ii As Integer
+        For ii = iStart To lstLines.Count - 1
+            If Left(lstLines(ii), Len(strPrefix)) = strPrefix Then Return ii
+            If bInSection AndAlso InStr(lstLines(ii), "=") = 0 AndAlso InStr(lstLines(ii), "]") > 1 Then Exit For
+        Next ii
+        Return -1
+    End Function
 
     ''' <summary>
     ''' Scans every unit (0 to 3) and loop slot (0 to 31) in goLoops. Only air/CO2, agitation,
@@ -168,6 +197,7 @@ Partial Module Module1
                 ' failed-logon path also disables the main buttons; cancel leaves them as they
                 ' were.
                 CurrentPrivilegeLevel = 100
+                frmLogon.Dispose()
                 Exit Sub
             End If
 
@@ -192,7 +222,9 @@ Partial Module Module1
             frmLogon.Dispose()
 
         Catch ex As System.Exception
-
+            MsgBox("Logon Failed - No User Logged On" & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "Security System")
+            CurrentPrivilegeLevel = 100
+            MainForm.SetMainButtonEnable(False)
         End Try
     End Sub
 
@@ -611,21 +643,20 @@ Partial Module Module1
             strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "TMFC" & tmpStr & "Offset")
             strOldVal = GetString(tmpStart, "TMFC" & tmpStr & "Offset")
             ' The comparison is on text, so "1.0" against "1" still rewrites the config. A key
-            ' missing from the backup reads as "", and it is written over any non-empty config
-            ' value.
-            If strNewVal <> strOldVal Then
+            ' missing from the backup reads as "", and the config value is then left as it is.
+            If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
                 SaveControlIniValue(Unit, "TMFC" & tmpStr & "Offset", strNewVal)
             End If
 
             strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "TMFC" & tmpStr & "ZeroStd")
             strOldVal = GetString(tmpStart, "TMFC" & tmpStr & "ZeroStd")
-            If strNewVal <> strOldVal Then
+            If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
                 SaveControlIniValue(Unit, "TMFC" & tmpStr & "ZeroStd", strNewVal)
             End If
 
             strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "TMFC" & tmpStr & "CalGain")
             strOldVal = GetString(tmpStart, "TMFC" & tmpStr & "CalGain")
-            If strNewVal <> strOldVal Then
+            If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
                 SaveControlIniValue(Unit, "TMFC" & tmpStr & "CalGain", strNewVal)
             End If
 
@@ -665,55 +696,55 @@ Partial Module Module1
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "PressureControl")
         strOldVal = GetString(tmpStart, "PressureControl")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "PressureControl", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "MagneticDrive")
         strOldVal = GetString(tmpStart, "MagneticDrive")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "MagneticDrive", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "CoolingMode")
         strOldVal = GetString(tmpStart, "CoolingMode")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "CoolingMode", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "FermOverlay")
         strOldVal = GetString(tmpStart, "FermOverlay")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "FermOverlay", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "ExhaustCondenser")
         strOldVal = GetString(tmpStart, "ExhaustCondenser")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "ExhaustCondenser", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "OverlayMix")
         strOldVal = GetString(tmpStart, "OverlayMix")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "OverlayMix", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "OverlayTMFC")
         strOldVal = GetString(tmpStart, "OverlayTMFC")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "OverlayTMFC", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "VesselSize")
         strOldVal = GetString(tmpStart, "VesselSize")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "VesselSize", strNewVal)
         End If
 
         strNewVal = GetCalibrationItem(Unit, "CONTROLLER", "ControlMode")
         strOldVal = GetString(tmpStart, "ControlMode")
-        If strNewVal <> strOldVal Then
+        If strNewVal <> "" AndAlso strNewVal <> strOldVal Then
             SaveControlIniValue(Unit, "ControlMode", strNewVal)
         End If
 
@@ -945,6 +976,7 @@ Partial Module Module1
             oUserKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\\DorvoRia\\CGBLU\\SBC", False)
             If Not oUserKey Is Nothing Then
                 l_SBCType = CStr(oUserKey.GetValue("SBC Type", ""))
+                oUserKey.Close()
             End If
             Return l_SBCType
         Catch ex As System.Exception
