@@ -36,6 +36,7 @@ Partial Module Module1
         Dim sCurr As String
         Dim sPump() As String
         Dim i As Int32
+        Dim UnitNumber As Int32 = iUnit
         Try
             i = 0
             sCurr = ""
@@ -320,7 +321,7 @@ Partial Module Module1
                     sRet = "No match"
                     iParse = iPos1
                     iPos1 = InStr(iParse + 1, sVal, Chr(13))
-                    If iPos1 = 0 Then iParse = 1 Else iParse = iPos1 + 2
+                    If iPos1 = 0 Then Exit Do Else iParse = iPos1 + 2
                 End If
             Loop Until sRet = ""
 
@@ -451,14 +452,15 @@ Partial Module Module1
     End Sub
 
     ''' <summary>
-    ''' The stored text is read back from the loop after the CSng conversion, so it reflects the
+    ''' The stored text is the value after the CSng conversion, read back from the loop when
+    ''' hardware is present, so it reflects the
     ''' Single-rounded value rather than the Double passed in. A value such as 7.5 is stored as 7.5,
     ''' while values with no exact Single form gain extra digits.
     ''' </summary>
     Public Sub ChangeSetPoint(ByVal iUnit As Int32, _
                                ByVal iLoop As Int32, _
                                ByVal fValue As Double)
-        Dim fSP As Double
+        Dim fSP As Double = CSng(fValue)
         Dim sBaseField As String = "Setpoint"
 
         Try
