@@ -425,7 +425,7 @@ Partial Module Module1
                 LoopDevice = [Module] - 7
                 bIsTMFC = True
             End If
-            If bIsTMFC Then
+            If bIsTMFC And bHasHdw Then
                 SaveControlIniValue(iUnit, "TMFC" & sTMFCChar & "Offset", CStr(fCalPoint(1)))
                 ' TMFCOffset holds an Integer, so CInt rounds the offset to the nearest whole
                 ' number, with halves going to even (2.5 becomes 2). The ini file and the
@@ -467,7 +467,6 @@ Partial Module Module1
                 fCalPoint(0) = goLoops(iUnit, iLoop).CalSpanGain
                 fCalPoint(1) = goLoops(iUnit, iLoop).InputOffset
                 fCalPoint(2) = goLoops(iUnit, iLoop).ZeroStandard
-            End If
             SaveDBValue(iUnit, iLoop, sCalValue(0), CStr(fCalPoint(0)), False)
             SaveDBValue(iUnit, iLoop, sCalValue(1), CStr(fCalPoint(1)), False)
             SaveDBValue(iUnit, iLoop, sCalValue(2), CStr(fCalPoint(2)), True)
@@ -476,6 +475,7 @@ Partial Module Module1
             SaveCalibrationValue(iUnit, sDevice, sCalValue(2), CStr(fCalPoint(2)))
             Dim [Module] As Integer = goLoops(iUnit, iLoop).InputModule
             Dim LoopDevice As Integer = goLoops(iUnit, iLoop).InputDevice
+            Dim bIsTMFC As Boolean = False
             If [Module] = HdwType.B356 And LoopDevice > 2 And LoopDevice < 8 Then
                 LoopDevice = LoopDevice - HdwChn.Ch03
                 If LoopDevice = HdwChn.Ch00 Then
@@ -483,6 +483,14 @@ Partial Module Module1
                 Else
                     sTMFCChar = CStr(LoopDevice)
                 End If
+                bIsTMFC = True
+            End If
+            If [Module] >= HdwType.TMFC1 And [Module] <= HdwType.TMFC4 And LoopDevice = HdwChn.Ch00 Then
+                sTMFCChar = CStr([Module] - 7)
+                LoopDevice = [Module] - 7
+                bIsTMFC = True
+            End If
+            If bIsTMFC Then
                 SaveControlIniValue(iUnit, "TMFC" & sTMFCChar & "Offset", CStr(fCalPoint(1)))
                 UnitIni(iUnit).TMFCOffset(LoopDevice) = CInt(fCalPoint(1))
                 SaveControlIniValue(iUnit, "TMFC" & sTMFCChar & "ZeroStd", CStr(fCalPoint(2)))
@@ -492,6 +500,7 @@ Partial Module Module1
                 SaveCalibrationValue(iUnit, "CONTROLLER", "TMFC" & sTMFCChar & "Offset", CStr(fCalPoint(1)))
                 SaveCalibrationValue(iUnit, "CONTROLLER", "TMFC" & sTMFCChar & "ZeroStd", CStr(fCalPoint(2)))
                 SaveCalibrationValue(iUnit, "CONTROLLER", "TMFC" & sTMFCChar & "CalGain", CStr(fCalPoint(0)))
+            End If
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "ERROR:Module1-ChgSpanCalib")
@@ -511,11 +520,11 @@ Partial Module Module1
             If bHasHdw Then
                 goLoops(iUnit, iLoop).PumpCalFlowRate = fValue
                 ' The device name is read only when hardware is present. The calibration record is
-                ' written whether or not hardware is present.
+                ' written only when hardware is present.
                 sDevice = goLoops(iUnit, iLoop).LpName
             End If
             SaveDBValue(iUnit, iLoop, COLUMN, CStr(fValue), True)
-            SaveCalibrationValue(iUnit, sDevice, COLUMN, CStr(fValue))
+            If bHasHdw Then SaveCalibrationValue(iUnit, sDevice, COLUMN, CStr(fValue))
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "ERROR:Module1-ChgPumpCalib")
