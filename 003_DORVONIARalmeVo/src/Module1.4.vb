@@ -580,13 +580,13 @@ Partial Module Module1
             '*** If loop is TMFC then change controller.ini(true controller board settings)
             iInputMod = goLoops(iUnit, iLoop).InputModule
             ' This block sits outside the hardware check, so the loop's input module and device
-            ' are always read. With no hardware, the three dvalue entries are still 0 when they
-            ' are written below.
+            ' are always read. With no hardware, the three dvalue entries are still 0, so nothing
+            ' is written below.
             iInputDev = goLoops(iUnit, iLoop).InputDevice
             ' Only input devices 3 to 7 on the p_mfc module qualify, and they map to slots 0 to 4.
             ' Slot 0 is named "Ovl" and the others by number, so device 5 becomes slot 2 with keys
             ' TMFC2Offset, TMFC2ZeroStd and TMFC2CalGain.
-            If iInputMod = B310CTRL.clsB310Loop.InModule.module_p_mfc And iInputDev > 2 And iInputDev < 8 Then
+            If bHasHdw And iInputMod = B310CTRL.clsB310Loop.InModule.module_p_mfc And iInputDev > 2 And iInputDev < 8 Then
                 'tmfc device 3,4,5,6,7
                 iInputDev = iInputDev - 3
                 If iInputDev = 0 Then
