@@ -116,7 +116,8 @@ Partial Module Module1
                         If goLoops(iindex, i) Is Nothing = False Then _
                             SaveDBValue(iindex, i, sValue(1), CStr(goLoops(iindex, i).PumpTotalFlowRate), False)
                     Next i
-                    SaveDBValue(iindex, SPI_SCREENSAVETIMEOUT, sValue(1), CStr(goLoops(iindex, 31).PumpTotalFlowRate), True)
+                    If goLoops(iindex, 31) Is Nothing = False Then _
+                        SaveDBValue(iindex, SPI_SCREENSAVETIMEOUT, sValue(1), CStr(goLoops(iindex, 31).PumpTotalFlowRate), True)
                 Next iindex
                 If Not EvLogger Is Nothing Then
                     EvLogger.LogEvent(LogType.LOG_EVENT, _
@@ -516,7 +517,7 @@ Partial Module Module1
             ' This covers indices 0 through SPI_SCREENSAVETIMEOUT inclusive, one more than the
             ' per-loop save in the hourly block.
             For i = 0 To SPI_SCREENSAVETIMEOUT
-                If goLoops(Unit, i).LoopType = lpDOCasc Then
+                If goLoops(Unit, i) IsNot Nothing AndAlso goLoops(Unit, i).LoopType = lpDOCasc Then
                     goLoops(Unit, i).CascadeLinearity = Linearity
                 End If
             Next i
@@ -593,9 +594,9 @@ Partial Module Module1
                 Exit Sub
             Else
                 ' The +2 skips two characters after the section header. With the header at
-                ' position 1 of a 100-character file, the text is read from position 12 for 88
+                ' position 1 of a 100-character file, the text is read from position 12 for 89
                 ' characters.
-                nBound = Len(sIniInfo) - (nIndex + Len(sFind) + 2)
+                nBound = Len(sIniInfo) - (nIndex + Len(sFind) + 2) + 1
                 If (nBound > 0) Then
                     sRetString = Mid$(sIniInfo, nIndex + Len(sFind) + 2, nBound)
                 Else
