@@ -135,11 +135,11 @@ Partial Module Module1
                 ' Group data starts after the header and its two-character line break; e.g.
                 ' "[CONTROLLER]" (12 chars) at Pos 1 gives a start of 15. It runs to the end of
                 ' the file, not just to the next section.
-                diff = Len(sData) - (Pos + Len(sGroup) + 2)
+                diff = Len(sData) - (Pos + Len(sGroup) + 1)
                 ' When the header sits at the very end of the file, the group data is empty and
                 ' every field below takes its fallback value.
                 If diff > 0 Then
-                    sGroupData = Mid(sData, Pos + Len(sGroup) + 2, Len(sData) - (Pos + Len(sGroup) + 2))
+                    sGroupData = Mid(sData, Pos + Len(sGroup) + 2, Len(sData) - (Pos + Len(sGroup) + 1))
                 Else
                     sGroupData = ""
                 End If
@@ -594,6 +594,7 @@ Partial Module Module1
             If Not Dir(sFile) = "" Then
 
 
+                sFile2 = Path.ChangeExtension(sFile, ".DEF")
                 FileCopy(sFile, sFile2)
                 Kill(sFile)
             End If
