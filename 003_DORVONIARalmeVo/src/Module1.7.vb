@@ -53,9 +53,9 @@ Partial Module Module1
                             'defaults to modbus
                             sSCADAMode = "Modbus"
                             sConnectionType = "Serial"
-                            ' Writes 1 back to both memory and the main cfg file, so the next call
-                            ' takes the Case 1 branch.
-                            MainIni.SCADAMode = 1
+                            ' Writes 2 back to both memory and the main cfg file, so the next call
+                            ' takes the Case 2 branch.
+                            MainIni.SCADAMode = 2
                             SaveIniValue("SCADAMode", CStr(MainIni.SCADAMode))
                     End Select
 
@@ -322,6 +322,7 @@ Partial Module Module1
 
             'copy or delete the old
             If (Dir(sFile) <> "") Then
+                FileInfo = sFile & ".BAK"
                 FileCopy(sFile, FileInfo)
                 Kill(sFile)
             End If
@@ -695,7 +696,7 @@ Partial Module Module1
 
         Try
             'get current limits
-            If (bHasHdw = True And goLoops(iUnit, iLoop).Active = True) Then
+            If (bHasHdw = True AndAlso goLoops(iUnit, iLoop).Active = True) Then
                 ' The loop type and low limit are read only when hardware is present and the loop
                 ' is active; otherwise both stay 0, so a negative entry is raised to 0.
                 LoopType = CInt(goLoops(iUnit, iLoop).LoopType)
@@ -757,7 +758,7 @@ Partial Module Module1
 
         Try
             'get current limits
-            If (bHasHdw = True And goLoops(iUnit, iLoop).Active = True) Then
+            If (bHasHdw = True AndAlso goLoops(iUnit, iLoop).Active = True) Then
                 ' The high limit is read only when hardware is present and the loop is active;
                 ' otherwise fHigh stays 0, so any positive entry is stored as 0.
                 LoopType = CInt(goLoops(iUnit, iLoop).LoopType)
