@@ -216,10 +216,9 @@ Partial Module Module1
 
             sEndSearch = vbCrLf
 
-            ' The first occurrence of sSection anywhere in the section text is the one replaced.
-            ' The name must not appear earlier in the section inside another key or value, and
+            ' The key is matched only where it starts a line and is directly followed by "=";
             ' case is ignored.
-            lSTp2 = InStr(1, s(10), sSection, CompareMethod.Text)
+            lSTp2 = InStr(1, s(10), vbCrLf & sSection & "=", CompareMethod.Text)
             If lSTp2 <= 0 Then
                 Exit Sub
             End If
@@ -229,7 +228,7 @@ Partial Module Module1
                 Exit Sub
             End If
             lSTp4 = InStr(CInt(lEQpos + 1), s(10), sEndSearch, CompareMethod.Text)
-            If lStrEnd <= lEQpos Then
+            If lSTp4 <= lEQpos Then
                 Exit Sub
             End If
 
