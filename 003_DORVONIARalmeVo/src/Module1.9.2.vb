@@ -533,8 +533,8 @@ Partial Module Module1
                 iAlmSize = GetFileHisAlarms(iCntr2, 200, sAry)
                 If iAlmSize > 0 Then
                     For iCntr1 = 0 To iAlmSize - 1
-                        ' A time that CDate cannot parse ends the purge for all remaining units.
-                        dTemp1 = CDate(sAry(iCntr1).TimeOfAlarm)
+                        ' A time that cannot be parsed ends the purge for all remaining units.
+                        dTemp1 = Date.Parse(sAry(iCntr1).TimeOfAlarm, System.Globalization.DateTimeFormatInfo.InvariantInfo)
                         If (DateDiff(DateInterval.Day, dTemp1, Now) > 30) Then
                             RemoveHisRecord(iCntr2, sAry(iCntr1).idx)
                         End If
@@ -761,7 +761,7 @@ Partial Module Module1
             For iCntr = 1 To iMax
                 sTemp2 = ""
                 sTemp2 = AlarmStructToString(oAlmAry(iCntr))
-                sTmpOut = sTmpOut & sTemp2
+                sTmpOut = sTmpOut & sTemp2 & vbNewLine
             Next
             WriteTextFile(sFile, sTmpOut, True)
 
