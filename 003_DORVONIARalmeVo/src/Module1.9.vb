@@ -1232,7 +1232,7 @@ Partial Module Module1
                 sLoopLineEnd = vbNewLine
 
                 ' Now where does the Section Start and End...
-                iSectionStart = InStr(1, sFile(10), sSection, vbTextCompare)
+                iSectionStart = InStr(1, sFile(10), vbNewLine & sSection & "=", vbTextCompare)
 
                 'Make sure ti is greater than 0...
                 If iSectionStart > 0 Then
@@ -1241,10 +1241,8 @@ Partial Module Module1
 
                     ' Make sure we are not before the Start of this Section or not = to it...
                     If iSectionEnd <= iSectionStart Then
-                        ' The key search takes the first occurrence within the loop section
-                        ' and ignores case. A key whose text also appears earlier in the
-                        ' section, inside another key's name or value, is matched at that
-                        ' earlier spot.
+                        ' The key search ignores case and matches the key only where it
+                        ' starts a line and is directly followed by "=".
                         Exit Sub
                     End If
 
@@ -1252,7 +1250,7 @@ Partial Module Module1
                     iSectionLineEnd = InStr(iSectionEnd + 1, sFile(10), sLoopLineEnd, vbTextCompare)
 
                     'Make sure we are not before the Start of this Loop...
-                    If iLoopLineEnd <= iSectionEnd Then
+                    If iSectionLineEnd <= iSectionEnd Then
                         Exit Sub
                     End If
 
@@ -1260,8 +1258,7 @@ Partial Module Module1
                     ' only the characters between them are replaced and the break is kept.
                     ' Example: a line "SP=37.0" followed by a break, with sSection "SP" and
                     ' sValue "38.5", becomes "SP=38.5" followed by the same break. If no break
-                    ' follows within the section, Mid receives a start of 0 and raises, so
-                    ' nothing is written.
+                    ' follows within the section, nothing is written.
                     sFile(2) = Mid(sFile(10), 1, iSectionEnd)
                     ' sFile(3) = value to update
                     sFile(4) = Mid(sFile(10), iSectionLineEnd)
