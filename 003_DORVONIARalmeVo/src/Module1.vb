@@ -57,7 +57,7 @@ Partial Module Module1
 	Public Const HKEY_CURRENT_USER As Long = &H80000001
 	Public Const HKEY_LOCAL_MACHINE As Long = &H80000002
 	
-	Public Const HKEY_USERS As Long = &H80000002
+	Public Const HKEY_USERS As Long = &H80000003
 	
 	'Registry Keys Options
 	Public Const KEY_QUERY_VALUE As Integer = &H1&
