@@ -28,7 +28,7 @@ Public Class clsSecurity
         Dim NewUser As clsUserInfo
         Dim BytesRead As Int32
         Dim bBuff(63) As Byte
-        Dim strmData As System.IO.FileStream
+        Dim strmData As System.IO.FileStream = Nothing
 
         Try
             strmData = System.IO.File.Open(FilePath, IO.FileMode.Open)
@@ -41,6 +41,8 @@ Public Class clsSecurity
             Loop While BytesRead = 64
             strmData.Close()
         Catch ex As Exception
+        Finally
+            If Not strmData Is Nothing Then strmData.Close()
         End Try
     End Sub
 
@@ -63,7 +65,7 @@ Public Class clsSecurity
 
     Public Sub AddUser(ByVal Name As String, ByVal PW As String, ByVal PL As Integer)
         Dim u As clsUserInfo
-        If Name = "Service" Then Exit Sub
+        If UCase(Name) = "SERVICE" Then Exit Sub
 
         Try
             u = m_Users.Item(UCase(Name))
@@ -85,7 +87,7 @@ Public Class clsSecurity
 
     Public Sub RemoveUser(ByVal Name As String)
         Dim u As clsUserInfo
-        If Name = "Service" Then Exit Sub
+        If UCase(Name) = "SERVICE" Then Exit Sub
 
         Try
             u = m_Users.Item(UCase(Name))
@@ -159,11 +161,11 @@ Public Class clsSecurity
             Enabled = m_Enabled
         End Get
         Set(ByVal Value As Boolean)
-            If m_CurrentUser.PrivilegeLevel <> 0 Then Exit Property
+            If m_CurrentUser Is Nothing OrElse m_CurrentUser.PrivilegeLevel <> 0 Then Exit Property
 
             If Value = True And m_Enabled = False Then
                 If System.IO.File.Exists(m_BkFile) Then
-                    System.IO.File.Copy(m_BkFile, m_File)
+                    System.IO.File.Copy(m_BkFile, m_File, True)
                     System.IO.File.Delete(m_BkFile)
                     m_Users = Nothing
                     m_Users = New Collection
