@@ -32,8 +32,9 @@ Public Class clsSecurity
 	Private Sub ReadSecurityFile(ByVal FilePath As String)
 		Dim BytesRead As Integer
 		Dim bBuff(63) As Byte
+		Dim IOFile As System.IO.FileStream = Nothing
 		Try
-			Dim IOFile As System.IO.FileStream = System.IO.File.Open(FilePath, System.IO.FileMode.Open)
+			IOFile = System.IO.File.Open(FilePath, System.IO.FileMode.Open)
 			Dim tmpusr As clsUserInfo
 			Do
 				BytesRead = IOFile.Read(bBuff, 0, 64)
@@ -44,6 +45,8 @@ Public Class clsSecurity
 			Loop Until BytesRead <> 64
 			IOFile.Close()
 		Catch exc As Exception
+		Finally
+			If Not IOFile Is Nothing Then IOFile.Close()
 		End Try
 	End Sub
 
@@ -64,7 +67,7 @@ Public Class clsSecurity
 
 	Public Sub AddUser(ByVal Name As String, ByVal PW As String, ByVal PL As Integer)
 
-		If Name = "Service" Then Exit Sub
+		If UCase(Name) = "SERVICE" Then Exit Sub
 
 		Dim tmpusr As clsUserInfo
 		Try
@@ -88,7 +91,7 @@ Public Class clsSecurity
 
 	Public Sub RemoveUser(ByVal Name As String)
 
-		If Name = "Service" Then Exit Sub
+		If UCase(Name) = "SERVICE" Then Exit Sub
 
 		Dim tmpusr As clsUserInfo
 		Try
@@ -162,10 +165,10 @@ Public Class clsSecurity
             Return m_Enabled
         End Get
         Set(ByVal value As Boolean)
-            If m_CurrentUser.PrivilegeLevel <> 0 Then Exit Property
+            If m_CurrentUser Is Nothing OrElse m_CurrentUser.PrivilegeLevel <> 0 Then Exit Property
             If value = True And m_Enabled = False Then
                 If System.IO.File.Exists(m_BkFile) Then
-                    System.IO.File.Copy(m_BkFile, m_File)
+                    System.IO.File.Copy(m_BkFile, m_File, True)
                     System.IO.File.Delete(m_BkFile)
                     m_Users = Nothing
                     m_Users = New Collection
