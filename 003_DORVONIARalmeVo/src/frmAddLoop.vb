@@ -391,6 +391,7 @@ Partial Public Class frmAddLoop
 			dlgKbd.SetMasterCtl(txtLpName)
 			dlgKbd.SetExistingValue(RM.Rs("LPNM"), txtLpName.Text)
 			dlgKbd.ShowDialog()
+			dlgKbd.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AddLp-Keybd")
 			If EvLogger IsNot Nothing Then
@@ -1249,7 +1250,7 @@ Partial Public Class frmAddLoop
             frmProg.Refresh()
         End If
 
-        If Not frmProg Is Nothing Then frmProg.Hide()
+        If Not frmProg Is Nothing Then frmProg.Close()
 
 		' The screen is reset only when the loop moves into or out of the pump types. Per MBText,
 		' pump loops appear on the Pumps screen and not on the Summary screen.
@@ -1292,6 +1293,7 @@ Partial Public Class frmAddLoop
 		dlgInNum.SetLimits(0, 10000)
 		dlgInNum.Cascade(0, RM.Rs("USLP"))
 		dlgInNum.ShowDialog()
+		dlgInNum.Dispose()
 
 		Try
 			' Reformats the value after the number pad closes. Text that is not a number is left
@@ -1313,6 +1315,7 @@ Partial Public Class frmAddLoop
 		dlgInNum.SetLimits(1, 10000)
 		dlgInNum.Cascade(0, RM.Rs("USLP"))
 		dlgInNum.ShowDialog()
+		dlgInNum.Dispose()
 
 		Try
 			txtNorm.Text = Format(CSng(txtNorm.Text), "###0.00")
@@ -1332,6 +1335,7 @@ Partial Public Class frmAddLoop
 		dlgInNum.SetLimits(0, 10000)
 		dlgInNum.Cascade(0, RM.Rs("USLP"))
 		dlgInNum.ShowDialog()
+		dlgInNum.Dispose()
 
 		Try
 			txtPGain.Text = Format(CSng(txtPGain.Text), "##0.00")
@@ -1351,6 +1355,7 @@ Partial Public Class frmAddLoop
 		dlgInNum.SetLimits(0, 10000)
 		dlgInNum.Cascade(0, RM.Rs("USLP"))
 		dlgInNum.ShowDialog()
+		dlgInNum.Dispose()
 	End Sub
 
 	Private Sub txtSPL_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSPL.Click
@@ -1365,6 +1370,7 @@ Partial Public Class frmAddLoop
 		dlgInNum.SetLimits(-10000, 10000)
 		dlgInNum.Cascade(0, RM.Rs("USLP"))
 		dlgInNum.ShowDialog()
+		dlgInNum.Dispose()
 	End Sub
 
 
@@ -1382,6 +1388,7 @@ Partial Public Class frmAddLoop
 			dlgKbd.SetMasterCtl(txtUnits)
 			dlgKbd.SetExistingValue(RM.Rs("UNITS"), txtUnits.Text)
 			dlgKbd.ShowDialog()
+			dlgKbd.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:AddLp-Keybd")
 			If EvLogger IsNot Nothing Then
@@ -1792,11 +1799,11 @@ Partial Public Class frmAddLoop
 		' is preselected.
 		iCfg = goLoops(m_Unit, m_Loop).PWMPeriod
 		If iCfg < 24 Or iCfg > 31 Then
-			' The RS232 options are enabled only after ScanSerialPorts has added a port, so index
-			' 0 exists whenever this runs.
-			cmbPort.SelectedIndex = 0
+			' The port list is empty when ScanSerialPorts found no port, so index 0 is selected
+			' only when it exists.
+			If cmbPort.Items.Count > 0 Then cmbPort.SelectedIndex = 0
 		Else
-			cmbPort.SelectedIndex = 0
+			If cmbPort.Items.Count > 0 Then cmbPort.SelectedIndex = 0
 			sPort = "Port " & CStr(iCfg - 23)
 			For I = 0 To cmbPort.Items.Count - 1
 				If cmbPort.Items(I) = sPort Then
@@ -1844,7 +1851,7 @@ Partial Public Class frmAddLoop
             RemoveLoop(m_Unit, m_Loop, True)
             frmProg.pbProgress.Value = 31
             frmProg.Refresh()
-            Call frmProg.Hide()
+            Call frmProg.Close()
             Me.Close()
             ' Removing a pump loop keeps the current screen. Removing any other loop returns to
             ' screen 0.
@@ -1986,6 +1993,7 @@ Partial Public Class frmAddLoop
 		dlgInNum.SetLimits(-10000, 10000)
 		dlgInNum.Cascade(0, RM.Rs("USLP"))
 		dlgInNum.ShowDialog()
+		dlgInNum.Dispose()
 	End Sub
 
 	Private Sub txtHRng_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtHRng.Click
@@ -1999,6 +2007,7 @@ Partial Public Class frmAddLoop
 		dlgInNum.SetLimits(-10000, 10000)
 		dlgInNum.Cascade(0, RM.Rs("USLP"))
 		dlgInNum.ShowDialog()
+		dlgInNum.Dispose()
 	End Sub
 
 	Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -2032,6 +2041,7 @@ Partial Public Class frmAddLoop
 				dlg.Message = "EwfMgrOpenProtected failed - make sure volume exists."
 				dlg.ShowDialog()
 				dlg = Nothing
+				bEPConfigFlag = False
 				Exit Sub
 			End If
 
@@ -2046,8 +2056,10 @@ Partial Public Class frmAddLoop
 				dlg.ShowDialog()
 				dlg = Nothing
 				cbClosed = EwfMgrClose(ewfHandle)
+				bEPConfigFlag = False
 				Exit Sub
 			End If
+			Runtime.InteropServices.Marshal.FreeHGlobal(ewfConfig)
 
 			' EwfMgrCommit has the write filter keep the overlay's changes at the next restart.
 			' This lets the driver installation survive the reboot that follows.
