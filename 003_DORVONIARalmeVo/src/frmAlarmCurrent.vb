@@ -505,6 +505,7 @@ Partial Public Class frmAlarmCurrent
             ' UBound >= 12 means 13 or more records, so scrolling applies. Example: 15 records
             ' give UBound 14, and the offset is ibegin (0 to 3).
             If (UBound(aryAlarms)) >= DISPROWS Then
+                If ibegin > UBound(aryAlarms) - DISPROWS + 1 Then ibegin = UBound(aryAlarms) - DISPROWS + 1
                 TOfs = ibegin
             Else
                 TOfs = 0
@@ -1060,9 +1061,10 @@ Partial Public Class frmAlarmCurrent
             MainForm.ChangeScreen(0)
         Else
             iUnit = NewUnit
-            ' Loop 0 selects a single loop, not the all-loops value &HFF.
-            iLoop = 0
+            ' A single-loop view moves to loop 0. The all-loops value &HFF is kept.
+            If iLoop <> &HFF Then iLoop = 0
             UpdateCurrentAlarms()
+            SetupPanel4()
         End If
 
     End Sub
