@@ -297,9 +297,10 @@ Partial Public Class frmAlarmHistory
                 iItemCount = GetFileHisAlarms(iUnit, iLoop, aryAlms)
             End If
 
-            ' With no entries, the array is not resized. Index -1 on its single element tells
-            ' FillInTable to leave the index cell blank.
+            ' With no entries, the array is reset to a single element. Index -1 on that element
+            ' tells FillInTable to leave the index cell blank.
             If iItemCount = 0 Then
+                ReDim aryAlarms(0)
                 aryAlarms(0).Index = -1
                 Exit Sub
             End If
@@ -628,11 +629,13 @@ Partial Public Class frmAlarmHistory
         End If
 
         iUnit = NewUnit
-        ' Byte.MinValue is 0, so the new unit is listed for loop 0. The whole-unit list is reached
-        ' only when iLoop holds Byte.MaxValue.
-        iLoop = Byte.MinValue
+        iBegin = 0
+        ' A single-loop list moves to loop 0 (Byte.MinValue). The whole-unit list, iLoop
+        ' Byte.MaxValue, is kept.
+        If iLoop <> Byte.MaxValue Then iLoop = Byte.MinValue
         FillData()
         FillInTable()
+        SetupPanel4()
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
