@@ -32,6 +32,20 @@ Public Class frmBF115Casc
     ''' to 31 before acting, so 255 turns them all into no-ops.
     ''' </summary>
     Private DOLp As Integer
+    ''' <summary>
+    ''' True while a frmInNumber dialog opened from this screen is shown; Activated then leaves the
+    ''' boxes as they are so the edited value can be read.
+    ''' </summary>
+    Private InDialog As Boolean
+
+    Private Sub ShowInNumber(ByVal frmIn As frmInNumber)
+        InDialog = True
+        Try
+            frmIn.ShowDialog()
+        Finally
+            InDialog = False
+        End Try
+    End Sub
 
     Const CarbonDioxide As Integer = 0, Nitrogen As Integer = 1, Oxygen As Integer = 2, Air As Integer = 3
 
@@ -248,9 +262,10 @@ Public Class frmBF115Casc
 
     ''' <summary>
     ''' Activated fires whenever this form regains focus, including when a frmInNumber dialog opened
-    ''' from it closes. So the buttons and gain boxes are reset and rebuilt after every edit.
+    ''' from it closes. That reactivation is skipped, so the edited value is still in its box when read.
     ''' </summary>
     Private Sub frmBF115Casc_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+        If InDialog Then Exit Sub
 
         'Clear all the settings
         optAgit.Enabled = False
@@ -516,7 +531,7 @@ Public Class frmBF115Casc
             Quest = lblAgitLo.Text
             frmTemp.SetExistingValue(Quest, txtAgitLoLim.Text)
             frmTemp.SetLimits(goLoops(WrkgUnit, SelLp).SPLowLimit, goLoops(WrkgUnit, SelLp).SPHighLimit)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             If IsNumeric(txtAgitLoLim.Text) Then Call ChangeCascMinSet(WrkgUnit, SelLp, CSng(txtAgitLoLim.Text))
 
@@ -555,7 +570,7 @@ Public Class frmBF115Casc
             Quest = lblAgitHi.Text
             frmTemp.SetExistingValue(Quest, txtAgitHiLim.Text)
             frmTemp.SetLimits(goLoops(WrkgUnit, SelLp).SPLowLimit, goLoops(WrkgUnit, SelLp).SPHighLimit)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             ' The high limit goes through ChangeCascMaxSet; the low boxes use ChangeCascMinSet.
             If IsNumeric(txtAgitHiLim.Text) Then Call ChangeCascMaxSet(WrkgUnit, SelLp, CSng(txtAgitHiLim.Text))
@@ -597,7 +612,7 @@ Public Class frmBF115Casc
             Quest = lblO2Hi.Text
             frmTemp.SetExistingValue(Quest, txtO2HiLim.Text)
             frmTemp.SetLimits(goLoops(WrkgUnit, SelLp).SPLowLimit, goLoops(WrkgUnit, SelLp).SPHighLimit)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             If IsNumeric(txtO2HiLim.Text) Then Call ChangeCascMaxSet(WrkgUnit, SelLp, CSng(txtO2HiLim.Text))
 
@@ -636,7 +651,7 @@ Public Class frmBF115Casc
             Quest = lblO2Lo.Text
             frmTemp.SetExistingValue(Quest, txtO2LoLim.Text)
             frmTemp.SetLimits(goLoops(WrkgUnit, SelLp).SPLowLimit, goLoops(WrkgUnit, SelLp).SPHighLimit)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             If IsNumeric(txtO2LoLim.Text) Then Call ChangeCascMinSet(WrkgUnit, SelLp, CSng(txtO2LoLim.Text))
 
@@ -676,7 +691,7 @@ Public Class frmBF115Casc
             Quest = lblGasLo.Text
             frmTemp.SetExistingValue(Quest, txtGasLoLim.Text)
             frmTemp.SetLimits(goLoops(WrkgUnit, SelLp).SPLowLimit, goLoops(WrkgUnit, SelLp).SPHighLimit)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             If IsNumeric(txtGasLoLim.Text) Then Call ChangeCascMinSet(WrkgUnit, SelLp, CSng(txtGasLoLim.Text))
 
@@ -716,7 +731,7 @@ Public Class frmBF115Casc
             Quest = lblGasHi.Text
             frmTemp.SetExistingValue(Quest, txtGasHiLim.Text)
             frmTemp.SetLimits(goLoops(WrkgUnit, SelLp).SPLowLimit, goLoops(WrkgUnit, SelLp).SPHighLimit)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             If IsNumeric(txtGasHiLim.Text) Then Call ChangeCascMaxSet(WrkgUnit, SelLp, CSng(txtGasHiLim.Text))
 
@@ -746,7 +761,7 @@ Public Class frmBF115Casc
             frmTemp.SetExistingValue(Quest, txtDOIGain.Text)
             ' Gains are bounded by a fixed 0.001 to 1000, not by the loop's setpoint limits.
             frmTemp.SetLimits(0.001, 1000)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             ' The gain is sent to the DO loop itself, not to a cascade output.
             If IsNumeric(txtDOIGain.Text) Then Call ChangeIGain(WrkgUnit, DOLp, CSng(txtDOIGain.Text))
@@ -776,7 +791,7 @@ Public Class frmBF115Casc
             Quest = lblPGain.Text
             frmTemp.SetExistingValue(Quest, txtDOPGain.Text)
             frmTemp.SetLimits(0.001, 1000)
-            frmTemp.ShowDialog()
+            ShowInNumber(frmTemp)
             frmTemp.Dispose()
             If IsNumeric(txtDOPGain.Text) Then Call ChangePGain(WrkgUnit, DOLp, CSng(txtDOPGain.Text))
 
