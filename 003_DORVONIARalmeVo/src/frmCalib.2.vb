@@ -428,6 +428,8 @@ Partial Public Class frmCalib
             txtZero.Text = ""
             txtSpan.Text = ""
             lblRawCnt.Visible = True
+            lblRawCounts.Visible = True
+            cmdZero.Enabled = True
             cmdSpan.Enabled = True
             txtSpan.Enabled = True
             txtSpan.BackColor = System.Drawing.Color.White
@@ -456,6 +458,7 @@ Partial Public Class frmCalib
                 ' get no span entry at all.
                 If goLoops(m_UnitNumber, m_LoopNumber).LoopType = clsB310Loop.LpType.Sense Then
                     txtSpan.Visible = False
+                    cmdSpan.Visible = True
                     cmdSpan.Text = "Probe Data"
                 ElseIf goLoops(m_UnitNumber, m_LoopNumber).InputType = clsB310Loop.InType.ThumbWheel Then
                     txtSpan.Visible = False
