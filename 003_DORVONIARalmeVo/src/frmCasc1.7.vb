@@ -134,6 +134,7 @@ Partial Public Class frmCasc1
         ' Saving runs on the UI thread, so Refresh forces the progress window to paint now,
         ' not after the saves end.
         sPrg.Refresh()
+        Try
 
 
         ' Flags are zero-based and cascade numbers one-based: bCascDirty(0) is cascade 1 and
@@ -173,7 +174,9 @@ Partial Public Class frmCasc1
             SaveCasc(5)
         End If
 
-        sPrg.Close()
+        Finally
+            sPrg.Close()
+        End Try
         ' Repaints this screen where the progress window covered it.
         Me.Refresh()
 
@@ -201,7 +204,12 @@ Partial Public Class frmCasc1
             MainForm.ChangeScreen(0)
         Else
             ' if the current values have changed for any loops, save them first
-            SaveAllCascades()
+            For lp1 As Integer = 0 To 4
+                If bCascDirty(lp1) = True Then
+                    SaveAllCascades()
+                    Exit For
+                End If
+            Next lp1
             WrkgUnit = NewUnit
 
             FillAllcasc1()
