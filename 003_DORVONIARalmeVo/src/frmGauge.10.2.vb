@@ -92,8 +92,8 @@ Partial Public Class frmGauge
           ' Bounded to 1..10000. Deadband, tuning terms and display range set no limits here.
           frmCtlModal.SetLimits(1, 10000)
           frmCtlModal.ShowDialog()
-          frmCtlModal.Dispose()
       End Select
+      frmCtlModal.Dispose()
     Catch ex As Exception
       MsgBox(ex.Message + vbCrLf + vbCrLf + ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Gauge-NormalClick")
       If EvLogger Is Nothing Then
@@ -392,7 +392,8 @@ Outtahere:
       If goLoops(m_UnitNumber, m_LoopNumber).LoopType = 7 And iCtlMode <> 1 Then
         ' Style 7 loop means a lvl 2 tune loop (non-auto mode)
         ' so keep the OUT array >> show the value & label "OUT"
-        sgn = CInt(100.0 * (Val(lblOut2.Text) - Val(lblSetLowLim.Text)) / (Val(lblSetHighLim.Text) - Val(lblSetLowLim.Text)))
+        dBarDiff = Val(lblSetHighLim.Text) - Val(lblSetLowLim.Text)
+        If dBarDiff <> 0.0 Then sgn = CInt(100.0 * (Val(lblOut2.Text) - Val(lblSetLowLim.Text)) / dBarDiff) Else sgn = 0
         lblOut.Text = "Out"
         lblSetptUnits.Text = "( " & lblUnits.Text & " )"
       Else
