@@ -14,37 +14,37 @@ Partial Friend Class frmGauge
         Try
             ' Shows the loop's configuration and live readings in one message box for diagnosis.
             intLoopNumber = m_LoopNumber
-            strLoopName = goLoops(0, intLoopNumber).LpName
+            strLoopName = goLoops(m_UnitNumber, intLoopNumber).LpName
             MsgBox(strLoopName _
-                & vbCrLf & "LPNumber = " & goLoops(0, intLoopNumber).LpNumber _
-                & vbCrLf & "Active = " & goLoops(0, intLoopNumber).Active _
-                & vbCrLf & "PV = " & goLoops(0, intLoopNumber).CurrValue _
-                & vbCrLf & "Setpthilim   = " & goLoops(0, intLoopNumber).SPHighLimit _
-                & vbCrLf & "Setptlowlim  = " & goLoops(0, intLoopNumber).SPLowLimit _
-                & vbCrLf & "Setpt  = " & goLoops(0, intLoopNumber).SetPoint _
-                & vbCrLf & "P Gain = " & goLoops(0, intLoopNumber).PGain _
-                & vbCrLf & "I Gain = " & goLoops(0, intLoopNumber).IGain _
-                & vbCrLf & "D Gain = " & goLoops(0, intLoopNumber).DGain _
-                & vbCrLf & "InputDevice = " & goLoops(0, intLoopNumber).InputDevice _
-                & vbCrLf & "InputModule = " & goLoops(0, intLoopNumber).InputModule _
-                & vbCrLf & "InputType = " & goLoops(0, intLoopNumber).InputType _
-                & vbCrLf & "mAmp0To20 = " & goLoops(0, intLoopNumber).mAmp0To20 _
-                & vbCrLf & "LoopType = " & goLoops(0, intLoopNumber).LoopType _
-                & vbCrLf & "Norm Const = " & goLoops(0, intLoopNumber).NormConst _
-                & vbCrLf & "PWM Period = " & goLoops(0, intLoopNumber).PWMPeriod _
-                & vbCrLf & "InputOffset = " & goLoops(0, intLoopNumber).InputOffset _
-                & vbCrLf & "OutputDeviceA = " & goLoops(0, intLoopNumber).OutputADevice _
-                & vbCrLf & "OutputDeviceb = " & goLoops(0, intLoopNumber).OutputBDevice _
-                & vbCrLf & "OutputModuleA = " & goLoops(0, intLoopNumber).OutputModuleA _
-                & vbCrLf & "OutputModuleB = " & goLoops(0, intLoopNumber).OutputModuleB _
-                & vbCrLf & "OutputType = " & goLoops(0, intLoopNumber).OutputTypeA _
-                & vbCrLf & "OutputAction = " & goLoops(0, intLoopNumber).OutputAction _
-                & vbCrLf & "Control Mode = " & goLoops(0, intLoopNumber).ControlMode _
-                & vbCrLf & "CalGain    = " & goLoops(0, intLoopNumber).CalSpanGain _
-                & vbCrLf & "ZeroStd    = " & goLoops(0, intLoopNumber).ZeroStandard _
-                & vbCrLf & "Sensitivity= " & goLoops(0, intLoopNumber).Sensitivity _
-                & vbCrLf & "Raw Input  = " & goLoops(0, intLoopNumber).RawInput _
-                & vbCrLf & vbCrLf & "Gas Mix Period" & objController(0).GasMixPeriod)
+                & vbCrLf & "LPNumber = " & goLoops(m_UnitNumber, intLoopNumber).LpNumber _
+                & vbCrLf & "Active = " & goLoops(m_UnitNumber, intLoopNumber).Active _
+                & vbCrLf & "PV = " & goLoops(m_UnitNumber, intLoopNumber).CurrValue _
+                & vbCrLf & "Setpthilim   = " & goLoops(m_UnitNumber, intLoopNumber).SPHighLimit _
+                & vbCrLf & "Setptlowlim  = " & goLoops(m_UnitNumber, intLoopNumber).SPLowLimit _
+                & vbCrLf & "Setpt  = " & goLoops(m_UnitNumber, intLoopNumber).SetPoint _
+                & vbCrLf & "P Gain = " & goLoops(m_UnitNumber, intLoopNumber).PGain _
+                & vbCrLf & "I Gain = " & goLoops(m_UnitNumber, intLoopNumber).IGain _
+                & vbCrLf & "D Gain = " & goLoops(m_UnitNumber, intLoopNumber).DGain _
+                & vbCrLf & "InputDevice = " & goLoops(m_UnitNumber, intLoopNumber).InputDevice _
+                & vbCrLf & "InputModule = " & goLoops(m_UnitNumber, intLoopNumber).InputModule _
+                & vbCrLf & "InputType = " & goLoops(m_UnitNumber, intLoopNumber).InputType _
+                & vbCrLf & "mAmp0To20 = " & goLoops(m_UnitNumber, intLoopNumber).mAmp0To20 _
+                & vbCrLf & "LoopType = " & goLoops(m_UnitNumber, intLoopNumber).LoopType _
+                & vbCrLf & "Norm Const = " & goLoops(m_UnitNumber, intLoopNumber).NormConst _
+                & vbCrLf & "PWM Period = " & goLoops(m_UnitNumber, intLoopNumber).PWMPeriod _
+                & vbCrLf & "InputOffset = " & goLoops(m_UnitNumber, intLoopNumber).InputOffset _
+                & vbCrLf & "OutputDeviceA = " & goLoops(m_UnitNumber, intLoopNumber).OutputADevice _
+                & vbCrLf & "OutputDeviceb = " & goLoops(m_UnitNumber, intLoopNumber).OutputBDevice _
+                & vbCrLf & "OutputModuleA = " & goLoops(m_UnitNumber, intLoopNumber).OutputModuleA _
+                & vbCrLf & "OutputModuleB = " & goLoops(m_UnitNumber, intLoopNumber).OutputModuleB _
+                & vbCrLf & "OutputType = " & goLoops(m_UnitNumber, intLoopNumber).OutputTypeA _
+                & vbCrLf & "OutputAction = " & goLoops(m_UnitNumber, intLoopNumber).OutputAction _
+                & vbCrLf & "Control Mode = " & goLoops(m_UnitNumber, intLoopNumber).ControlMode _
+                & vbCrLf & "CalGain    = " & goLoops(m_UnitNumber, intLoopNumber).CalSpanGain _
+                & vbCrLf & "ZeroStd    = " & goLoops(m_UnitNumber, intLoopNumber).ZeroStandard _
+                & vbCrLf & "Sensitivity= " & goLoops(m_UnitNumber, intLoopNumber).Sensitivity _
+                & vbCrLf & "Raw Input  = " & goLoops(m_UnitNumber, intLoopNumber).RawInput _
+                & vbCrLf & vbCrLf & "Gas Mix Period" & objController(m_UnitNumber).GasMixPeriod)
 
         Catch exc As Exception
             ' The error is always shown with its stack trace, and logged only when an event logger
