@@ -24,6 +24,7 @@ Partial Public Class frmGauge
             sHeader = "Filter Gain"
             fInNumber.SetExistingValue(sHeader, txtFGain.Text)
             fInNumber.ShowDialog()
+            fInNumber.Dispose()
             ' A non-numeric result skips the call, so the controller keeps its old gain; text such
             ' as "0.25" is passed on as Single 0.25.
             If IsNumeric(txtFGain.Text) Then
@@ -55,6 +56,7 @@ Partial Public Class frmGauge
             fInNumber.SetLimits(10, 10000)
 
             fInNumber.ShowDialog()
+            fInNumber.Dispose()
 
             ' Clamps the entry: non-numeric text becomes the default "120", values above 10000
             ' become "10000", values below 10 become "10", and anything else is rewritten as an
@@ -117,6 +119,7 @@ Partial Public Class frmGauge
             fInNumber.SetLimits(0, CInt(txtCyTime.Text))
 
             fInNumber.ShowDialog()
+            fInNumber.Dispose()
 
             ' Clamps the entry to between 0 and the txtCyTime value: non-numeric or negative text
             ' becomes "0", larger values copy txtCyTime, and the rest are rounded to an integer by
