@@ -96,6 +96,11 @@ Partial Public Class frmGauge
                     .ForeColor = clrCmdFore
                     .Enabled = False
                 End With
+                With Me.cmdSparge
+                    .BackColor = clrCmdBack
+                    .ForeColor = clrCmdFore
+                    .Enabled = False
+                End With
             Else
                 ' The Off button's caption is reset to "Off" on every normal tick. This undoes the
                 ' "ShutDn" caption without needing to know whether a shutdown was showing.
