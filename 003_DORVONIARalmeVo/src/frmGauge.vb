@@ -197,6 +197,9 @@ Partial Public Class frmGauge
             If Not components Is Nothing Then
                 components.Dispose()
             End If
+            If Not sHdwUdlFont Is Nothing Then
+                sHdwUdlFont.Dispose()
+            End If
         End If
         ' The base form is disposed on both paths, so its window handle and child controls are
         ' released even when disposing is False.
