@@ -176,6 +176,8 @@ Public Class frmMain
         End Get
         Set(ByVal Value)
             'Use  Value to replace setting values before ' applying...
+            iNumberButtons = Value
+
             If Value = 8 Then
                 iNumberButtons = 8
             ElseIf Value = 10 Then
@@ -183,8 +185,6 @@ Public Class frmMain
             Else
                 iNumberButtons = 8
             End If
-
-            iNumberButtons = Value
         End Set
     End Property
 
@@ -1163,8 +1163,8 @@ Public Class frmMain
                         ' This is set True here when any controller is active. It is not set back
                         ' to False in this method.
                         bHasHdw = True
-                        If Not objController(UnitNumber) Is Nothing Then
-                            iCount = objController(UnitNumber).GetNumTMFCs
+                        If Not objController(iCtrlr) Is Nothing Then
+                            iCount = objController(iCtrlr).GetNumTMFCs
                             If iCount = 0 Then
                                 UnitIni(iCtrlr).NumTMFCs = 0
                                 UnitIni(iCtrlr).TMFCRange = 0
