@@ -1792,6 +1792,7 @@ Public Class frmMain
             Dim f As New frmLockInfo
             f.SetLabel(objController(UnitNumber).SCADAPortObj.SCADAMode)
             f.ShowDialog()
+            f.Dispose()
 
         Else
             picScrLbl.Image = btnSetup.Image
@@ -1844,9 +1845,9 @@ Public Class frmMain
                 If objController(iTemp) IsNot Nothing Then
                     If objController(iTemp).Active Then
                         bHasHdw = True
-                        If objController(UnitNumber) IsNot Nothing Then
+                        If objController(iTemp) IsNot Nothing Then
 
-                            t2 = objController(UnitNumber).HdwModules(5)
+                            t2 = objController(iTemp).HdwModules(5)
                             If t2 IsNot Nothing Then
                                 If t2.Active Then
                                     t3 = t2.TMFCByte
@@ -2157,6 +2158,14 @@ Public Class frmMain
         BrushState.Dispose()
         fnt.Dispose()
         penBox.Dispose()
+        regBottom.Dispose()
+        regInter.Dispose()
+        regBioAge.Dispose()
+        regAgit.Dispose()
+        polyTop.Dispose()
+        polyInter.Dispose()
+        polyBA.Dispose()
+        polyAgit.Dispose()
 
     End Sub
     ''' <summary>
@@ -2442,6 +2451,7 @@ Public Class frmMain
                     CurrentForm = frmOvr
                     MainForm.ChangeScreenDisp(RM.Rs("OVLS"))
                     MainForm.SetMainButtonText(False)
+                    CurrentScreen = -1
                 Case Else
                     Dim frmA As New frmGauge
                     frmA.MdiParent = MainForm
