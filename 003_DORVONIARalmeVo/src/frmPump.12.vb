@@ -409,6 +409,7 @@ Partial Public Class frmPump
             ' This blocks until the pad closes, so EnterInput returns only after the entry is
             ' finished or cancelled.
             fInNumber.ShowDialog()
+            fInNumber.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-EnterInput")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.CONSOLE, ex.Message & ex.StackTrace)
