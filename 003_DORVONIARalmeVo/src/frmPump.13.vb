@@ -129,6 +129,7 @@ Partial Public Class frmPump
 			' deactivates this form, which stops Timer1, so the pumps do not refresh meanwhile;
 			' closing it raises Activated again, which reloads the data and resets the panels.
 			InNumberForm.ShowDialog()
+			InNumberForm.Dispose()
 
         Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-LblSetptClick")
@@ -159,6 +160,7 @@ Partial Public Class frmPump
 			InNumberForm.SetChangeItem(0)
 			InNumberForm.SetLimits(LowLimit, HiLimit)
 			InNumberForm.ShowDialog()
+			InNumberForm.Dispose()
 
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-LblSetptClick")
@@ -189,6 +191,7 @@ Partial Public Class frmPump
 			InNumberForm.SetChangeItem(0)
 			InNumberForm.SetLimits(LowLimit, HiLimit)
 			InNumberForm.ShowDialog()
+			InNumberForm.Dispose()
 
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Pump-LblSetptClick")
