@@ -174,6 +174,7 @@ Partial Public Class frmPump
         Rx = RM.Rs("PWM")
         frmIn.SetExistingValue(Rx, txtPWM1.Text)
         frmIn.ShowDialog()
+        frmIn.Dispose()
     End Sub
 
     ''' <summary>
@@ -190,6 +191,7 @@ Partial Public Class frmPump
         Rx = RM.Rs("PWM")
         frmIn.SetExistingValue(Rx, txtPWM2.Text)
         frmIn.ShowDialog()
+        frmIn.Dispose()
     End Sub
 
     ''' <summary>
@@ -205,6 +207,7 @@ Partial Public Class frmPump
         Rx = RM.Rs("PWM")
         frmIn.SetExistingValue(Rx, txtPWM3.Text)
         frmIn.ShowDialog()
+        frmIn.Dispose()
     End Sub
 
 #End Region
