@@ -320,6 +320,7 @@ Partial Public Class frmPump
         Try
             'Verify Cal minutes were selected before starting, else skip
             If iCalMinutes = 15 Or iCalMinutes = 30 Or iCalMinutes = 60 Then
+                If Not fCalWait Is Nothing Then fCalWait.Dispose()
                 fCalWait = New frmPumpCal
                 fCalWait.ProgMin = 0
                 ' The progress range is the minute count, for example 0 to 30 for a half-hour run.
