@@ -253,7 +253,7 @@ Partial Public Class frmPump
 									Index = goLoops(UnitNumber, PumpData(iDisplay + 1).LoopNum).CascadeFrom
 									lblAsgn2.Text = goLoops(UnitNumber, Index).LpName
 								Else
-									lblAsgn2.Text = cmdNone1.Text
+									lblAsgn2.Text = cmdNone2.Text
 								End If
 
 							Case 1
