@@ -173,7 +173,7 @@ Partial Public Class frmPump
             cmdLv3Wet1.BackColor = clrCmdBack
             cmdLv3Wet1.Tag = 6
 
-            cmdFoam1.TextAlign = ContentAlignment.MiddleCenter
+            cmdLv3Dry1.TextAlign = ContentAlignment.MiddleCenter
             cmdLv3Dry1.Text = RM.Rs("LV3D") '"lv3 dry"
             cmdLv3Dry1.Font = PumpFont
             cmdLv3Dry1.ForeColor = clrCmdFore
