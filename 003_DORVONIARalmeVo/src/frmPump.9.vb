@@ -115,6 +115,7 @@ Partial Public Class frmPump
                     ' between the two calls.
                     MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
                     oFrmAddLoop.ShowDialog()
+                    oFrmAddLoop.Dispose()
                     MainForm.ChangeScreenDisp(RM.Rs("PUMPS"))
                     ' The dialog may have changed the loop, so PumpData is rebuilt and the
                     ' controls refilled from the same iDisplay window instead of keeping the stale
@@ -215,6 +216,7 @@ Partial Public Class frmPump
                     oFrmAddLoop.LoopNum = lLoopNum
                     MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
                     oFrmAddLoop.ShowDialog()
+                    oFrmAddLoop.Dispose()
                     MainForm.ChangeScreenDisp(RM.Rs("PUMPS"))
                     FillPumpData()
                     ' FillControls gets iDisplay, not iDisplay + 1, because it refills all three
@@ -307,6 +309,7 @@ Partial Public Class frmPump
                     oFrmAddLoop.LoopNum = lLoopNum
                     MainForm.ChangeScreenDisp(RM.Rs("USRSC"))
                     oFrmAddLoop.ShowDialog()
+                    oFrmAddLoop.Dispose()
                     MainForm.ChangeScreenDisp(RM.Rs("PUMPS"))
                     FillPumpData()
                     ' The redraw starts at iDisplay, so the window does not shift even though row
