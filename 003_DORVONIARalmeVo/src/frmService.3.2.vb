@@ -325,6 +325,7 @@ Partial Public Class frmService
 		NumIn.SetLimits(MinVal, MaxVal)
 		' The dialog is modal, so this waits until the technician closes the number entry.
 		NumIn.ShowDialog()
+		NumIn.Dispose()
 	End Sub
 	
 	Private Sub lblG1SP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblG1SP.Click
@@ -347,6 +348,7 @@ Partial Public Class frmService
 		Dim SPWMModule As clsB310HdwModule
 		Dim nUnit As Integer
 		
+		If objController.Item(mUnit) Is Nothing Then Exit Sub
 		' Module 0 is switched to service output configuration before any override. Only the
 		' sparge and overlay release routines set it back to doCfgNone.
 		SPWMModule = objController.Item(mUnit).HdwModules(0)
