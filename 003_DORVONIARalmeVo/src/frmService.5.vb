@@ -150,6 +150,7 @@ Partial Public Class frmService
         frmInNum1.SetChangeItem(0)
         frmInNum1.SetLimits(f8FSLowLimit, f8FSHighLimit)
         frmInNum1.ShowDialog()
+        frmInNum1.Dispose()
 
     End Sub
 
@@ -204,6 +205,7 @@ Partial Public Class frmService
         Dim objmodule As clsB310HdwModule
         ' Every click, including a deselection, first switches module 0 to the sparge valve output
         ' configuration. Both release routines set it back to NoConfig.
+        If objController(mUnit) Is Nothing Then Exit Sub
         objmodule = objController(mUnit).HdwModules(0)
         If Not objmodule Is Nothing Then
             objmodule.DigitalOutputCfg = clsB310HdwModule.DOUT_CFG.SpargValvCfg
