@@ -318,7 +318,7 @@ Partial Public Class frmSterilize
         Dim I As Integer
         Dim Output As clsOutputCtrl
 
-        ' CSng raises on non-numeric text. Any exception here is swallowed, and nothing is changed
+        ' CSng raises on non-numeric text. Any exception here is reported, and nothing is changed
         ' or saved after the failing step.
         Try
             SterilTemp = CSng(Temp)
@@ -354,7 +354,9 @@ Partial Public Class frmSterilize
                 SeqCtrlr.WriteSeqConfig(SeqFile)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Sterilize-SaveSterTemp")
+            If Not EvLogger Is Nothing Then _
+            EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.ALL, ex.Message & ex.StackTrace)
         End Try
     End Sub
 
@@ -452,6 +454,7 @@ Partial Public Class frmSterilize
         fNum.SetExistingValue(RM.Rs("DTIME"), txtDrainTime.Text)
         fNum.SetLimits(0, 240)
         fNum.ShowDialog()
+        fNum.Dispose()
 
     End Sub
 
@@ -470,6 +473,7 @@ Partial Public Class frmSterilize
         ' sterilize 121.0 the range is 37.1 to 120.9.
         fNum.SetLimits(goLoops(0, 1).SetPoint + 0.1, msSterTemp - 0.1)
         fNum.ShowDialog()
+        fNum.Dispose()
 
         ' Expects the dialog to leave numeric text; CSng raises on anything else.
         txtHeatB.Text = Format$(CSng(txtHeatB.Text), "##0.0")
@@ -496,6 +500,7 @@ Partial Public Class frmSterilize
         fNum.SetExistingValue(RM.Rs("STEMP"), txtSterTemp.Text)
         fNum.SetLimits(MinVal + 0.1, 130)
         fNum.ShowDialog()
+        fNum.Dispose()
 
         txtSterTemp.Text = Format$(CSng(txtSterTemp.Text), "##0.0")
 
@@ -514,6 +519,7 @@ Partial Public Class frmSterilize
         fNum.SetExistingValue(RM.Rs("STIME"), txtSterTime.Text)
         fNum.SetLimits(0, 600)
         fNum.ShowDialog()
+        fNum.Dispose()
 
     End Sub
 
@@ -532,6 +538,7 @@ Partial Public Class frmSterilize
         ' range is 38.0 to 120.9.
         fNum.SetLimits(goLoops(0, 1).SetPoint + 1, msSterTemp - 0.1)
         fNum.ShowDialog()
+        fNum.Dispose()
 
         txtCoolB.Text = Format$(CSng(txtCoolB.Text), "##0.0")
     End Sub
@@ -558,7 +565,6 @@ Partial Public Class frmSterilize
         G.FillRectangle(pColor, LWd * 2 \ 3 - 1, 1, LWd \ 3 - 1, LHt - 4)
 
         pColor.Dispose()
-        G.Dispose()
     End Sub
 
     Dim TimerFlag As Boolean = False
@@ -671,7 +677,6 @@ Partial Public Class frmSterilize
         pColor = New SolidBrush(Color.Red)
         G.FillRectangle(pColor, 1, 1, LWd - 4, LHt - 4)
         pColor.Dispose()
-        G.Dispose()
     End Sub
 
     ''' <summary>
@@ -692,7 +697,6 @@ Partial Public Class frmSterilize
         G.FillRectangle(pColor, LWd \ 3, 1, LWd \ 3 - 1, LHt - 4)
 
         pColor.Dispose()
-        G.Dispose()
     End Sub
 
     ''' <summary>
@@ -713,7 +717,6 @@ Partial Public Class frmSterilize
         G.FillRectangle(pColor, LWd * 2 \ 3 - 1, 1, LWd \ 3 - 1, LHt - 4)
 
         pColor.Dispose()
-        G.Dispose()
     End Sub
 
     Private Sub cmdStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStart.Click
@@ -800,6 +803,7 @@ Partial Public Class frmSterilize
             fNum.SetChangeItem(0)
             fNum.SetLimits(Low, High)
             fNum.ShowDialog()
+            fNum.Dispose()
             ' Shows the loop's setpoint after the dialog rather than the text that was entered.
             txtGrowthSP.Text = Format$(goLoops(miUnit, 1).SetPoint, "##0.0")
         Catch ex As Exception
@@ -855,7 +859,7 @@ Partial Public Class frmSterilize
 
         ' Overlay sets FY-23A OFF and FY-23B ON at 100% in the Growth phase. Sparge does the
         ' reverse. Only the first output with each exact name is changed.
-        If UnitIni(0).FermOverlay = 1 Then
+        If UnitIni(0).FermOverlay = 1 AndAlso Not SeqCtrlr Is Nothing Then
             For I = 1 To SeqCtrlr.GetNumOutputs
                 OutDev = SeqCtrlr.Output(I)
                 If Not OutDev Is Nothing Then
@@ -896,7 +900,7 @@ Partial Public Class frmSterilize
         Dim OutDev As clsOutputCtrl
         Dim Phase As clsPhase
 
-        If UnitIni(0).FermOverlay = 1 Then
+        If UnitIni(0).FermOverlay = 1 AndAlso Not SeqCtrlr Is Nothing Then
             For I = 1 To SeqCtrlr.GetNumOutputs
                 OutDev = SeqCtrlr.Output(I)
                 If Not OutDev Is Nothing Then
@@ -947,6 +951,7 @@ Partial Public Class frmSterilize
         ' The reset temperature may range from 0 up to the current sterilize temperature.
         fNum.SetLimits(0, msSterTemp)
         fNum.ShowDialog()
+        fNum.Dispose()
 
         txtReset.Text = Format$(CSng(txtReset.Text), "##0.0")
     End Sub
