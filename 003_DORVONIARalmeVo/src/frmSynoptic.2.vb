@@ -294,7 +294,9 @@ Public Class frmSynoptic
             picCircPump.Visible = False
             pic3Way.Visible = False
             Dim mySeq As SequenceController.clsSequencer
-            mySeq = objController(Unit).SeqCtrlr
+            If objController(Unit) IsNot Nothing Then
+                mySeq = objController(Unit).SeqCtrlr
+            End If
             If mySeq IsNot Nothing Then
                 ' Phase 1 counts as growth and phases 3 to 5 as sterilization with the heaters on.
                 ' Every other phase, including 2, shows them off.
@@ -307,7 +309,7 @@ Public Class frmSynoptic
                 End If
             End If
             If mode = "Growth" Then
-                If LpNum > 0 Then
+                If LpNum >= 0 Then
                     If goLoops(j, LpNum).OutPercent > 0.1 Then
                         lblHtrL.BackColor = Color.LimeGreen
                         lblHtrR.BackColor = Color.LimeGreen
@@ -333,7 +335,7 @@ Public Class frmSynoptic
             pic3Way.Visible = True
             ' An output above 0.1 shows heating and one below -0.1 shows cooling. Inside that dead
             ' band the heat image shows with the heater red.
-            If LpNum > 0 Then
+            If LpNum >= 0 Then
                 If goLoops(j, LpNum).OutPercent > 0.1 Then
                     lblB310Htr.BackColor = Color.LimeGreen
                     pic3Way.Image = picVHeat.Image
@@ -370,7 +372,7 @@ Public Class frmSynoptic
             picSpargeTrap.Visible = False
             picExhTrap.Visible = False
             lblLv3.Visible = True
-            If objController(Unit).HdwModules(2).DigitalIn(2) > 0 Then
+            If objController(Unit) IsNot Nothing AndAlso objController(Unit).HdwModules(2) IsNot Nothing AndAlso objController(Unit).HdwModules(2).DigitalIn(2) > 0 Then
                 lblLv3.BackColor = Color.LimeGreen
                 lblLv3.ForeColor = Color.Black
             Else
@@ -382,14 +384,14 @@ Public Class frmSynoptic
         Else
             lblSparge.Visible = False
         End If
-        If objController(Unit).HdwModules(2).DigitalIn(0) > 0 Then
+        If objController(Unit) IsNot Nothing AndAlso objController(Unit).HdwModules(2) IsNot Nothing AndAlso objController(Unit).HdwModules(2).DigitalIn(0) > 0 Then
             lblLv1.BackColor = Color.LimeGreen
             lblLv1.ForeColor = Color.Black
         Else
             lblLv1.BackColor = Color.Red
             lblLv1.ForeColor = Color.White
         End If
-        If objController(Unit).HdwModules(2).DigitalIn(1) > 0 Then
+        If objController(Unit) IsNot Nothing AndAlso objController(Unit).HdwModules(2) IsNot Nothing AndAlso objController(Unit).HdwModules(2).DigitalIn(1) > 0 Then
             lblLv2.BackColor = Color.LimeGreen
             lblLv2.ForeColor = Color.Black
         Else
@@ -405,12 +407,15 @@ Public Class frmSynoptic
 
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Skips a tick while the previous update is still running. The flag is cleared only after
-        ' UpdateForm returns.
+        ' UpdateForm returns or throws.
         If Timer1Flag Then Exit Sub
         Timer1Flag = True
 
-        UpdateForm()
-        Timer1Flag = False
+        Try
+            UpdateForm()
+        Finally
+            Timer1Flag = False
+        End Try
     End Sub
     Private Sub frmSynoptic_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Stops both timers so that no tick runs against a closing form.
