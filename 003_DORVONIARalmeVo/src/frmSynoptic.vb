@@ -388,7 +388,7 @@ Partial Public Class frmSynoptic
                 ' them green whatever that loop reports, and every other phase shows them red.
                 If phaseStr = "Growth" Then
 
-                    If heaterLoop > 0 Then
+                    If heaterLoop >= 0 Then
                         If goLoops(unitNum, heaterLoop).OutPercent > 0.1 Then
                             lblHtrL.BackColor = Color.LimeGreen
                             lblHtrR.BackColor = Color.LimeGreen
@@ -420,7 +420,7 @@ Partial Public Class frmSynoptic
                 ' The sign of the TEMP loop's output picks the three-way valve image. For example,
                 ' 0.5 shows heating in green, -0.5 shows cooling with the heater red, and values
                 ' from -0.1 to 0.1 show the heating image with the heater red.
-                If heaterLoop > 0 Then
+                If heaterLoop >= 0 Then
                     If goLoops(unitNum, heaterLoop).OutPercent > 0.1 Then
                         lblB310Htr.BackColor = Color.LimeGreen
                         pic3Way.Image = picVHeat.Image
@@ -473,8 +473,8 @@ Partial Public Class frmSynoptic
 
             ' Level switches 1 and 2 read digital inputs 0 and 1 of module 2 of the current unit:
             ' green on black when set, white on red when clear. If the controller or module is
-            ' missing, the exception is caught below and the remaining steps, including the
-            ' repaint, are skipped for this tick.
+            ' missing, the exception is caught below and the remaining steps are skipped for this
+            ' tick, but the repaint still runs.
             If objController(Unit).HdwModules(2).DigitalIn(0) > 0 Then
                 lblLv1.BackColor = Color.LimeGreen
                 lblLv1.ForeColor = Color.Black
@@ -491,10 +491,10 @@ Partial Public Class frmSynoptic
                 lblLv2.ForeColor = Color.White
             End If
 
-            If refreshFlag Then Me.Refresh()
-
         Catch expErr As Exception
 
+        Finally
+            If refreshFlag Then Me.Refresh()
         End Try
 
     End Sub
@@ -691,7 +691,7 @@ Partial Public Class frmSynoptic
             If topY = 0 Then topY = 123
             botY = 278
         End If
-        myGraphics.DrawLine(myoPen, 130, topY, 130, botY)
+        If topY <> 0 Then myGraphics.DrawLine(myoPen, 130, topY, 130, botY)
 
         myGraphics.DrawLine(myPen, 386, 62, 386, 84)
         myGraphics.DrawLine(myPen, 672, 248, 684, 248)
