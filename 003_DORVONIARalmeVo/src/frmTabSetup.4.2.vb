@@ -231,7 +231,7 @@ Partial Public Class frmTabSetup
                     MaxDays = 31
                 Case 2
                     ' February always allows 29 days whatever the year. A 29th in a non-leap year
-                    ' passes here, and CDate then rejects it with an exception.
+                    ' passes here, and parsing then rejects it with an exception.
                     MaxDays = 29
                 Case Else
                     MaxDays = 30
@@ -297,12 +297,12 @@ Partial Public Class frmTabSetup
             strDateStr = ErrString
 
             ' Assigning TimeOfDay and Today changes the system clock, not just a value in this
-            ' program. CDate parses these strings with the current culture.
+            ' program. The time uses CDate; the date is parsed month first with the invariant culture.
             TimeOfDay = CDate(strTimeStr) 'set TimeOfDay to time
-            Today = CDate(strDateStr) 'set Today to date
+            Today = Date.Parse(strDateStr, System.Globalization.CultureInfo.InvariantCulture) 'set Today to date
 
             TimeOfDay = CDate(strTimeStr) 'set TimeOfDay to time
-            Today = CDate(strDateStr) 'set Today to date
+            Today = Date.Parse(strDateStr, System.Globalization.CultureInfo.InvariantCulture) 'set Today to date
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:SaveNewTime")
