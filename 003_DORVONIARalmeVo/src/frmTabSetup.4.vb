@@ -175,6 +175,7 @@ Partial Public Class frmTabSetup
 
         ' ShowDialog blocks until the entry form closes, so InFrm lives only for this click.
         InFrm.ShowDialog()
+        InFrm.Dispose()
 
     End Sub
 
@@ -198,6 +199,7 @@ Partial Public Class frmTabSetup
         InFrm.SetLimits(nMin, nMax)
 
         InFrm.ShowDialog()
+        InFrm.Dispose()
 
     End Sub
 
@@ -223,6 +225,7 @@ Partial Public Class frmTabSetup
         InFrm.SetLimits(nMin, nMax)
 
         InFrm.ShowDialog()
+        InFrm.Dispose()
 
     End Sub
 
@@ -247,6 +250,7 @@ Partial Public Class frmTabSetup
         InFrm.SetLimits(nMin, nMax)
 
         InFrm.ShowDialog()
+        InFrm.Dispose()
     End Sub
 
     Private Sub txtAMPM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAMPM.Click
@@ -276,6 +280,7 @@ Partial Public Class frmTabSetup
         InFrm.SetLimits(nMin, nMax)
 
         InFrm.ShowDialog()
+        InFrm.Dispose()
 
     End Sub
 
@@ -566,9 +571,9 @@ Partial Public Class frmTabSetup
             cmbMonth.SelectedIndex = Index
 
             Index = cmbSCADAMode.SelectedIndex
-            ' Any saved selection above the first entry is forced back to index 0. A -1 (nothing
+            ' Any saved selection past the last entry is forced back to index 0. A -1 (nothing
             ' selected) is kept as it is.
-            If Index > 0 Then
+            If Index > 1 Then
                 Index = 0
             End If
             cmbSCADAMode.Items.Clear()
