@@ -266,7 +266,7 @@ Partial Public Class frmTabSetup
             Else
                 UnitIni(miUnitNumber).VesselSize = 0
             End If
-            SaveControlIniValue(miUnitNumber, "VesselSize", CStr(cmbVesselSize.SelectedIndex))
+            SaveControlIniValue(miUnitNumber, "VesselSize", CStr(UnitIni(miUnitNumber).VesselSize))
 
             UnitIni(miUnitNumber).GasMixMode = GasMixMd
             SaveControlIniValue(miUnitNumber, "GasMixMode", CStr(GasMixMd))
