@@ -248,10 +248,6 @@ contits:
         If txtCompName.Text <> "" Then
             If SetComputerName(txtCompName.Text) Then
                 MsgBox("The Master Station name has been changed.  The system will restart to complete the change.", MsgBoxStyle.Information, "QUAVOVEX Process Control")
-                If Not objControlBus Is Nothing Then
-                    objControlBus.PauseBusCommThread = True
-                    objControlBus.Dispose()
-                End If
 
                 Dim drivePath As String = "\\.\C:"
                 Dim pszDrivePath(40) As Byte   ' array to hold unicode chr/chr0 drive path including NUL terminator
@@ -264,6 +260,11 @@ contits:
                 If hVolume = -1 Then
                     MsgBox("EwfMgrOpenProtected failed - make sure volume exists.")
                     Exit Sub
+                End If
+
+                If Not objControlBus Is Nothing Then
+                    objControlBus.PauseBusCommThread = True
+                    objControlBus.Dispose()
                 End If
 
                 If EwfMgrCommit(hVolume) Then
@@ -376,6 +377,9 @@ contits:
             ' Find IP address object controlled by DHCP and retrieve iP info.
             Dim arrIPInfo() As String
             arrIPInfo = GetMgmtTCPIPInfo()
+            If arrIPInfo Is Nothing Then
+                ReDim arrIPInfo(2)
+            End If
 
             If Not arrIPInfo(0) Is Nothing Then
                 txtIP.Text = arrIPInfo(0)
@@ -411,10 +415,11 @@ contits:
             'Selected adapter only
             Dim arrIPDetail(2) As String
             ' Look for all NICs with IP protocol enabled
-            Dim objMOs As New ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True")
+            Using objMOs As New ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True")
 
             ' Execute WMI query and list the returned data objs
-            For Each objMO In objMOs.Get
+            Using objMOC As ManagementObjectCollection = objMOs.Get()
+            For Each objMO In objMOC
 
                 ' Get IP, DGW and subnet mask
                 If (objMO("IPAddress") Is Nothing) Then
@@ -439,6 +444,8 @@ contits:
                 End If
                 Return arrIPDetail
             Next
+            End Using
+            End Using
 
         Catch eWMI As ManagementException
             MessageBox.Show("An error occurred while querying for WMI data: " & _
