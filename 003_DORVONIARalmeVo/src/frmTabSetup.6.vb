@@ -33,6 +33,7 @@ Partial Public Class frmTabSetup
                 ' never be entered above the cycle time.
                 frmNumEntry.SetLimits(0, CInt(txtCyTime.Text))
                 frmNumEntry.ShowDialog()
+                frmNumEntry.Dispose()
 
                 ' Clamping runs after the dialog closes. With cycle time 60, "75" becomes "60",
                 ' "-3" becomes "0", and "abc" becomes "0". Each rewrite fires TextChanged and so
@@ -281,14 +282,14 @@ Partial Public Class frmTabSetup
 
         SaveControlIniValue(miUnitNumber, "ControlMode", UnitIni(miUnitNumber).ControlMode)
 
-        ' With no vessel selected, the in-memory size falls back to 0, but the ini value written
-        ' next is the raw SelectedIndex.
+        ' With no vessel selected, the in-memory size falls back to 0, and the ini value written
+        ' next is that same in-memory size.
         If cmbVesselSize.SelectedIndex >= 0 Then
             UnitIni(miUnitNumber).VesselSize = cmbVesselSize.SelectedIndex
         Else
             UnitIni(miUnitNumber).VesselSize = 0
         End If
-        SaveControlIniValue(miUnitNumber, "VesselSize", CStr(cmbVesselSize.SelectedIndex))
+        SaveControlIniValue(miUnitNumber, "VesselSize", CStr(UnitIni(miUnitNumber).VesselSize))
 
         UnitIni(miUnitNumber).GasMixMode = GasMixMd
         SaveControlIniValue(miUnitNumber, "GasMixMode", CStr(GasMixMd))
