@@ -329,13 +329,14 @@ keep_looking:
                     MsgBox("This user name already exists.", MsgBoxStyle.OKOnly, "Security System")
                     Exit Sub
                 End If
+                gSecurityObj.AddUser(frmkbd1.UserName, frmkbd1.Password, 10)
                 lstSupv.Items.Add(UCase(frmkbd1.UserName))
                 lstSupv.SelectedIndex = lstSupv.Items.Count - 1
                 lstOper.SelectedIndex = -1
                 lstAdmins.SelectedIndex = -1
-                gSecurityObj.AddUser(frmkbd1.UserName, frmkbd1.Password, 10)
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OKOnly, "Security System")
         End Try
     End Sub
     Private Sub lstOper_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstOper.LostFocus
