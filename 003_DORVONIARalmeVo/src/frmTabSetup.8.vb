@@ -76,7 +76,6 @@ Partial Public Class frmTabSetup
                 ' The bus thread is paused before the bus object is disposed.
                 If Not objControlBus Is Nothing Then
                     objControlBus.PauseBusCommThread = True
-                    objControlBus.Dispose()
                 End If
 
                 ' The volume path is turned into a 41-byte array, which is the form
@@ -89,8 +88,10 @@ Partial Public Class frmTabSetup
                 ' overlay commit nor the restart takes place.
                 If vol_Handle = -1 Then
                     MsgBox("EwfMgrOpenProtected failed - make sure volume exists.")
+                    If Not objControlBus Is Nothing Then objControlBus.PauseBusCommThread = False
                     Exit Sub
                 End If
+                If Not objControlBus Is Nothing Then objControlBus.Dispose()
                 'commit the EWF volume
                 If Not EwfMgrCommit(vol_Handle) Then MsgBox("EWF Commit Failed.")
                 'close the EWF volume
@@ -160,6 +161,7 @@ Partial Public Class frmTabSetup
 
         'Display and wait for the child window to close
         objInputNumber.ShowDialog()
+        objInputNumber.Dispose()
 
         ' Runs after every close of the dialog, whether or not the address changed.
         SetupSCADAInterface()
@@ -233,6 +235,7 @@ Partial Public Class frmTabSetup
             ' Slots 0, 1 and 2 hold the IP address, the gateway and the subnet; a slot with no
             ' value shows a placeholder instead.
             ipAddr = GetMgmtTCPIPInfo()
+            If ipAddr Is Nothing Then ReDim ipAddr(2)
             If ipAddr(0) IsNot Nothing Then
                 txtIP.Text = ipAddr(0)
             Else
@@ -274,11 +277,12 @@ Partial Public Class frmTabSetup
             ' Three slots, indexes 0 to 2.
             Dim sTCPIP(2) As String
             ' Only adapters with IP enabled are queried.
-            Dim s As New ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True")
+            Using s As New ManagementObjectSearcher("root\CIMV2", "SELECT * FROM Win32_NetworkAdapterConfiguration WHERE IPEnabled = True")
+            Using moc As ManagementObjectCollection = s.Get()
 
             ' The function returns inside the loop, so only the first adapter enumerated is
             ' reported; later adapters are never read.
-            For Each mO In s.Get()
+            For Each mO In moc
                 If mO("IPAddress") Is Nothing Then
                     sTCPIP(0) = CStr(mO("IPAddress"))
                 Else
@@ -303,10 +307,14 @@ Partial Public Class frmTabSetup
                 End If
                 Return sTCPIP
             Next
+            End Using
+            End Using
         Catch MOException As ManagementException
 
             MessageBox.Show(("An error occurred while querying for WMI data: " + MOException.Message))
 
+        Finally
+            If mO IsNot Nothing Then mO.Dispose()
         End Try
         ' Reached when no IP-enabled adapter exists or the query failed.
         Return Nothing
