@@ -122,7 +122,7 @@ Public Class frmTrend
             b = New SolidBrush(moLogger.TrendSettings.DisplayColor(miUnitNumber, LoopPos))
             f = New Font("Arial", 8, FontStyle.Regular)
             LpNum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, LoopPos)
-            If LpNum >= 0 And LpNum < 20 Then
+            If LpNum >= 0 And LpNum < 32 Then
                 lp = moLogger.Unit(miUnitNumber, LpNum)
                 If lp.Active = True Then
                     s = Strings.Left(lp.LpName, 6)
@@ -557,8 +557,8 @@ Public Class frmTrend
         ' while this one runs.
         If TimerFlag = True Then Exit Sub
         TimerFlag = True
-        If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Debug, clsNBSEventLogger.LogTargets.File, "frmTrend Timer Tick")
         Try
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Debug, clsNBSEventLogger.LogTargets.File, "frmTrend Timer Tick")
 
             If moLogger.LogSeconds > miLogSeconds Then
                 miLogSeconds = moLogger.LogSeconds
@@ -626,11 +626,13 @@ Public Class frmTrend
                     End If
                 Next i
             End If
-        Catch appExcp As ApplicationException
+        Catch appExcp As Exception
 
             MsgBox("Error Trend timer tick. " & appExcp.ToString())
             If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Err, clsNBSEventLogger.LogTargets.File, appExcp.Message & appExcp.StackTrace)
 
+        Finally
+            TimerFlag = False
         End Try
         If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Debug, clsNBSEventLogger.LogTargets.File, "frmTrend Timer Tick Exit")
         TimerFlag = False
@@ -1030,6 +1032,7 @@ Public Class frmTrend
                 ' miZoomLow > miZoomSpan means the zoom window ends in the past, so there is no
                 ' live point inside it to append.
                 If miZoomLow > miZoomSpan Then
+                    PenTrend.Dispose()
                     Exit Sub
                 Else
                     Mins = miZoomSpan
@@ -1720,7 +1723,14 @@ Public Class frmTrend
             cmdExport.BackColor = clrInnerButtonBack
             FileCopy(PathNm, Fnm)
 
-        Catch
+        Catch ex As System.Exception
+            If p IsNot Nothing Then p.Hide()
+            If sw IsNot Nothing Then sw.Close()
+            cmdExport.Enabled = True
+            cmdExport.Text = "Export"
+            cmdExport.BackColor = clrInnerButtonBack
+            MsgBox(ex.Message, vbCritical, "ERROR:Trend - Export")
+            If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Err, clsNBSEventLogger.LogTargets.File, ex.Message & ex.StackTrace)
         End Try
 
     End Sub
