@@ -89,6 +89,7 @@ Partial Public Class frmTrendSetup
             ' 30 s gives 72 h and 60 s gives 144 h.
             lblMaxTime.Text = CStr(moLogger.GetLogInterval(Unit, miSelLp) * 2.4)
             Me.lblColor.BackColor = moLogger.TrendSettings.DisplayColor(Unit, LoopPos)
+            txtMin.Text = ""
             txtMax.Text = FormatDecimal(Unit, miSelLp, CStr(moLogger.TrendSettings.DisplayHigh(Unit, LoopPos)))
             txtMin.Text = FormatDecimal(Unit, miSelLp, CStr(moLogger.TrendSettings.DisplayLow(Unit, LoopPos)))
             ' SP is offered only while MaintModeTimer is above zero. Otherwise the chart falls
@@ -242,6 +243,7 @@ Partial Public Class frmTrendSetup
                 ' selection resets the display limits to that loop's SP limits.
                 If (loLoop.LpName = CStr(lstLoops.SelectedItem)) Then
                     miSelLp = liLoop
+                    txtMin.Text = ""
                     txtMax.Text = FormatDecimal(miUnit, miSelLp, CStr(loLoop.SPHighLimit))
                     txtMin.Text = FormatDecimal(miUnit, miSelLp, CStr(loLoop.SPLowLimit))
                     Exit For
