@@ -17,8 +17,9 @@ Partial Public Class frmTrendSetup
 #End Region
 
     ''' <summary>
-    ''' Set True for the length of InitializeSetup so that filling and selecting in lstLoops does
-    ''' not run the SelectedIndexChanged logic.
+    ''' Set True for the length of InitializeSetup, and while lstLoops loads a loop's display high,
+    ''' so that filling and selecting in lstLoops does not run the SelectedIndexChanged logic and
+    ''' ValidateRange does not adjust the limits.
     ''' </summary>
     Dim mbInitSetup As Boolean                      '                       984     Description : True if InitializDisplay has finished
     ''' <summary>
@@ -307,6 +308,7 @@ Partial Public Class frmTrendSetup
         ' ShowDialog blocks until the dialog closes, so the checks below always see the edited
         ' text.
         loDlg.ShowDialog()
+        loDlg.Dispose()
 
         ' Non-numeric input falls back to 100, and values above 10000 are capped.
         If Not (IsNumeric(txtMax.Text)) Then
@@ -341,6 +343,7 @@ Partial Public Class frmTrendSetup
         loDlg.SetChangeItem(60)                         '   frmTrendSetup.frm           Description : Set msChangeItem = Display Low
         ' Same flow as txtMax_Click for the low limit; non-numeric input falls back to 0.
         loDlg.ShowDialog()
+        loDlg.Dispose()
 
         If Not (IsNumeric(txtMin.Text)) Then
             txtMin.Text = "0"
@@ -380,9 +383,11 @@ Partial Public Class frmTrendSetup
                 ' not follow slot numbers.
                 If cLoop.LpName <> lstLoops.SelectedItem Then GoTo bpNextLoop
                 miSelLp = ii
-                ' Setting txtMax first fires ValidateRange against the old txtMin, so the high may
-                ' be adjusted before the new low is written.
+                ' The high is written without ValidateRange, so the old txtMin cannot adjust it;
+                ' the range is checked when the new low is written.
+                mbInitSetup = True
                 txtMax.Text = FormatDecimal(miUnit, miSelLp, cLoop.SPHighLimit)
+                mbInitSetup = False
                 txtMin.Text = FormatDecimal(miUnit, miSelLp, cLoop.SPLowLimit)
                 Exit For
             Else
@@ -416,11 +421,12 @@ bpNextLoop:
     End Sub
     ''' <summary>
     ''' Keeps the high at least one least count above the low by moving whichever limit ChgItem
-    ''' names. It quietly does nothing when no loop is selected, the unit is out of range, or either
-    ''' box is not numeric.
+    ''' names. It quietly does nothing while mbInitSetup is True, when no loop is selected, the unit
+    ''' is out of range, or either box is not numeric.
     ''' </summary>
     Private Sub ValidateRange(ByVal ChgItem As String)
         ' Sub checks the 2 text boxes for valid, reasonable limits
+        If mbInitSetup Then Exit Sub
         If miSelLp < 0 Or miSelLp > 31 Then Exit Sub
         If miUnit < 0 Or miUnit > 3 Then Exit Sub
         If Not IsNumeric(txtMax.Text) Or Not IsNumeric(txtMin.Text) Then Exit Sub
