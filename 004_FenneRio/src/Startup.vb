@@ -180,9 +180,6 @@ Module Startup
 
         'Run the update
         CopyFiles()
-        ' Removing UPDATE keeps the next start from running the update again. If this throws,
-        ' nothing is committed and there is no reboot.
-        System.IO.Directory.Delete(WRITEDRIVE & "UPDATE\", True)
 
         'Commit!
         DiskPath = "\\.\C:"
@@ -195,15 +192,20 @@ Module Startup
         hEWFDevice = EwfMgrOpenProtected(UnicodeDiskPath)
 
         ' Here DoUpdate returns without a reboot, and Main ends without starting the control
-        ' application.
+        ' application. With no write filter on C: the copies already stand, so UPDATE goes.
         If hEWFDevice = INVALID_HANDLE_VALUE Then
             MsgBox("EwfMgrOpenProtected failed - make sure volume exists.")
+            System.IO.Directory.Delete(WRITEDRIVE & "UPDATE\", True)
         Else
             bRes = EwfMgrCommit(hEWFDevice)
 
             ' A failed commit is only reported. The reboot still goes ahead.
             If bRes = False Then
                 MsgBox("EwfMgrCommit failed")
+            Else
+                ' Removing UPDATE after a successful commit keeps the next start from running the
+                ' update again. If this throws, there is no reboot.
+                System.IO.Directory.Delete(WRITEDRIVE & "UPDATE\", True)
             End If
 
             bRes = EwfMgrClose(hEWFDevice)
@@ -283,6 +285,9 @@ Module Startup
                         iNum = iNum + 1
                         sFileTemp = "FENNERIO" & iNum & ".EXE"
                     End While
+                    If (System.IO.File.Exists(sDestPath & sFilename)) Then
+                        System.IO.File.Move(sDestPath & sFilename, sDestPath & sFileTemp)
+                    End If
                 End If
                 ' A leading "-" marks a deletion: "-old.dll" removes the target old.dll and copies
                 ' nothing.
