@@ -120,9 +120,13 @@ Public Class frmMain
     End Sub
     '''''Activated - Let's get going.
     Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        ' Activated can fire again whenever the form regains focus, and each time this re-arms the
-        ' timer, which fires after 2000 ms.
-        Timer1.Enabled = True
+        ' Activated can fire again whenever the form regains focus, but the timer, which fires
+        ' after 2000 ms, is armed only on the first activation.
+        Static bArmed As Boolean
+        If Not bArmed Then
+            bArmed = True
+            Timer1.Enabled = True
+        End If
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
@@ -139,8 +143,6 @@ Public Class frmMain
         Refresh()
         CopyFiles()
         Refresh()
-        System.IO.Directory.Delete(WRITEDRIVE & "UPDATE\", True)
-        Refresh()
         'Commit!
         DiskPath = "\\.\C:"
         BuildUnicodeArray(DiskPath, UnicodeDiskPath)
@@ -149,17 +151,20 @@ Public Class frmMain
         'on what you're parsing.
         hEWFDevice = EwfMgrOpenProtected(UnicodeDiskPath)
 
-        ' On failure the form stays open with no reboot, and the timer stays off until the next
-        ' activation.
+        ' On failure the form stays open with no reboot, and the timer stays off.
         If hEWFDevice = INVALID_HANDLE_VALUE Then
             MsgBox("EwfMgrOpenProtected failed - make sure volume exists.")
+            System.IO.Directory.Delete(WRITEDRIVE & "UPDATE\", True)
         Else
             Dim bRes As Boolean
             bRes = EwfMgrCommit(hEWFDevice)
 
             If bRes = False Then
                 MsgBox("EwfMgrCommit failed")
+                bRes = EwfMgrClose(hEWFDevice)
+                Exit Sub
             End If
+            System.IO.Directory.Delete(WRITEDRIVE & "UPDATE\", True)
 
             bRes = EwfMgrClose(hEWFDevice)
 
