@@ -191,6 +191,11 @@ Public Class clsSequencer
 
         ' mPhaseNum, mPhaseTimer and mInitDelay are left unchanged by the reload.
         Me.ReadSeqConfig(SeqCfgFile)
+        If Not (mOutputs Is Nothing) Then
+            For I = 0 To UBound(mOutputs)
+                mOutputs(I).Ctrlr = mCtrlrObj
+            Next
+        End If
 
     End Sub
     ''' <summary>
@@ -636,6 +641,7 @@ Public Class clsSequencer
             Next
         End If
 
+        Try
         For Lp = 0 To UBound(mOutputs)
             State = mOutputs(Lp).Name
 
@@ -831,14 +837,16 @@ Public Class clsSequencer
             End Select
         End If
 
+        Finally
         ' Release the mutual exclusion for accessing the module and hardware devices
         If Not (mCtrlrObj Is Nothing) Then
-            ' This must mirror the acquisition loop above; a return added between the two loops
-            ' would leave the modules locked.
+            ' This must mirror the acquisition loop above; it runs even when setting an output
+            ' throws.
             For Lp = 0 To 7
                 mCtrlrObj.HdwModules(Lp).ReleaseMutex()
             Next
         End If
+        End Try
 
 
     End Sub
@@ -860,14 +868,14 @@ Public Class clsSequencer
             ' "C:\Data\seq.xml" has its last backslash at position 8, giving "C:\Data\". Directory
             ' creation only runs when the file does not exist yet.
             CharPos = InStr(SeqCfgFile, "\")
-            PrevCharPos = 1
+            PrevCharPos = 0
             Do While CharPos > 0
                 PrevCharPos = CharPos
                 CharPos = InStr(PrevCharPos + 1, SeqCfgFile, "\")
             Loop
 
             SeqDir = Left(SeqCfgFile, CType(PrevCharPos, Integer))
-            Directory.CreateDirectory(SeqDir)
+            If SeqDir <> "" Then Directory.CreateDirectory(SeqDir)
         End If
 
         Dim writer As XmlTextWriter
@@ -1112,6 +1120,7 @@ Public Class clsSequencer
             ' Update array
             For I = NumOuts To LastDevNum - 1
                 mOutputs(I) = New clsOutputCtrl
+                mOutputs(I).Ctrlr = mCtrlrObj
             Next
 
 
