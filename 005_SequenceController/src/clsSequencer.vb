@@ -71,7 +71,7 @@ Partial Public Class clsSequencer
         Else
             Dim N As Integer
 
-            ' Only this constructor hands the controller reference to the outputs.
+            ' The outputs are handed the controller reference here and again in ReConfig.
             For N = 0 To UBound(mOutputs)
                 mOutputs(N).Ctrlr = mCtrlrObj
             Next
@@ -210,6 +210,12 @@ Partial Public Class clsSequencer
 
         ReadSeqConfig(SeqCfgFile)
 
+        If Not mOutputs Is Nothing Then
+            For N = 0 To UBound(mOutputs)
+                mOutputs(N).Ctrlr = mCtrlrObj
+            Next
+        End If
+
     End Sub
 
     Public Sub Start()
@@ -307,11 +313,14 @@ Partial Public Class clsSequencer
 
                 ' This reads the name of whichever phase is current after the time check. On the
                 ' tick a transition occurs, it therefore tests the newly entered phase.
-                strSterilCheck = UCase(mPhases(mPhaseNum - 1).Name)
+                strSterilCheck = ""
+                If mPhaseNum > 0 AndAlso mPhaseNum - 1 <= UBound(mPhases) Then
+                    strSterilCheck = UCase(mPhases(mPhaseNum - 1).Name)
+                End If
 
                 ' In a phase named STERIL (matched after upper-casing), the first temperature
                 ' loop (LT_TEMP) is compared with that phase's TrigValue.
-                If strSterilCheck = "STERIL" Then
+                If strSterilCheck = "STERIL" AndAlso Not mCtrlrObj Is Nothing Then
                     Dim Loop549 As Integer = -1
                     For N = 0 To 31
                         If mCtrlrObj.Loops(N).LoopType = clsB310Loop.LpType.LT_TEMP Then
@@ -764,13 +773,13 @@ Partial Public Class clsSequencer
         If Not System.IO.File.Exists(SeqCfgFile) Then
             folname = ""
             idx = InStr(SeqCfgFile, "\")
-            fol = 1
+            fol = 0
             While idx > 0
                 fol = idx
                 idx = InStr(fol + 1, SeqCfgFile, "\")
             End While
             folname = Left(SeqCfgFile, fol)
-            System.IO.Directory.CreateDirectory(folname)
+            If folname <> "" Then System.IO.Directory.CreateDirectory(folname)
         End If
 
         ' If the file cannot be opened, the exception text is shown and the method returns with
@@ -1001,6 +1010,7 @@ Partial Public Class clsSequencer
             ReDim Preserve mOutputs(LastDevNum - 1)
             For i As Integer = prevCount To LastDevNum - 1
                 mOutputs(i) = New clsOutputCtrl
+                mOutputs(i).Ctrlr = mCtrlrObj
             Next
             For ph As Integer = 0 To UBound(mPhases)
                 mPhases(ph).AddOutputs(LastDevNum)
