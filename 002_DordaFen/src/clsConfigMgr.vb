@@ -96,10 +96,9 @@ Public Class clsConfigMgr
          Protocol = ""
 
          nPtr = InStr(SubStr, "Protocol=")
-         ' "Protocol=" at the very first character is treated as absent. If it is found at
-         ' position 5, Right keeps Len - 13 characters, dropping everything through the
-         ' nine-character key.
-         If nPtr > 1 Then
+         ' If "Protocol=" is found at position 5, Right keeps Len - 13 characters, dropping
+         ' everything through the nine-character key.
+         If nPtr > 0 Then
             SubStr = Right(SubStr, Len(SubStr) - (nPtr + 8))
             Ptr = InStr(SubStr, Chr(13))
             ' With no carriage return after the value, Protocol stays "" and the file is rejected
