@@ -564,7 +564,7 @@ Public Class clsGSEScale
     ''' Builds the two leading characters: the first is 0 or 1 for commands and 2 or 3 when a reply
     ''' is requested, the upper value meaning the address is above 15; callers pass 0 or 1, which
     ''' convert to False and True. Examples: address 20 with reply gives "34", address 12 without
-    ''' gives "0D".
+    ''' gives "0C".
     ''' </summary>
     Private Function AddressString(ByVal Addr As Integer, ByVal Respond As Boolean) As String
         Dim Res As String, iAddr As Integer
@@ -586,9 +586,8 @@ Public Class clsGSEScale
             End If
         End If
         If iAddr > 9 Then
-            ' Addresses 10 to 15 map to the characters from "B" to "G" (code plus 56), not to hex
-            ' letters.
-            Res = Res & Chr(iAddr + 56)
+            ' Addresses 10 to 15 map to the hex letters "A" to "F" (code plus 55).
+            Res = Res & Chr(iAddr + 55)
         Else
             Res = Res & Chr(iAddr + 48)
         End If
@@ -765,6 +764,7 @@ Public Class clsGSEScale
         Dim Res As String, Str As String
         Dim BitField As Boolean
         Res = ""
+        Raw = Raw.PadRight(16)
         For i = 1 To 6
             Str = Mid(Raw, 1 + i * 2, 1)
 
