@@ -1,6 +1,6 @@
 ' Stand-in for the GSE scale indicator that clsGSEScale polls. Requests are ASCII lines ending in CR LF:
 '   two address characters (first 0/1 = no reply, 2/3 = reply wanted; 1/3 add 16 to the address;
-'   second 0-9 or B-G for 10-15), a function (05 literal read, 11 read, 12 write, 10 execute),
+'   second 0-9 or A-F for 10-15), a function (05 literal read, 11 read, 12 write, 10 execute),
 '   a 4-digit hex register, ":" and, for a write, a hex value.
 ' Replies are "<register>:<data>" CR LF:
 '   05 of 0024 (display), 0025, 0026 (gross), 0027 (net), 0028 (tare): "   12.50 kg GR" (or NT)
@@ -62,7 +62,7 @@ Friend Class ScaleSim
         Dim iColon As Integer = Line.IndexOf(":"c)
         If Line.Length < 8 Or iColon <> 8 Then Exit Sub
         Dim cFirst As Char = Line(0)
-        Dim iAddr As Integer = If(Line(1) <= "9"c, AscW(Line(1)) - 48, AscW(Line(1)) - 56)
+        Dim iAddr As Integer = If(Line(1) <= "9"c, AscW(Line(1)) - 48, AscW(Line(1)) - 55)
         If cFirst = "1"c Or cFirst = "3"c Then iAddr += 16
         If mScAddr >= 0 And iAddr <> mScAddr Then Exit Sub
         Dim sFunc As String = Line.Substring(2, 2)
