@@ -580,9 +580,9 @@ Public Class clsSerialDevice
     End Sub
     ''' <summary>
     ''' Each pass runs the optional command, then the request, then the read and parse, then a sleep
-    ''' of UpdateInterval seconds. Any exception counts as a failure, releases mEdgePortMutex if
-    ''' this thread holds it, and waits one second. The loop ends when CloseDevice clears
-    ''' mbSerCommFlag or when there is no port object.
+    ''' of UpdateInterval seconds. Any exception counts as a failure, releases mEdgePortMutex and
+    ''' the manager's comm mutex if this thread holds them, and waits one second. The loop ends
+    ''' when CloseDevice clears mbSerCommFlag or when there is no port object.
     ''' </summary>
     Private Sub SerialCommThread()
         'Locals
@@ -625,7 +625,8 @@ Public Class clsSerialDevice
                                 'Make sure we're supposed to send a command to a serial probe
                                 If msProtocol = "ASCII" Or msProtocol = "Modbus" Then
                                     'Send the Command
-                                    If moSerDevMgr.WaitForCommMutex(msCommPort) Then
+                                    If Not boolWait Then boolWait = moSerDevMgr.WaitForCommMutex(msCommPort)
+                                    If boolWait Then
                                         'We got the mutex.
                                         moRS232.Close()                     'First close the port
                                         moRS232.BaudRate = miBaud
@@ -658,6 +659,7 @@ Public Class clsSerialDevice
                                         ' The command path keeps the manager's mutex only for the
                                         ' send. No reply is read for commands.
                                         moSerDevMgr.ReleaseCommMutex(msCommPort)
+                                        boolWait = False
                                     End If
                                 End If
                                 If miDelayTime <> 0 Then
@@ -690,7 +692,7 @@ Public Class clsSerialDevice
                             'wasting time looking for a response a response.
                             If msProtocol = "ASCII" Or msProtocol = "Modbus" Then
                                 'Send the Request
-                                boolWait = moSerDevMgr.WaitForCommMutex(msCommPort)
+                                If Not boolWait Then boolWait = moSerDevMgr.WaitForCommMutex(msCommPort)
                                 If boolWait Then
                                     'We got the mutex.
                                     moRS232.Close()                     'First close the port
@@ -803,6 +805,10 @@ Public Class clsSerialDevice
                     Catch ex2 As Exception
 
                     End Try
+                    If boolWait Then
+                        moSerDevMgr.ReleaseCommMutex(msCommPort)
+                        boolWait = False
+                    End If
                     Thread.Sleep(1000)
                 End Try
             Else            'Write orders are paused.
@@ -1416,15 +1422,15 @@ Public Class clsSerialDevice
             intNbrPts = 2
             'Split the long value into two 2 byte ints, low word first.
             intLongVal = CInt(mfCmdValue)
-            ' 70000 splits into a low word of 4464 and a high word of 1. CShort throws for a word
-            ' above 32767, such as 40000, and the thread counts that as a failed cycle.
-            usVal(0) = CShort(intLongVal Mod 65536)
-            usVal(1) = CShort(intLongVal \ 65536)
+            ' 70000 splits into a low word of 4464 and a high word of 1. Each word keeps its 16 bits,
+            ' so 40000 goes out as 00 00 9C 40 and -1 as FF FF FF FF.
+            usVal(0) = CShort(((intLongVal And &HFFFF) Xor &H8000) - &H8000)
+            usVal(1) = CShort((((intLongVal >> 16) And &HFFFF) Xor &H8000) - &H8000)
         Else
             intNbrPts = 1
             'Single register value.
             intLongVal = CInt(mfCmdValue)
-            usVal(0) = CShort(intLongVal Mod 65536)
+            usVal(0) = CShort(((intLongVal And &HFFFF) Xor &H8000) - &H8000)
         End If
 
         'Construct the register write string.
@@ -1440,18 +1446,18 @@ Public Class clsSerialDevice
         bModbusPkt(6) = CByte(intNbrPts * 2) 'nbr of bytes to follow
         ' The higher word, usVal(1), goes out first, followed by the lower word.
         If intNbrPts = 2 Then
-            bModbusPkt(7) = usVal(1) \ 256
-            bModbusPkt(8) = usVal(1) Mod 256
-            bModbusPkt(9) = usVal(0) \ 256
-            bModbusPkt(10) = usVal(0) Mod 256
+            bModbusPkt(7) = (usVal(1) >> 8) And &HFF
+            bModbusPkt(8) = usVal(1) And &HFF
+            bModbusPkt(9) = (usVal(0) >> 8) And &HFF
+            bModbusPkt(10) = usVal(0) And &HFF
             ' The CRC covers every byte before it, and its two result bytes are appended in the
             ' order CalcCRC16 returns them.
             CalcCRC16(bModbusPkt, 11, baResult)      'baResult = 2 bytes containing MSB and LSB of result.
             bModbusPkt(11) = baResult(0)
             bModbusPkt(12) = baResult(1)
         Else
-            bModbusPkt(7) = usVal(0) \ 256
-            bModbusPkt(8) = usVal(0) Mod 256
+            bModbusPkt(7) = (usVal(0) >> 8) And &HFF
+            bModbusPkt(8) = usVal(0) And &HFF
             CalcCRC16(bModbusPkt, 9, baResult)      'baResult = 2 bytes containing MSB and LSB of result.
             bModbusPkt(9) = baResult(0)
             bModbusPkt(10) = baResult(1)
@@ -1590,10 +1596,11 @@ Public Class clsSerialDevice
         Else
             ' Combines high times 65536 plus low, so registers 1 and 4464 give 70000. For a
             ' one-register type, usVal(1) is 0 and the reading is just the register value.
-            intLongVal = Convert.ToInt32(usVal(1)) * 65536
+            intLongVal = Convert.ToInt32(usVal(1)) << 16
             intLongVal = intLongVal + Convert.ToInt32(usVal(0))
             mfReadValue = intLongVal
         End If
+        miRetries = 0
     End Sub
     ''' <summary>
     ''' Finds the keyword anywhere in the line and returns everything after it, spaces included. For
@@ -1668,16 +1675,20 @@ Public Class clsSerialDevice
         '      objPort - Reference to the port object that has the junk in it.
         'Locals
         Dim bArray() As Byte 'to hold the array of received dat
+        Dim bHeld As Boolean = False
 
         Try
             Do
                 mEdgePortMutex.WaitOne()           'Obtain port mutex before using port.
+                bHeld = True
                 objPort.Bytes2Read = 100           'Clear input buffer of SerialSensor controller.
                 objPort.ReadUARTBuffer()           'Load the UART buffer just in case.
                 bArray = objPort.ReceiveData
                 mEdgePortMutex.ReleaseMutex()      'Release the mutex and let other use port.
+                bHeld = False
             Loop While Not (bArray Is Nothing)  'Done clearing the buffer.
         Catch ex As Exception
+            If bHeld Then mEdgePortMutex.ReleaseMutex()
             MsgBox("Empty Receive Buffer " & ex.ToString)
         End Try
     End Sub
