@@ -175,6 +175,24 @@ Public Class ControlBusTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SerialProbeLoop_ModbusProbeThatAnswersLate_ClearsItsFault()
+        Dim lp As clsB310Loop = Ctrl.Loops(12)
+        Dim far As String = Fx.PtyPair(27)
+        Try
+            lp.PWMPeriod = 27
+            lp.AssignInputDev(0, -1, clsB310Loop.InType.SER)
+            lp.SerialConfigFile = DataFile("ProbeModbus.dcf")
+            ' Nothing answers yet: the polls time out and the loop reports its driver fault.
+            Assert.True(B310Bench.WaitFor(Function() lp.SerialDriverStatus, 20), "no fault without a probe")
+            Fx.StartProbe(far, "modbus value=4.5")
+            Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 4.5) < 0.1, 20), "Modbus " & lp.CurrValue)
+            Assert.False(lp.SerialDriverStatus)
+        Finally
+            lp.SerialConfigFile = ""
+        End Try
+    End Sub
+
     Private Shared Sub ReadAll(ByVal s As Stream, ByVal buf() As Byte)
         Dim got As Integer = 0
         While got < buf.Length
