@@ -176,8 +176,8 @@ int ShellExecute(int wnd, const char *op, const char *file, const char *params, 
     (void)wnd; SAY("ShellExecute %s %s params \"%s\" in %s show=%d", s(op), s(file), s(params), s(dir), show); return 42;
 }
 
-/* ewfapi: volume names come as null-terminated UTF-16; the protected volume reports EWF_RAM, EWF_ENABLED */
-static int ewf_config[8];
+/* ewfapi: volume names come as null-terminated UTF-16; the protected volume reports EWF_RAM, EWF_ENABLED, in a
+ * new buffer that the caller frees (LocalFree, Marshal.FreeHGlobal), as on Windows */
 int EwfMgrOpenProtected(const unsigned short *vol) {
     char v[64]; int i = 0;
     for (; vol && vol[i] && i < 63; i++) v[i] = (char)vol[i];
@@ -187,7 +187,7 @@ int EwfMgrClose(int h) { SAY("EwfMgrClose %d", h); return 1; }
 int EwfMgrCommit(int h) { SAY("EwfMgrCommit %d", h); return 1; }
 int EwfMgrEnable(int h) { SAY("EwfMgrEnable %d", h); return 1; }
 int EwfMgrDisable(int h, int commit) { SAY("EwfMgrDisable %d commit=%d", h, commit); return 1; }
-void *EwfMgrGetProtectedVolumeConfig(int h) { (void)h; return ewf_config; }
+void *EwfMgrGetProtectedVolumeConfig(int h) { (void)h; return calloc(8, sizeof(int)); }
 
 /* susi: the board's GPIO pins (pin 1 drives the buzzer) */
 int SusiDllInit(void) { return 1; }
