@@ -58,7 +58,7 @@ int SetLocalTime(const unsigned short st[8]) {
 }
 void *GetModuleHandleW(void *name) { (void)name; return (void *)1; }
 /* Private-profile (INI) files: [section] lines and key=value lines */
-long long GetPrivateProfileStringA(const char *sec, const char *key, const char *def, char *out, long long n, const char *file) {
+unsigned GetPrivateProfileStringA(const char *sec, const char *key, const char *def, char *out, unsigned n, const char *file) {
     char line[1024], want[256]; int in = 0; FILE *f = fopen(s(file), "r");
     snprintf(out, (size_t)n, "%s", s(def));
     snprintf(want, sizeof want, "[%s]", s(sec));
@@ -69,9 +69,9 @@ long long GetPrivateProfileStringA(const char *sec, const char *key, const char 
         if (in && eq && (size_t)(eq - line) == strlen(s(key)) && strncasecmp(line, key, eq - line) == 0) { snprintf(out, (size_t)n, "%s", eq + 1); break; }
     }
     if (f) fclose(f);
-    return (long long)strlen(out);
+    return (unsigned)strlen(out);
 }
-long long WritePrivateProfileStringA(const char *sec, const char *key, const char *val, const char *file) {
+int WritePrivateProfileStringA(const char *sec, const char *key, const char *val, const char *file) {
     char line[1024], want[256], *text = calloc(1, 1); size_t len = 0; int in = 0, done = 0; FILE *f = fopen(s(file), "r");
 #define ADD(...) do { char t[1100]; int k = snprintf(t, sizeof t, __VA_ARGS__); text = realloc(text, len + k + 1); memcpy(text + len, t, k + 1); len += k; } while (0)
     snprintf(want, sizeof want, "[%s]", s(sec));
