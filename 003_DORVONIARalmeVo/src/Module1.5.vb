@@ -48,6 +48,8 @@ Partial Module Module1
                 faDeviceCals(2) = CDbl(goLoops(iUnit, iLoop).ZeroStandard)
 
             End If
+            ' With no hardware there are no values to save.
+            If Not bHasHdw Then Exit Sub
 
 
             ' Only the last of the three database writes passes True, which matches the single
@@ -108,7 +110,7 @@ Partial Module Module1
     End Sub
     ''' <summary>
     ''' Sets a pump's calibrated flow rate on the live loop when hardware is present, then saves it
-    ''' to the database and to the calibration store under the loop's name. PumpCalcTotalFlowRate
+    ''' to the database and, with hardware, to the calibration store under the loop's name. PumpCalcTotalFlowRate
     ''' reads CalFlowRate back from the database on every call, so the new rate applies from the
     ''' next totalizer step.
     ''' </summary>
@@ -128,7 +130,7 @@ Partial Module Module1
 
 
             SaveDBValue(iUnit, iLoop, sDevCal, fValue, True)
-            SaveCalibrationValue(iUnit, loopName, sDevCal, fValue)
+            If bHasHdw Then SaveCalibrationValue(iUnit, loopName, sDevCal, fValue)
 
 
         Catch e As Exception
