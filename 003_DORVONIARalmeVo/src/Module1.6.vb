@@ -55,9 +55,9 @@ Partial Module Module1
 
             ' The section text starts two characters past the header, skipping the line break
             ' after it. Example: a header at position 1 with length 9 gives a start of 12, and a
-            ' 40-character file gives strLen 28. A header at the very end gives strLen of zero or
+            ' 40-character file gives strLen 29. A header at the very end gives strLen of zero or
             ' less, so the section is taken as empty.
-            strLen = Len(tmpStr) - (ChkPos + Len(oVal) + 2)
+            strLen = Len(tmpStr) - (ChkPos + Len(oVal) + 2) + 1
             If strLen > 0 Then
                 strObj = Mid(tmpStr, ChkPos + Len(oVal) + 2, strLen)
             Else
@@ -208,7 +208,7 @@ Partial Module Module1
                 Exit Sub
             End If
 
-            strLen = Len(tmpStr) - (ChkPos + Len(oVal) + 2)
+            strLen = Len(tmpStr) - (ChkPos + Len(oVal) + 2) + 1
             If strLen > 0 Then
                 strObj = Mid(tmpStr, ChkPos + Len(oVal) + 2, strLen)
             Else
