@@ -320,8 +320,8 @@ Partial Module Module1
                 ' line ends that SaveConfigFile writes.
                 jumpindex = InStr(index + 1, strSearch, vbCr)
                 If jumpindex = 0 Then
-                    'no more line ends, start over
-                    index = 1
+                    'no more line ends
+                    Exit While
                 Else
                     'cr found
                     index = jumpindex + 2
@@ -424,7 +424,7 @@ Partial Module Module1
         End Try
     End Sub
     Public Sub ChangeSetPoint(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal fValue As Double)
-        Dim fVal As Double
+        Dim fVal As Double = CSng(fValue)
         ' The key matches the Setpoint label that SaveConfigFile writes.
         Dim GetKey As String = "Setpoint"
         Try
