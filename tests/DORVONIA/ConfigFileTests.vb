@@ -57,7 +57,7 @@ Public Class ConfigFileTests
         End Sub
 
         ''' <summary>The BF510 default unit file that FillUnitIni copies to CONTROL0.CFG.</summary>
-        Private Shared Function DefFile(<CallerFilePath> Optional ByVal Here As String = "") As String
+        Friend Shared Function DefFile(<CallerFilePath> Optional ByVal Here As String = "") As String
             Return Path.Combine(Path.GetDirectoryName(Here), "..", "..", "003_DORVONIARalmeVo", "drives", "C", "DORVONIA", "Locked", "BF510CONTROL.DEF")
         End Function
 
@@ -180,5 +180,28 @@ Public Class ConfigFileTests
 
         Assert.Equal("VesselB", UnitName)
         AssertLoopsBack()
+    End Sub
+
+    ''' <summary>
+    ''' The start's check of a unit file against its DEF file (ValidateConfigFile): a key the DEF lacks is
+    ''' dropped, and the values after it stay, a key that a loop section holds twice (Dispnum) included.
+    ''' </summary>
+    <Fact>
+    Public Sub ValidateConfigFile_KeyTheDefaultLacks_IsDroppedAndLaterValuesStay()
+        Dim def As String = File.ReadAllText(Program.DefFile())
+        Dim kept As String = def.Replace("UnitName=BF510", "UnitName=Vessel7")
+        Dim second As Integer = kept.IndexOf("Dispnum=1", kept.IndexOf("Dispnum=1", kept.IndexOf("[00]")) + 1)
+        kept = kept.Remove(second, 9).Insert(second, "Dispnum=9")
+        Fx.Drives.Put("C:\DORVONIA\Locked\BF510CONTROL.DEF", def)
+        Fx.Drives.Put("D:\Active\CONTROL1.CFG", kept.Replace("[CONTROLLER]" & vbCrLf, "[CONTROLLER]" & vbCrLf & "OldKey=1" & vbCrLf))
+        Dim defFile As Object = GetGlobal("gsDefFile")
+        SetGlobal("gsDefFile", "C:\DORVONIA\Locked\BF510CONTROL.DEF")
+        Try
+            Reports(Sub() Module1.GetMethod("ValidateConfigFile").Invoke(Nothing, {1}))
+        Finally
+            SetGlobal("gsDefFile", defFile)
+        End Try
+
+        Assert.Equal(kept, File.ReadAllText(Fx.Drives.Real("D:\Active\CONTROL1.CFG")))
     End Sub
 End Class
