@@ -204,4 +204,27 @@ Public Class ConfigFileTests
 
         Assert.Equal(kept, File.ReadAllText(Fx.Drives.Real("D:\Active\CONTROL1.CFG")))
     End Sub
+
+    ''' <summary>
+    ''' A unit with four mass flow controllers in gas mix mode 1, saved as the setup screen saves it
+    ''' (BuildCfgInfo): the fourth one's CO2 loop scales its output by 20, as the other CO2 flow loops do.
+    ''' </summary>
+    <Fact>
+    Public Sub BuildCfgInfo_FourMassFlowControllers_FourthCO2LoopHasOutputMult20()
+        Fx.Drives.Put("C:\DORVONIA\Locked\BF510CONTROL.DEF", File.ReadAllText(Program.DefFile()))
+        Fx.Drives.Put("D:\Active\CONTROL0.CFG", File.ReadAllText(Program.DefFile()))
+        Reports(Sub() Module1.GetMethod("FillUnitIni").Invoke(Nothing, {0}))
+        Dim units As Array = CType(GetGlobal("UnitIni"), Array)
+        Dim unit As ValueType = CType(units.GetValue(0), ValueType)
+        unit.GetType().GetField("NumTMFCs").SetValue(unit, 4)
+        unit.GetType().GetField("GasMixMode").SetValue(unit, 1)
+        units.SetValue(unit, 0)
+
+        Reports(Sub() Module1.GetMethod("BuildCfgInfo").Invoke(Nothing, {0, False}))
+
+        Dim lines As String() = File.ReadAllLines(Fx.Drives.Real("D:\Active\CONTROL0.CFG"))
+        Dim at As Integer = Array.IndexOf(lines, "Loopname=CO2Flo (4)")
+        Assert.True(at > 0)
+        Assert.Equal("OutputMult=20", lines.Skip(at).First(Function(l) l.StartsWith("OutputMult=")))
+    End Sub
 End Class
