@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports B310CTRL
@@ -72,6 +73,18 @@ Public Class AlarmTests
         Assert.Matches("\|1\|Temp\|[^|]+\|1\|ABS High Alarm\|[^|]+\|", File.ReadAllText(history))
         Assert.True(B310Bench.WaitFor(Function() Not S.Shows(P.Main, "P2LabelErrMsg").Contains("Temp"), 20), "the message line still shows the alarm")
         S.OnUi(Sub() Find(Of CheckBox)(settings, "chkEnableA").Checked = False)
+    End Sub
+
+    <Fact>
+    Public Sub RemovingAHistoryRecordKeepsEachOtherRecordOnItsOwnLine()
+        Dim globals As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals")
+        Dim history As String = P.Drives.Real(CStr(globals.GetField("gsAlmHisFile03").GetValue(Nothing)))
+        Dim kept As String() = {"1|2|pH-1|02 Mar 2026   10:00:00|1|ABS Low Alarm|02 Mar 2026   10:05:00|", "3|3|DO-1|02 Mar 2026   11:00:00|1|ABS High Alarm|02 Mar 2026   11:05:00|"}
+        File.WriteAllText(history, String.Join(vbCrLf, {kept(0), "2|1|Temp|02 Mar 2026   10:30:00|1|ABS High Alarm|02 Mar 2026   10:35:00|", kept(1)}) & vbCrLf)
+
+        S.OnUi(Sub() GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod("RemoveHisRecord", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Nothing, {3, 2}))
+
+        Assert.Equal(kept, File.ReadAllLines(history))
     End Sub
 
 End Class
