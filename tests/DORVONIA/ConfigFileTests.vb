@@ -227,4 +227,26 @@ Public Class ConfigFileTests
         Assert.True(at > 0)
         Assert.Equal("OutputMult=20", lines.Skip(at).First(Function(l) l.StartsWith("OutputMult=")))
     End Sub
+
+    ''' <summary>
+    ''' With no controller (bHasHdw False), a set point is stored in the unit file as asked (ChangeSetPoint),
+    ''' and a span calibration, which has no loop to read, leaves the stored calibration (ChangeSpanCalib).
+    ''' </summary>
+    <Fact>
+    Public Sub NoHardware_SetPointIsStoredAsAskedAndSpanCalibrationChangesNothing()
+        Dim def As String = File.ReadAllText(Program.DefFile())
+        Dim at As Integer = def.IndexOf("Setpoint=37", def.IndexOf("[01]"))
+        Fx.Drives.Put("D:\Active\CONTROL0.CFG", def)
+        SetGlobal("bHasHdw", False)
+        Try
+            Reports(Sub()
+                        Module1.GetMethod("ChangeSetPoint").Invoke(Nothing, {0, 1, 25.5})
+                        Module1.GetMethod("ChangeSpanCalib").Invoke(Nothing, {0, 5, 7.0!})
+                    End Sub)
+        Finally
+            SetGlobal("bHasHdw", Fx.Ctrl.Active)
+        End Try
+
+        Assert.Equal(def.Remove(at, 11).Insert(at, "Setpoint=25.5"), File.ReadAllText(Fx.Drives.Real("D:\Active\CONTROL0.CFG")))
+    End Sub
 End Class
