@@ -12,41 +12,40 @@ Partial Public Class frmGauge
         Dim i As Integer
         Try
 
-            ' Only the loop index comes from the form; the loop and controller are always taken
-            ' from unit 0, whatever m_UnitNumber holds.
+            ' The loop and controller are this gauge's: unit m_UnitNumber, loop m_LoopNumber.
             i = m_LoopNumber
             ' CStr is applied to each property so the whole report is one string; if any read or
             ' conversion throws, the Catch below reports it instead of the dump.
-            MsgBox(goLoops(0, i).LpName & vbCrLf & _
-                    "LPNumber = " & CStr(goLoops(0, i).LpNumber) & vbCrLf & _
-                    "Active = " & CStr(goLoops(0, i).Active) & vbCrLf & _
-                    "PV = " & CStr(goLoops(0, i).CurrValue) & vbCrLf & _
-                    "Setpthilim   = " & CStr(goLoops(0, i).SPHighLimit) & vbCrLf & _
-                    "Setptlowlim  = " & CStr(goLoops(0, i).SPLowLimit) & vbCrLf & _
-                    "Setpt  = " & CStr(goLoops(0, i).SetPoint) & vbCrLf & _
-                    "P Gain = " & CStr(goLoops(0, i).PGain) & vbCrLf & _
-                    "I Gain = " & CStr(goLoops(0, i).IGain) & vbCrLf & _
-                    "D Gain = " & CStr(goLoops(0, i).DGain) & vbCrLf & _
-                    "InputDevice = " & CStr(goLoops(0, i).InputDevice) & vbCrLf & _
-                    "InputModule = " & CStr(goLoops(0, i).InputModule) & vbCrLf & _
-                    "InputType = " & CStr(goLoops(0, i).InputType) & vbCrLf & _
-                    "mAmp0To20 = " & CStr(goLoops(0, i).mAmp0To20) & vbCrLf & _
-                    "LoopType = " & CStr(goLoops(0, i).LoopType) & vbCrLf & _
-                    "Norm Const = " & CStr(goLoops(0, i).NormConst) & vbCrLf & _
-                    "PWM Period = " & CStr(goLoops(0, i).PWMPeriod) & vbCrLf & _
-                    "InputOffset = " & CStr(goLoops(0, i).InputOffset) & vbCrLf & _
-                    "OutputDeviceA = " & CStr(goLoops(0, i).OutputADevice) & vbCrLf & _
-                    "OutputDeviceb = " & CStr(goLoops(0, i).OutputBDevice) & vbCrLf & _
-                    "OutputModuleA = " & CStr(goLoops(0, i).OutputModuleA) & vbCrLf & _
-                    "OutputModuleB = " & CStr(goLoops(0, i).OutputModuleB) & vbCrLf & _
-                    "OutputType = " & CStr(goLoops(0, i).OutputTypeA) & vbCrLf & _
-                    "OutputAction = " & CStr(goLoops(0, i).OutputAction) & vbCrLf & _
-                    "Control Mode = " & CStr(goLoops(0, i).ControlMode) & vbCrLf & _
-                    "CalGain    = " & CStr(goLoops(0, i).CalSpanGain) & vbCrLf & _
-                    "ZeroStd    = " & CStr(goLoops(0, i).ZeroStandard) & vbCrLf & _
-                    "Sensitivity= " & CStr(goLoops(0, i).Sensitivity) & vbCrLf & _
-                    "Raw Input  = " & CStr(goLoops(0, i).RawInput) & vbCrLf & _
-                    vbCrLf & "Gas Mix Period" & CStr(objController(0).GasMixPeriod)
+            MsgBox(goLoops(m_UnitNumber, i).LpName & vbCrLf & _
+                    "LPNumber = " & CStr(goLoops(m_UnitNumber, i).LpNumber) & vbCrLf & _
+                    "Active = " & CStr(goLoops(m_UnitNumber, i).Active) & vbCrLf & _
+                    "PV = " & CStr(goLoops(m_UnitNumber, i).CurrValue) & vbCrLf & _
+                    "Setpthilim   = " & CStr(goLoops(m_UnitNumber, i).SPHighLimit) & vbCrLf & _
+                    "Setptlowlim  = " & CStr(goLoops(m_UnitNumber, i).SPLowLimit) & vbCrLf & _
+                    "Setpt  = " & CStr(goLoops(m_UnitNumber, i).SetPoint) & vbCrLf & _
+                    "P Gain = " & CStr(goLoops(m_UnitNumber, i).PGain) & vbCrLf & _
+                    "I Gain = " & CStr(goLoops(m_UnitNumber, i).IGain) & vbCrLf & _
+                    "D Gain = " & CStr(goLoops(m_UnitNumber, i).DGain) & vbCrLf & _
+                    "InputDevice = " & CStr(goLoops(m_UnitNumber, i).InputDevice) & vbCrLf & _
+                    "InputModule = " & CStr(goLoops(m_UnitNumber, i).InputModule) & vbCrLf & _
+                    "InputType = " & CStr(goLoops(m_UnitNumber, i).InputType) & vbCrLf & _
+                    "mAmp0To20 = " & CStr(goLoops(m_UnitNumber, i).mAmp0To20) & vbCrLf & _
+                    "LoopType = " & CStr(goLoops(m_UnitNumber, i).LoopType) & vbCrLf & _
+                    "Norm Const = " & CStr(goLoops(m_UnitNumber, i).NormConst) & vbCrLf & _
+                    "PWM Period = " & CStr(goLoops(m_UnitNumber, i).PWMPeriod) & vbCrLf & _
+                    "InputOffset = " & CStr(goLoops(m_UnitNumber, i).InputOffset) & vbCrLf & _
+                    "OutputDeviceA = " & CStr(goLoops(m_UnitNumber, i).OutputADevice) & vbCrLf & _
+                    "OutputDeviceb = " & CStr(goLoops(m_UnitNumber, i).OutputBDevice) & vbCrLf & _
+                    "OutputModuleA = " & CStr(goLoops(m_UnitNumber, i).OutputModuleA) & vbCrLf & _
+                    "OutputModuleB = " & CStr(goLoops(m_UnitNumber, i).OutputModuleB) & vbCrLf & _
+                    "OutputType = " & CStr(goLoops(m_UnitNumber, i).OutputTypeA) & vbCrLf & _
+                    "OutputAction = " & CStr(goLoops(m_UnitNumber, i).OutputAction) & vbCrLf & _
+                    "Control Mode = " & CStr(goLoops(m_UnitNumber, i).ControlMode) & vbCrLf & _
+                    "CalGain    = " & CStr(goLoops(m_UnitNumber, i).CalSpanGain) & vbCrLf & _
+                    "ZeroStd    = " & CStr(goLoops(m_UnitNumber, i).ZeroStandard) & vbCrLf & _
+                    "Sensitivity= " & CStr(goLoops(m_UnitNumber, i).Sensitivity) & vbCrLf & _
+                    "Raw Input  = " & CStr(goLoops(m_UnitNumber, i).RawInput) & vbCrLf & _
+                    vbCrLf & "Gas Mix Period" & CStr(objController(m_UnitNumber).GasMixPeriod)
                     )
 
         Catch ex As Exception
