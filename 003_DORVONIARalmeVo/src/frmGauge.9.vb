@@ -81,6 +81,7 @@ Partial Public Class frmGauge
 			sTmp = lblPWM.Text
 			numform.SetExistingValue(sTmp, txtPWM.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-TextPWMClick")
 			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
@@ -115,6 +116,7 @@ Partial Public Class frmGauge
 				numform.SetLimits(1, 10000)
 				
 				numform.ShowDialog()
+				numform.Dispose()
 				
 			End If
 		Catch ex As Exception
@@ -152,6 +154,7 @@ Partial Public Class frmGauge
 			sTmp = lblDeadBand.Text
 			numform.SetExistingValue(sTmp, txtDeadband.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-Hardware")
 			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
@@ -181,6 +184,7 @@ Partial Public Class frmGauge
 			sTmp = lblIntegral.Text
 			numform.SetExistingValue(sTmp, txtIntegral.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-Integral Click")
 			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
@@ -211,6 +215,7 @@ Partial Public Class frmGauge
 			sTmp = lblProportional.Text
 			numform.SetExistingValue(sTmp, txtProportional.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-txtProportional-Click")
 			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
@@ -243,6 +248,7 @@ Partial Public Class frmGauge
 			sTmp = lblSetLow.Text
 			numform.SetExistingValue(sTmp, txtSetLow.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-SetLowClick")
 			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
@@ -294,6 +300,7 @@ Partial Public Class frmGauge
 			sTmp = lblSetHigh.Text
 			numform.SetExistingValue(sTmp, txtSetHigh.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 			
 			'Change CO2 Mult if a "TC IN to CO2 - only allow 0-100" all others max is 1000
 			If iTmpGas = 0 And goLoops(m_UnitNumber, m_LoopNumber).ControlMode = 15 Then
@@ -357,6 +364,7 @@ Partial Public Class frmGauge
 			sTmp = lblDspHigh.Text
 			numform.SetExistingValue(sTmp, txtDspHigh.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-DispHighClick")
 			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
@@ -386,6 +394,7 @@ Partial Public Class frmGauge
 			sTmp = lblDspLow.Text
 			numform.SetExistingValue(sTmp, txtDspLow.Text)
 			numform.ShowDialog()
+			numform.Dispose()
 		Catch ex As Exception
 			MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, "ERROR:Gauge-DspLowClick")
 			If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.File Or clsQUAVOVEXEventLogger.LogTargets.FILE, ex.Message & ex.StackTrace)
