@@ -101,6 +101,7 @@ Partial Public Class frmGauge
             ' ShowDialog blocks until frmAddLoop closes, so the checks that follow see the loop as
             ' the dialog left it.
             NewLoop.ShowDialog()
+            NewLoop.Dispose()
 
             ' The gauge is redrawn only when the loop still has a type and is not RPMCtrl.
             ' Otherwise the display stays as the dialog left it.
@@ -262,6 +263,7 @@ Partial Public Class frmGauge
             ' ShowDialog.
             FS.SetLimits(t, l)
             FS.ShowDialog()
+            FS.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Gauge-TextPWMClick")
             If EvLogger IsNot Nothing Then
@@ -625,6 +627,7 @@ Partial Public Class frmGauge
             ' are set, unlike the mix flow entry.
             FS.SetExistingValue(t1, txtFBand.Text)
             FS.ShowDialog()
+            FS.Dispose()
             ' The text box is read after ShowDialog returns. A non-numeric result, such as an
             ' empty box, changes nothing on the loop.
             If IsNumeric(txtFBand.Text) Then
