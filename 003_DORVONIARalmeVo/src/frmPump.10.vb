@@ -40,6 +40,7 @@ Partial Public Class frmPump
             'Check if a duration has been selected
             If iCalMinutes = 15 Or iCalMinutes = 30 Or iCalMinutes = 60 Then
                 'Get ready to show the CalWait form
+                If Not fCalWait Is Nothing Then fCalWait.Dispose()
                 fCalWait = New frmPumpCal
                 With fCalWait
                     'Establish the range of the progress bar
