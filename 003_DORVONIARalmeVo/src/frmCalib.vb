@@ -746,10 +746,12 @@ Partial Public Class frmCalib
             txtSpan.Text = ""
 
             lblRawCnt.Visible = True
+            lblRawCounts.Visible = True
             cmdGSESetup.Visible = False
             cmdGSEDef.Visible = False
 
             ' Defaults that the TEMPGSE branch below may override.
+            cmdZero.Enabled = True
             cmdSpan.Enabled = True
             txtSpan.Enabled = True
 
