@@ -688,6 +688,7 @@ Partial Public Class frmCalib
             ' Tells the keypad the value being entered is the zero point.
             pii.SetChangeItem(iZERO)
             pii.ShowDialog()
+            pii.Dispose()
 
             lblFocus.Select()
 
@@ -717,6 +718,7 @@ Partial Public Class frmCalib
             pii.SetExistingValue(stitle, txtSpan.Text)
             pii.SetChangeItem(iSPAN)
             pii.ShowDialog()
+            pii.Dispose()
             lblFocus.Select()
 
         Catch ex As Exception
@@ -936,6 +938,7 @@ Partial Public Class frmCalib
             ' the module's value rather than the keypad text.
             pii.SetChangeItem(iSENS)
             pii.ShowDialog()
+            pii.Dispose()
             lblFocus.Select()
 
         Catch ex As Exception
@@ -1102,6 +1105,7 @@ Partial Public Class frmCalib
             pii.SetExistingValue(stitle, txtIMax.Text)
             pii.SetChangeItem(-1)
             pii.ShowDialog()
+            pii.Dispose()
             lblFocus.Select()
 
 
@@ -1127,6 +1131,7 @@ Partial Public Class frmCalib
             pii.SetExistingValue(stitle, txtIMin.Text)
             pii.SetChangeItem(-1)
             pii.ShowDialog()
+            pii.Dispose()
 
             lblFocus.Select()
 
@@ -1154,6 +1159,7 @@ Partial Public Class frmCalib
             pii.SetChangeItem(-1)
 
             pii.ShowDialog()
+            pii.Dispose()
             lblFocus.Select()
 
         Catch ex As Exception
@@ -1180,6 +1186,7 @@ Partial Public Class frmCalib
             pii.SetChangeItem(-1)
 
             pii.ShowDialog()
+            pii.Dispose()
             lblFocus.Select()
 
         Catch ex As Exception
