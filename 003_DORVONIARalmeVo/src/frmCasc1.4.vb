@@ -454,6 +454,7 @@ Partial Public Class frmCasc1
             FrmInForm.SetChangeItem(iType)
             FrmInForm.Cascade(idx, sTxt)
             FrmInForm.ShowDialog()
+            FrmInForm.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Cascade-CallNumber")
