@@ -63,6 +63,9 @@ Partial Public Class frmGauge
                 cmd4Gas.BackColor = clrCmdBack
                 cmd4Gas.ForeColor = clrCmdFore
                 cmd4Gas.Enabled = False
+                cmdSparge.BackColor = clrCmdBack
+                cmdSparge.ForeColor = clrCmdFore
+                cmdSparge.Enabled = False
             Else
                 cmdOFF.Text = "Off"
                 ' The mode cases below only set colours and never set Enabled. Restoring the
