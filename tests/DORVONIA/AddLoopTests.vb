@@ -206,4 +206,26 @@ Public Class AddLoopTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ASerialLoopOpensInTheDialogWhenNoSerialPortIsFound()
+        ' No probe runs, so the dialog's scan finds no EdgePort port and its port list stays empty.
+        Dim slot As Integer = Enumerable.Range(16, 16).First(Function(i) Loops()(0, i).LoopType = clsB310Loop.LpType.LT_NONE)
+        Dim lp As clsB310Loop = Loops()(0, slot)
+        lp.LoopType = clsB310Loop.LpType.LT_SERIAL
+        Try
+            Dim portShown As Boolean
+            P.Main.Invoke(Sub() Answering(Sub(f)
+                                              portShown = Find(Of ComboBox)(f, "cmbPort").Visible
+                                              f.Close()
+                                          End Sub,
+                                          Sub()
+                                              Dim dlg As New frmAddLoop With {.Visible = False, .Unit = 0, .LoopNum = slot}
+                                              dlg.ShowDialog()
+                                          End Sub))
+            Assert.True(portShown, "the dialog stopped setting up the serial loop")
+        Finally
+            lp.LoopType = clsB310Loop.LpType.LT_NONE
+        End Try
+    End Sub
+
 End Class
