@@ -43,11 +43,11 @@ Public Class clsUserInfo
             bBuff(i) = &H80
         Next
 
-        For i = 0 To Len(m_Name) - 1
+        For i = 0 To Math.Min(Len(m_Name), 32) - 1
             bBuff(i) = Asc(Mid(m_Name, i + 1, 1)) + &H80
         Next
 
-        For i = 0 To Len(m_PW) - 1
+        For i = 0 To Math.Min(Len(m_PW), 16) - 1
             bBuff(i + 32) = Asc(Mid(m_PW, i + 1, 1)) + &H80
         Next
 
