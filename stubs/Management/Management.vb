@@ -21,6 +21,7 @@ Namespace System.Management
 
     ''' <summary>One WMI object: its properties by name.</summary>
     Public Class ManagementBaseObject
+        Implements IDisposable
         Friend ReadOnly Props As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
 
         Default Public ReadOnly Property Item(ByVal propertyName As String) As Object
@@ -29,6 +30,9 @@ Namespace System.Management
                 Return Props(propertyName)
             End Get
         End Property
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObject
@@ -36,6 +40,7 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObjectCollection
+        Implements IDisposable
         Private ReadOnly mItems As List(Of ManagementObject)
 
         Friend Sub New(ByVal Items As List(Of ManagementObject))
@@ -45,6 +50,9 @@ Namespace System.Management
         Public Function GetEnumerator() As ManagementObjectEnumerator
             Return New ManagementObjectEnumerator(mItems)
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
 
         Public Class ManagementObjectEnumerator
             Implements IDisposable
@@ -72,6 +80,7 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObjectSearcher
+        Implements IDisposable
         Private ReadOnly mQuery As String
 
         Public Sub New(ByVal queryString As String)
@@ -102,6 +111,9 @@ Namespace System.Management
             End If
             Return New ManagementObjectCollection(all)
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
 
         ''' <summary>The USB devices of this machine, as Win32_PnPEntity or as their Win32_USBControllerDevice link.</summary>
         Private Shared Function UsbDevices(ByVal AsEntity As Boolean) As List(Of ManagementObject)
