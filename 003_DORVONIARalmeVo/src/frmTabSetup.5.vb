@@ -395,6 +395,7 @@ Partial Public Class frmTabSetup
         frmMsg.SetChangeItem(255)
         frmMsg.SetLimits(minPort, maxPort)
         frmMsg.ShowDialog()
+        frmMsg.Dispose()
 
     End Sub
 
@@ -697,6 +698,7 @@ Partial Public Class frmTabSetup
         kBd.SetMasterCtl(txtUnitName)
         kBd.SetExistingValue(RM.Rs("UN"), txtUnitName.Text)
         kBd.ShowDialog()
+        kBd.Dispose()
     End Sub
 
     Private Sub txtCyTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCyTime.Click
@@ -708,6 +710,7 @@ Partial Public Class frmTabSetup
             frmKeyBrd.SetExistingValue(RM.Rs("CCTM"), txtCyTime.Text)
             frmKeyBrd.SetLimits(10, 10000)
             frmKeyBrd.ShowDialog()
+            frmKeyBrd.Dispose()
 
             If Not IsNumeric(txtCyTime.Text) Then
                 txtCyTime.Text = "120"
