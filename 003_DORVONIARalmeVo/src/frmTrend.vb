@@ -185,7 +185,7 @@ Partial Public Class frmTrend
         F = New Font("Arial", 8, FontStyle.Regular)
         LoopNum = moLogger.TrendSettings.SelectedLoopNumber(miUnitNumber, LoopPos)
         ' An unselected or inactive loop prints no name and falls back to one decimal place.
-        If LoopNum >= 0 And LoopNum < 20 Then  'we got a loop so use it
+        If LoopNum >= 0 And LoopNum < 32 Then  'we got a loop so use it
             LV = moLogger(miUnitNumber, LoopNum)
             If LV.Active = True Then 'write loop name for active loop
                 MValue = Strings.Left(LV.LpName, 6)
@@ -273,6 +273,7 @@ Partial Public Class frmTrend
             frmF.TempFile = ""
             frmF.ShowDialog()
             ExpName = frmF.TempFile
+            frmF.Dispose()
             ' An empty TempFile ends the export with nothing written.
             If ExpName = "" Then Return
             'create file 
@@ -760,6 +761,7 @@ Partial Public Class frmTrend
         F.Top = 0
         F.Left = 0
         F.ShowDialog()
+        F.Dispose()
         SetupTrendParams()
         mbRefGraph = True
         Me.Refresh()
@@ -867,7 +869,7 @@ Partial Public Class frmTrend
                     Next
                 End If
             End If
-        Catch err As System.ApplicationException
+        Catch err As System.Exception
             MsgBox("Error Trend timer tick. " & err.ToString())
             If Not EvLogger Is Nothing Then
                 EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Critical, clsQUAVOVEXEventLogger.LogTargets.FILE, err.Message & err.StackTrace)
@@ -1300,7 +1302,10 @@ Partial Public Class frmTrend
         Else
             ' In zoom mode x comes from miZoomLow, which the timer grows by 5 per data set. Once
             ' that passes the zoom span, nothing is drawn.
-            If miZoomLow > miZoomSpan Then Exit Sub 'shift of trend data
+            If miZoomLow > miZoomSpan Then
+                LC.Dispose()
+                Exit Sub 'shift of trend data
+            End If
             TotalSecs = miZoomSpan
             HPos = (miZoomLow * (picGraph.Width - 1)) \ TotalSecs
         End If
