@@ -227,10 +227,10 @@ Partial Module Module1
             If (curinstr = "255") Then
                 Exit Sub
             End If
-            ' Reads at most the first 61 characters. Digits build up until a "|" arrives, and then
+            ' Reads the whole string. Digits build up until a "|" arrives, and then
             ' a numeric token sets that index. For example, "3|7|" sets indexes 3 and 7. A last
             ' token without a trailing "|" is never applied.
-            For i = 0 To 60 Step 1
+            For i = 0 To Len(curinstr) - 1 Step 1
                 Dim sval As String = Mid(curinstr, i + 1, 1)
                 If (sval = "") Then   ' we are done
                     Exit Sub
@@ -303,7 +303,7 @@ Partial Module Module1
                 Exit Sub
 
             End If
-            For i = 0 To 60 Step 1
+            For i = 0 To Len(curinstr) - 1 Step 1
                 Dim sval As String = Mid(curinstr, i + 1, 1)
                 If (sval = "") Then   ' we are done
                     Exit Sub
