@@ -106,6 +106,40 @@ Public Class TrendAndDialogTests
         Assert.Equal(before, File.ReadAllText(UnitFile))
     End Sub
 
+    ''' <summary>Picking a loop after one whose setpoint low lies above the new loop's high (Agit 50..1200, then pH-1 2..12).</summary>
+    <Fact>
+    Public Sub PickingAnotherLoop_ShowsThatLoopsSetpointLimits()
+        Start()
+        Dim shown As Double() = Nothing
+
+        Assert.True(SetUpTrace(6, Sub(f)
+                                       Find(Of ListBox)(f, "lstLoops").SelectedItem = "Agit"
+                                       Find(Of ListBox)(f, "lstLoops").SelectedItem = "pH-1"
+                                       shown = {Val(Find(Of TextBox)(f, "txtMax").Text), Val(Find(Of TextBox)(f, "txtMin").Text)}
+                                       Find(Of Button)(f, "cmdCancel").PerformClick()
+                                   End Sub))
+
+        Assert.Equal({12.0, 2.0}, shown)
+    End Sub
+
+    ''' <summary>A loop's sample interval made shorter (15 s to 5 s): the newest logged sample stays the newest.</summary>
+    <Fact>
+    Public Sub AShorterSampleInterval_KeepsTheNewestSample()
+        Start()
+        CType(GetType(clsDataLogger).GetField("mDLogTmr", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Logger), Threading.Timer).Change(-1, -1)
+        Dim tick As Reflection.MethodInfo = GetType(clsDataLogger).GetMethod("DataLogTmrElapsed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Logger.SetLogInterval(0, 1, 15)
+        For i As Integer = 1 To 3
+            tick.Invoke(Logger, {Nothing})
+        Next
+        Dim newest As String = Logger.GetLoggerData(0, 1, 15)
+
+        Logger.SetLogInterval(0, 1, 5)
+
+        Assert.NotEqual("No Data", newest)
+        Assert.Equal(newest, Logger.GetLoggerData(0, 1, 5))
+    End Sub
+
     ''' <summary>A read of a loop saved without a position (TrendPosition=255) frees the position it held.</summary>
     <Fact>
     Public Sub ReadOfALoopWithoutPosition_FreesThePositionItHeld()
