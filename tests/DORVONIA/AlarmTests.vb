@@ -87,4 +87,22 @@ Public Class AlarmTests
         Assert.Equal(kept, File.ReadAllLines(history))
     End Sub
 
+    ''' <summary>A loop's alarm shutdown list naming loops 0 to 30 ("0|1|...|30|", 81 characters): each is in its shutdown mask.</summary>
+    <Fact>
+    Public Sub ALongShutdownList_MasksEveryListedLoop()
+        Dim globals As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals")
+        Dim shut As String(,) = CType(globals.GetField("gAlmShut").GetValue(Nothing), String(,))
+        Dim mask As Boolean(,,) = CType(globals.GetField("gShutMask").GetValue(Nothing), Boolean(,,))
+        Dim build As Action = Sub() S.OnUi(Sub() GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod("BuildShutDnMask").Invoke(Nothing, {0, 31}))
+        Dim was As String = shut(0, 31)
+        Try
+            shut(0, 31) = String.Concat(Enumerable.Range(0, 31).Select(Function(i) i & "|"))
+            build()
+            Assert.True(Enumerable.Range(0, 31).All(Function(i) mask(0, 31, i)))
+        Finally
+            shut(0, 31) = was
+            build()
+        End Try
+    End Sub
+
 End Class
