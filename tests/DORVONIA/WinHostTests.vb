@@ -185,8 +185,8 @@ Public Class WinHostTests
 
     ''' <summary>Runs a job in a process of its own; returns its stdout and stderr.</summary>
     Private Shared Function RunJob(ByVal Job As String, ByVal Bench As B310Bench) As String
-        Dim me_ As Type = GetType(WinHostTests)
-        Dim psi As New ProcessStartInfo("mono", """" & ChildExe() & """ """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Path.GetFileName(me_.Assembly.Location)) & """ " & me_.FullName & " " & Job) With {
+        Dim testClass As Type = GetType(WinHostTests)
+        Dim psi As New ProcessStartInfo("mono", """" & ChildExe() & """ """ & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Path.GetFileName(testClass.Assembly.Location)) & """ " & testClass.FullName & " " & Job) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         psi.EnvironmentVariables("BENCH") = Bench.Folder
         Using p As Process = Process.Start(psi)
