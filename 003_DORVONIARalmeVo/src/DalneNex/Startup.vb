@@ -255,9 +255,12 @@ Module Startup
             If CalWait.WaitCount > 120 Then  ' Calibration did not occur
                 Dim CalFailed As New CalError
                 CalFailed.ShowDialog()
+                CalFailed.Dispose()
+                CalWait.Dispose()
                 CalWait = Nothing
             Else
                 TSDone = True
+                CalWait.Dispose()
                 CalWait = Nothing
             End If
         End While
