@@ -264,6 +264,7 @@ Partial Module Module1
         Msg = New frmMsgTimeout()
         Msg.Message = "GPIO drivers are not installed - Click OK to install the drivers and reboot the system."
         Msg.ShowDialog()
+        Msg.Dispose()
         Msg = Nothing
 
         If gSBCType = "PCM-9562" Then
@@ -426,6 +427,7 @@ Partial Module Module1
                 Msg = New frmMsgTimeout()
                 Msg.Message = "EwfMgrOpenProtected failed - make sure volume exists."
                 Msg.ShowDialog()
+                Msg.Dispose()
                 Msg = Nothing
                 Exit Sub
             End If
@@ -444,6 +446,7 @@ Partial Module Module1
                     Msg = New frmMsgTimeout()
                     Msg.Message = "EwfGetProtectedVolumeConfig returned a null pointer."
                     Msg.ShowDialog()
+                    Msg.Dispose()
                     Msg = Nothing
                     EwfClose = EwfMgrClose(Vol)
                     Exit Sub
@@ -499,6 +502,7 @@ Partial Module Module1
                         Msg = New frmMsgTimeout()
                         Msg.Message = "Ewf Enable did not work. - Contact QUAVOVEX"
                         Msg.ShowDialog()
+                        Msg.Dispose()
                         Msg = Nothing
                         EwfClose = EwfMgrClose(Vol)
                         Exit Sub
@@ -513,6 +517,7 @@ Partial Module Module1
                             Msg = New frmMsgTimeout()
                             Msg.Message = "EwfMgrEnable Returned False"
                             Msg.ShowDialog()
+                            Msg.Dispose()
                             Msg = Nothing
                             EwfClose = EwfMgrClose(Vol)
                         Else
@@ -521,6 +526,7 @@ Partial Module Module1
                             Msg = New frmMsgTimeout()
                             Msg.Message = "Ewf was found disabled - The system will re-boot to enable it."
                             Msg.ShowDialog()
+                            Msg.Dispose()
                             Msg = Nothing
                             RebootComputer()
                             Exit Sub
@@ -738,6 +744,7 @@ Partial Module Module1
             'Show calibration wait dialog
             Dim CalWait As frmCalWait = New frmCalWait()
             CalWait.ShowDialog()
+            CalWait.Dispose()
             ' Waits for the calibration program to exit before the overlay is committed, so its
             ' saved settings are included in the commit.
             Shell("C:\Program Files\EloTouchSystems\EloVa.exe", AppWinStyle.NormalFocus, True)
