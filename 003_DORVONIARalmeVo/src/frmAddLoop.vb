@@ -2040,6 +2040,7 @@ Partial Public Class frmAddLoop
 				Dim dlg As New frmMsgTimeout
 				dlg.Message = "EwfMgrOpenProtected failed - make sure volume exists."
 				dlg.ShowDialog()
+				dlg.Dispose()
 				dlg = Nothing
 				bEPConfigFlag = False
 				Exit Sub
@@ -2054,6 +2055,7 @@ Partial Public Class frmAddLoop
 				Dim dlg As New frmMsgTimeout
 				dlg.Message = "EwfGetProtectedVolumeConfig returned a null pointer."
 				dlg.ShowDialog()
+				dlg.Dispose()
 				dlg = Nothing
 				cbClosed = EwfMgrClose(ewfHandle)
 				bEPConfigFlag = False
