@@ -539,6 +539,7 @@ Public Class frmFile
             frm.SetExistingValue("Filename", Me.txtFilename.Text)
             ' ShowDialog blocks until the keyboard form is closed.
             frm.ShowDialog()
+            frm.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:File-txtFilenameChg")
