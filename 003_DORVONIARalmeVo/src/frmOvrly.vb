@@ -301,6 +301,7 @@ Partial Public Class frmOvrly
         lstr = RM.Rs("OVRLY") & " " & RM.Rs("CO2")
         frm.SetExistingValue(lstr, txtCO2.Text)
         frm.ShowDialog()
+        frm.Dispose()
 
         lval = CSng(txtCO2.Text)
 
@@ -341,6 +342,7 @@ Partial Public Class frmOvrly
         lstr = RM.Rs("OVRLY") & " " & RM.Rs("N2")
         frm.SetExistingValue(lstr, txtN2.Text)
         frm.ShowDialog()
+        frm.Dispose()
 
         lval = CSng(txtN2.Text())
 
@@ -379,6 +381,7 @@ Partial Public Class frmOvrly
         lstr = RM.Rs("OVRLY") & " " & RM.Rs("O2")
         frm.SetExistingValue(lstr, txtO2.Text)
         frm.ShowDialog()
+        frm.Dispose()
 
         lval = CSng(txtO2.Text)
         'since the controller does an autoscaling
@@ -415,6 +418,7 @@ Partial Public Class frmOvrly
         lstr = RM.Rs("OVRLY") & " " & RM.Rs("MXCO2")
         frm.SetExistingValue(lstr, txtMaxCO2.Text)
         frm.ShowDialog()
+        frm.Dispose()
 
         If IsNumeric(txtMaxCO2.Text) Then
             ' Max CO2 is written to the CO2 loop (m_Loop + 3), whose OutputMult FillTextBoxes
@@ -438,6 +442,7 @@ Partial Public Class frmOvrly
         lstr = RM.Rs("OVRLY") & " " & RM.Rs("PWM")
         frm.SetExistingValue(lstr, txtPWMPer.Text)
         frm.ShowDialog()
+        frm.Dispose()
 
         If IsNumeric(txtPWMPer.Text) Then
             ' Entry is limited to 0 to 30 seconds and multiplied by 1000 because the loops hold
