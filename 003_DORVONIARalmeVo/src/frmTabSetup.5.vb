@@ -586,7 +586,8 @@ Partial Public Class frmTabSetup
             kBd.SetMasterCtl(lblRecipeFile)
             kBd.SetExistingValue("Save Recipe As", lblRecipeFile.Text)
             kBd.ShowDialog()
-            If kBd.Cancel = True Then Exit Sub
+            If kBd.Cancel = True Then kBd.Dispose() : Exit Sub
+            kBd.Dispose()
             n = InStr(lblRecipeFile.Text, ".")
             If n = 1 Then                       ' cant save extension only
                 lblRecipeFile.Text = ""
