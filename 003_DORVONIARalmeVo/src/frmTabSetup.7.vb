@@ -322,11 +322,12 @@ keep_looking:
             frmkbd1.Visible = False
             frmkbd1.SetPW = True
             frmkbd1.ShowDialog()
-            If frmkbd1.Cancel = True Then Exit Sub
+            If frmkbd1.Cancel = True Then frmkbd1.Dispose() : Exit Sub
             If Not gSecurityObj Is Nothing Then
                 Dim ex_user As clsUserInfo = gSecurityObj.GetUserByName(frmkbd1.UserName)
                 If Not ex_user Is Nothing Then
                     MsgBox("This user name already exists.", MsgBoxStyle.OKOnly, "Security System")
+                    frmkbd1.Dispose()
                     Exit Sub
                 End If
                 gSecurityObj.AddUser(frmkbd1.UserName, frmkbd1.Password, 10)
@@ -335,6 +336,7 @@ keep_looking:
                 lstOper.SelectedIndex = -1
                 lstAdmins.SelectedIndex = -1
             End If
+            frmkbd1.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OKOnly, "Security System")
         End Try
