@@ -2356,7 +2356,7 @@ Public Class frmMain
             lgn.ChgPW = True
             lgn.SetExistingValue(c.UserName, "")
             lgn.ShowDialog()
-            If lgn.Cancel Then Return
+            If lgn.Cancel Then lgn.Dispose() : Return
 
             Dim pw As String = lgn.Password
             Dim cpw As String = lgn.ConfirmText
