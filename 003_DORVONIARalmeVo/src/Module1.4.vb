@@ -457,10 +457,10 @@ Partial Module Module1
                     Dim forModule As B310CTRL.clsB310HdwModule = (.HdwModules(B310CTRL.clsB310Loop.InModule.module_temp))
                     ' If the controller has no module of that kind, the hardware write is skipped,
                     ' but the value is still saved below.
-                    If forModule IsNot Nothing Then forModule.ProbeSensitivity(iLoop - TOKEN_ADJUST_PRIVILEGES) = CSng(fValue)
+                    If forModule IsNot Nothing Then forModule.ProbeSensitivity(iLoop - 32) = CSng(fValue)
                 End With
             End If
-            SaveDBValue(iUnit, iLoop - TOKEN_ADJUST_PRIVILEGES, strDBValueName, fValue, True)
+            SaveDBValue(iUnit, iLoop - 32, strDBValueName, fValue, True)
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, KEY_NOTIFY, "ERROR:Module1-ChgSensitivity")

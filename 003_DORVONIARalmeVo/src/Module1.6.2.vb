@@ -350,7 +350,7 @@ Partial Module Module1
                 If Not objController(icont) Is Nothing Then
                     ' An address of 32 or more is not applied, and the controller keeps its
                     ' current address.
-                    If UnitIni(icont).ModbusAddress < TOKEN_ADJUST_PRIVILEGES Then
+                    If UnitIni(icont).ModbusAddress < 32 Then
                         objController(icont).ModbusAddress = UnitIni(icont).ModbusAddress
                     End If
 

@@ -37,10 +37,10 @@ Partial Module Module1
                             sSCADAMode = "AFS"
                             sConnectionType = "Serial"
                         Case 2, 3
-                            ' TOKEN_ADJUST_PRIVILEGES is &H20, so only Modbus addresses 0 to 31
+                            ' Only Modbus addresses 0 to 31
                             ' are copied; for example, 40 leaves the controller's address
                             ' unchanged. A socket request carries the same unit address.
-                            If (UnitIni(icont).ModbusAddress < TOKEN_ADJUST_PRIVILEGES) Then
+                            If (UnitIni(icont).ModbusAddress < 32) Then
                                 objController(icont).ModbusAddress = UnitIni(icont).ModbusAddress
                             End If
 
