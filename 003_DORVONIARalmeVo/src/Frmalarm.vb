@@ -73,7 +73,7 @@ Partial Public Class Frmalarm
     End Property
     Private Sub Frmalarm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Load")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, FILE, "frmAlarm Load")
 
             BackColor = clrFormBack
             PositionScreen(Me)
@@ -100,7 +100,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-Load")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -153,7 +153,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-FillControls")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -243,7 +243,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-FillData")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -252,7 +252,7 @@ Partial Public Class Frmalarm
             Close()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdClose")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -275,7 +275,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdHistory")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -295,7 +295,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdCurrent")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -321,7 +321,7 @@ Partial Public Class Frmalarm
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdBack")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -369,7 +369,7 @@ Partial Public Class Frmalarm
             End If
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-AlmUpdate")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
 
@@ -380,7 +380,7 @@ Partial Public Class Frmalarm
             Timer1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-cmdClose")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -390,12 +390,12 @@ Partial Public Class Frmalarm
             ' nested ticks away until the running one finishes.
             If TimerFlag Then Exit Sub
             TimerFlag = True
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Timer Tick")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, FILE, "frmAlarm Timer Tick")
             AlmUpdate()
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Timer Tick Exit")
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, FILE, "frmAlarm Timer Tick Exit")
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ERROR:AlarmSettings-Timer")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         End Try
         TimerFlag = False
     End Sub
@@ -418,7 +418,7 @@ Partial Public Class Frmalarm
             fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-textLowLimitA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -439,7 +439,7 @@ Partial Public Class Frmalarm
             fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -458,7 +458,7 @@ Partial Public Class Frmalarm
             fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextLowLimitD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -477,7 +477,7 @@ Partial Public Class Frmalarm
             fNum.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-TextHighLimitD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -486,7 +486,7 @@ Partial Public Class Frmalarm
     ''' refreshes only run while this form is active.
     ''' </summary>
     Private Sub Frmalarm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, CLng(FILE), "frmAlarm Activate")
+        If Not EvLogger Is Nothing Then EvLogger.LogEvent(INFO, FILE, "frmAlarm Activate")
         AlmUpdate()
         Timer1.Enabled = True
     End Sub
@@ -504,7 +504,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckEnableA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -521,7 +521,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckAudibleA")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -539,7 +539,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CheckEnableD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -554,7 +554,7 @@ Partial Public Class Frmalarm
 
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-CehckaudibleD")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub
@@ -563,7 +563,7 @@ Partial Public Class Frmalarm
             Timer1.Enabled = False
         Catch ex As Exception
             MsgBox(ex.Message & Constants.vbCrLf & Constants.vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "ERROR:Alarm-DeActivate")
-            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, CLng(FILE), ex.Message + ex.StackTrace)
+            If Not EvLogger Is Nothing Then EvLogger.LogEvent(ERR, FILE, ex.Message + ex.StackTrace)
         Finally
         End Try
     End Sub

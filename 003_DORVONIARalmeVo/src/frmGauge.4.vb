@@ -436,7 +436,7 @@ Partial Public Class frmGauge
             ' Shows both the message and the stack trace in a critical message box. The same
             ' text goes to the file log only when EvLogger exists.
             MsgBox(exc.Message & ControlChars.NewLine & ControlChars.NewLine & exc.StackTrace, CType(MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, MsgBoxStyle), "ERROR:Gauge-ChangeCtlMode")
-            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, CType(clsQUAVOVEXEventLogger.LogTargets.FILE, clsQUAVOVEXEventLogger.LogTargets), exc.Message & exc.StackTrace)
+            If Not (EvLogger Is Nothing) Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE, exc.Message & exc.StackTrace)
         Finally
 
         End Try
