@@ -176,8 +176,6 @@ Public Class frmMain
         End Get
         Set(ByVal Value)
             'Use  Value to replace setting values before ' applying...
-            iNumberButtons = Value
-
             If Value = 8 Then
                 iNumberButtons = 8
             ElseIf Value = 10 Then
