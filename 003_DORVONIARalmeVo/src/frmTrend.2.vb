@@ -631,8 +631,6 @@ Public Class frmTrend
             MsgBox("Error Trend timer tick. " & appExcp.ToString())
             If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Err, clsNBSEventLogger.LogTargets.File, appExcp.Message & appExcp.StackTrace)
 
-        Finally
-            TimerFlag = False
         End Try
         If EvLogger IsNot Nothing Then EvLogger.LogEvent(clsNBSEventLogger.LogType.Debug, clsNBSEventLogger.LogTargets.File, "frmTrend Timer Tick Exit")
         TimerFlag = False
