@@ -652,8 +652,7 @@ Partial Public Class Frmalarm
         If tmp = "255" Then
         Else
             ' A number only counts once a "|" follows it, so "3|12|" marks loops 3 and 12. Reading
-            ' covers the whole string, and numbers with no
-            ' matching button are ignored.
+            ' covers the whole string, and numbers with no matching button are ignored.
             For cnt1 = 0 To Len(tmp) - 1
                 tmpStr = Mid(tmp, cnt1 + 1, 1)
                 If tmpStr = "" Then

@@ -227,8 +227,8 @@ Partial Module Module1
             If (curinstr = "255") Then
                 Exit Sub
             End If
-            ' Reads the whole string. Digits build up until a "|" arrives, and then
-            ' a numeric token sets that index. For example, "3|7|" sets indexes 3 and 7. A last
+            ' Reads the whole string. Digits build up until a "|" arrives, and then a numeric
+            ' token sets that index. For example, "3|7|" sets indexes 3 and 7. A last
             ' token without a trailing "|" is never applied.
             For i = 0 To Len(curinstr) - 1 Step 1
                 Dim sval As String = Mid(curinstr, i + 1, 1)

@@ -453,9 +453,9 @@ Partial Module Module1
 
     ''' <summary>
     ''' The stored text is the value after the CSng conversion, read back from the loop when
-    ''' hardware is present, so it reflects the
-    ''' Single-rounded value rather than the Double passed in. A value such as 7.5 is stored as 7.5,
-    ''' while values with no exact Single form gain extra digits.
+    ''' hardware is present, so it reflects the Single-rounded value rather than the Double passed
+    ''' in. A value such as 7.5 is stored as 7.5, while values with no exact Single form gain extra
+    ''' digits.
     ''' </summary>
     Public Sub ChangeSetPoint(ByVal iUnit As Int32, _
                                ByVal iLoop As Int32, _

@@ -110,9 +110,9 @@ Partial Module Module1
     End Sub
     ''' <summary>
     ''' Sets a pump's calibrated flow rate on the live loop when hardware is present, then saves it
-    ''' to the database and, with hardware, to the calibration store under the loop's name. PumpCalcTotalFlowRate
-    ''' reads CalFlowRate back from the database on every call, so the new rate applies from the
-    ''' next totalizer step.
+    ''' to the database and, with hardware, to the calibration store under the loop's name.
+    ''' PumpCalcTotalFlowRate reads CalFlowRate back from the database on every call, so the new
+    ''' rate applies from the next totalizer step.
     ''' </summary>
     Public Sub ChangePumpCalibration(ByVal iUnit As Integer, ByVal iLoop As Integer, ByVal fValue As Double)
         Dim sDevCal As String

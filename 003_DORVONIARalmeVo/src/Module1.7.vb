@@ -37,9 +37,9 @@ Partial Module Module1
                             sSCADAMode = "AFS"
                             sConnectionType = "Serial"
                         Case 2, 3
-                            ' Only Modbus addresses 0 to 31
-                            ' are copied; for example, 40 leaves the controller's address
-                            ' unchanged. A socket request carries the same unit address.
+                            ' Only Modbus addresses 0 to 31 are copied; for example, 40 leaves
+                            ' the controller's address unchanged. A socket request carries the
+                            ' same unit address.
                             If (UnitIni(icont).ModbusAddress < 32) Then
                                 objController(icont).ModbusAddress = UnitIni(icont).ModbusAddress
                             End If
