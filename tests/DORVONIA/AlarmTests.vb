@@ -16,6 +16,8 @@ Public Class AlarmTests
 
     Private ReadOnly P As SetupScreenTests.Program
     Private ReadOnly S As Screens
+    Private Shared ReadOnly Globals As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals")
+    Private Shared ReadOnly Module1 As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1")
 
     Public Sub New(ByVal Fixture As SetupScreenTests.Program)
         P = Fixture
@@ -26,7 +28,7 @@ Public Class AlarmTests
     Private Function AlarmSettings(ByVal Name As String) As Frmalarm
         Dim summary As FrmAlarmMain = S.OnUi(Function()
                                                ' from any screen, also the alarm screen a test left open
-                                               GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("CurrentScreen").SetValue(Nothing, -1)
+                                               Globals.GetField("CurrentScreen").SetValue(Nothing, -1)
                                                Find(Of Button)(P.Main, "btnAlarm").PerformClick()
                                                Return Application.OpenForms.OfType(Of FrmAlarmMain)().Last()
                                            End Function)
@@ -49,7 +51,7 @@ Public Class AlarmTests
         ' A restart: the loop as a new controller's holds it (no limits), then the start's read of the unit file.
         Screens.UnitLoop(1).ABSLowLimit = 0
         Screens.UnitLoop(1).ABSHighLimit = 0
-        S.OnUi(Sub() GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod("SendFileDBtoDLL").Invoke(Nothing, {0, 1}))
+        S.OnUi(Sub() Module1.GetMethod("SendFileDBtoDLL").Invoke(Nothing, {0, 1}))
         Assert.Equal({10.0F, 40.0F}, {Screens.UnitLoop(1).ABSLowLimit, Screens.UnitLoop(1).ABSHighLimit})
         Assert.Equal({"10", "40"}, {S.Saved(1, "ABSLow"), S.Saved(1, "ABSHigh")})
         settings = AlarmSettings("Temp")
@@ -77,12 +79,11 @@ Public Class AlarmTests
 
     <Fact>
     Public Sub RemovingAHistoryRecordKeepsEachOtherRecordOnItsOwnLine()
-        Dim globals As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals")
-        Dim history As String = P.Drives.Real(CStr(globals.GetField("gsAlmHisFile03").GetValue(Nothing)))
+        Dim history As String = P.Drives.Real(CStr(Globals.GetField("gsAlmHisFile03").GetValue(Nothing)))
         Dim kept As String() = {"1|2|pH-1|02 Mar 2026   10:00:00|1|ABS Low Alarm|02 Mar 2026   10:05:00|", "3|3|DO-1|02 Mar 2026   11:00:00|1|ABS High Alarm|02 Mar 2026   11:05:00|"}
         File.WriteAllText(history, String.Join(vbCrLf, {kept(0), "2|1|Temp|02 Mar 2026   10:30:00|1|ABS High Alarm|02 Mar 2026   10:35:00|", kept(1)}) & vbCrLf)
 
-        S.OnUi(Sub() GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod("RemoveHisRecord", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Nothing, {3, 2}))
+        S.OnUi(Sub() Module1.GetMethod("RemoveHisRecord", BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Nothing, {3, 2}))
 
         Assert.Equal(kept, File.ReadAllLines(history))
     End Sub
@@ -90,10 +91,9 @@ Public Class AlarmTests
     ''' <summary>A loop's alarm shutdown list naming loops 0 to 30 ("0|1|...|30|", 81 characters): each is in its shutdown mask.</summary>
     <Fact>
     Public Sub ALongShutdownList_MasksEveryListedLoop()
-        Dim globals As Type = GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals")
-        Dim shut As String(,) = CType(globals.GetField("gAlmShut").GetValue(Nothing), String(,))
-        Dim mask As Boolean(,,) = CType(globals.GetField("gShutMask").GetValue(Nothing), Boolean(,,))
-        Dim build As Action = Sub() S.OnUi(Sub() GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Module1").GetMethod("BuildShutDnMask").Invoke(Nothing, {0, 31}))
+        Dim shut As String(,) = CType(Globals.GetField("gAlmShut").GetValue(Nothing), String(,))
+        Dim mask As Boolean(,,) = CType(Globals.GetField("gShutMask").GetValue(Nothing), Boolean(,,))
+        Dim build As Action = Sub() S.OnUi(Sub() Module1.GetMethod("BuildShutDnMask").Invoke(Nothing, {0, 31}))
         Dim was As String = shut(0, 31)
         Try
             shut(0, 31) = String.Concat(Enumerable.Range(0, 31).Select(Function(i) i & "|"))
