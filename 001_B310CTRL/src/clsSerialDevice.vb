@@ -737,7 +737,9 @@ Public Class clsSerialDevice
                     'Now attempt to Receive and process the response
                     If Not (bArray Is Nothing) Then
                         ' boolWait being True means this cycle holds the manager's mutex and has
-                        ' sent its request, so it must read and then release.
+                        ' sent its request, so it must read and then release. Without it nothing
+                        ' was sent, and no reply, not the last cycle's, is parsed.
+                        baRcvBuff = Nothing
                         If boolWait Then
                             'Read response
                             If IsNumeric(msRcvLength) Then

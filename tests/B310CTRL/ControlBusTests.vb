@@ -193,6 +193,35 @@ Public Class ControlBusTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SerialProbeLoop_PortHeldByAnotherClient_ReportsNoFreshReading()
+        Dim lp As clsB310Loop = Ctrl.Loops(13)
+        Fx.StartProbe(Fx.PtyPair(28), "ascii value=6.5")
+        Dim taken As New ManualResetEventSlim()
+        Dim done As New ManualResetEventSlim()
+        ' The port's comm mutex belongs to the thread that took it, so one thread takes and releases it.
+        Dim holder As New Thread(Sub()
+                                     If Fx.ControlBus.SerialDevMgr.WaitForCommMutex("28") Then
+                                         taken.Set()
+                                         done.Wait()
+                                         Fx.ControlBus.SerialDevMgr.ReleaseCommMutex("28")
+                                     End If
+                                 End Sub)
+        Try
+            lp.PWMPeriod = 28
+            lp.AssignInputDev(0, -1, clsB310Loop.InType.SER)
+            lp.SerialConfigFile = DataFile("ProbeAscii.dcf")
+            Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 6.5) < 0.1, 20), "ASCII " & lp.CurrValue)
+            ' While another client holds the port, no request goes out: after three cycles without a reading the loop reports its driver fault.
+            holder.Start()
+            Assert.True(taken.Wait(15000), "the port's comm mutex was not free")
+            Assert.True(B310Bench.WaitFor(Function() lp.SerialDriverStatus, 45), "an old reply taken as fresh")
+        Finally
+            done.Set()
+            lp.SerialConfigFile = ""
+        End Try
+    End Sub
+
     Private Shared Sub ReadAll(ByVal s As Stream, ByVal buf() As Byte)
         Dim got As Integer = 0
         While got < buf.Length
