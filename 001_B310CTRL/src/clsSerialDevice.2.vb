@@ -836,7 +836,9 @@ Public Class clsSerialDevice
                     If Not baSendData Is Nothing Then
                         ' bResult is True only if the comm mutex was taken for this request. It is
                         ' cleared after the release, so a later pass does not release a mutex it
-                        ' did not take.
+                        ' did not take. Without the mutex nothing was sent, and no reply, not the
+                        ' last pass's, is parsed.
+                        baRcvData = Nothing
                         If bResult = True Then
                             ' Read the response
                             If IsNumeric(msRcvLength) Then
