@@ -37,6 +37,7 @@ Partial Module Module1
             Dim loop1 As Integer = 0
             Dim sInfo As String = ""
             Dim sLoop(20) As String
+            Dim UnitNumber As Integer = iUnit
             ' Exiting here is what keeps an existing file from being overwritten. The check above
             ' only shows a message and carries on.
             If Dir(sFile) <> "" Then
