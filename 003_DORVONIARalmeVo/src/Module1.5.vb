@@ -252,14 +252,17 @@ Partial Module Module1
                 Dim i As Integer
                 Dim ii As Integer
                 ' For units 0 to 3, loops 0 to 30 are saved only where a loop object exists. Loop
-                ' 31 is written separately, with the True flag, as the last write for each unit.
+                ' 31, where it exists, is written separately, with the True flag, as the last write for
+                ' each unit.
                 For i = 0 To 3
                     For ii = 0 To 30
                         If Not goLoops(i, ii) Is Nothing Then
                             SaveDBValue(i, ii, sDevCal(1), CStr(goLoops(i, ii).PumpTotalFlowRate))
                         End If
                     Next
-                    SaveDBValue(i, 31, sDevCal(1), CStr(goLoops(i, 31).PumpTotalFlowRate), True)
+                    If Not goLoops(i, 31) Is Nothing Then
+                        SaveDBValue(i, 31, sDevCal(1), CStr(goLoops(i, 31).PumpTotalFlowRate), True)
+                    End If
                 Next
 
                 If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Info, _

@@ -249,4 +249,25 @@ Public Class ConfigFileTests
 
         Assert.Equal(def.Remove(at, 11).Insert(at, "Setpoint=25.5"), File.ReadAllText(Fx.Drives.Real("D:\Active\CONTROL0.CFG")))
     End Sub
+
+    ''' <summary>
+    ''' The hourly save of the pump totals (PumpCalcTotalFlowRate) with unit 1 holding no loops: unit 2, which holds
+    ''' loop 1 of its controller, still has that loop's total stored in its unit file.
+    ''' </summary>
+    <Fact>
+    Public Sub HourlyPumpTotalSave_UnitWithoutLoops_LaterUnitsTotalIsStored()
+        Dim def As String = File.ReadAllText(Program.DefFile())
+        Dim at As Integer = def.IndexOf("TotalFlowRate=0", def.IndexOf("[01]"))
+        Fx.Drives.Put("D:\Active\CONTROL2.CFG", def)
+        Loops(2, 1) = CType(GetGlobal("objControlBus"), clsB310ControlBus).Controllers(2).Loops(1)
+        Loops(2, 1).PumpTotalFlowRate = 12.5
+        SetGlobal("dLastTotalUpdate", #1/1/2000#)
+        Try
+            Assert.Empty(Reports(Sub() Module1.GetMethod("PumpCalcTotalFlowRate").Invoke(Nothing, {0, 1})))
+        Finally
+            Loops(2, 1) = Nothing
+        End Try
+
+        Assert.Equal(def.Remove(at, 15).Insert(at, "TotalFlowRate=12.5"), File.ReadAllText(Fx.Drives.Real("D:\Active\CONTROL2.CFG")))
+    End Sub
 End Class
