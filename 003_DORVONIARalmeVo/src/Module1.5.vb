@@ -609,7 +609,7 @@ Partial Module Module1
 
             Dim ilp As Integer
             For ilp = 0 To 31
-                If goLoops(Unit, ilp).LoopType = clsB310Loop.LpType.LT_AGIT Then
+                If goLoops(Unit, ilp) IsNot Nothing AndAlso goLoops(Unit, ilp).LoopType = clsB310Loop.LpType.LT_AGIT Then
                     goLoops(Unit, ilp).CascadeLinearity = Linearity
                 End If
             Next

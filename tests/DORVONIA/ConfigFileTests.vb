@@ -270,4 +270,23 @@ Public Class ConfigFileTests
 
         Assert.Equal(def.Remove(at, 15).Insert(at, "TotalFlowRate=12.5"), File.ReadAllText(Fx.Drives.Real("D:\Active\CONTROL2.CFG")))
     End Sub
+
+    ''' <summary>
+    ''' The DO cascade linearity (ChangeDOCascadeLinearity) of unit 2, whose loop slot 0 is empty and whose loop 1
+    ''' is an agitation loop: the agitation loop takes the new linearity.
+    ''' </summary>
+    <Fact>
+    Public Sub DOCascadeLinearity_UnitWithEmptyLoopSlot_AgitationLoopAfterItTakesIt()
+        Fx.Drives.Put("D:\Active\CONTROL2.CFG", File.ReadAllText(Program.DefFile()))
+        Dim agit As clsB310Loop = CType(GetGlobal("objControlBus"), clsB310ControlBus).Controllers(2).Loops(1)
+        agit.LoopType = clsB310Loop.LpType.LT_AGIT
+        Loops(2, 1) = agit
+        Try
+            Assert.Empty(Reports(Sub() Module1.GetMethod("ChangeDOCascadeLinearity").Invoke(Nothing, {2, 1.5!})))
+        Finally
+            Loops(2, 1) = Nothing
+        End Try
+
+        Assert.Equal(1.5!, agit.CascadeLinearity)
+    End Sub
 End Class
