@@ -445,7 +445,7 @@ Partial Module Module1
                 ElseIf UnitIni(Unit).UnitType = 2 Then
                     ' The type-2 path builds and writes the sequence file itself rather than
                     ' copying the default.
-                    ConfigureBF510SterSeq("C:\DORVONIA\Locked\BF510SterSeq.DEF")
+                    ConfigureBF510SterSeq("C:\DORVONIA\Locked\BF510SterSeq.DEF", Unit)
                 End If
             End If
         Catch ex As Exception
@@ -457,22 +457,22 @@ Partial Module Module1
     ''' Loads the default sequence into clsSequencer and appends one output per installed option at
     ''' the next free 1-based index, setting that output's mode in each of the seven phases, then
     ''' writes the result. Cnt always holds the index of the last output, so the order of the blocks
-    ''' decides the numbering. Options come from UnitIni(0) and the controller from
-    ''' objController(0), so FillUnitIni(0) must run first.
+    ''' decides the numbering. Options come from UnitIni(Unit) and the controller from
+    ''' objController(Unit), so FillUnitIni(Unit) must run first.
     ''' </summary>
-    Private Sub ConfigureBF510SterSeq(ByVal sFile As String)
+    Private Sub ConfigureBF510SterSeq(ByVal sFile As String, ByVal Unit As Integer)
         Dim Cnt, i, tmp As Integer
         Dim tmpout As clsOutputCtrl
         Dim tmpPh As clsPhase
 
-        Dim Seq As New clsSequencer(objController(0), sFile)
+        Dim Seq As New clsSequencer(objController(Unit), sFile)
 
         ' Example: a default with 12 outputs and FermOverlay 1, MagneticDrive 0 and
         ' ExhaustCondenser 1 places FY-23B at 13, TY-24A at 14 and TY-4A at 15, with gas mixes
         ' starting at 16.
         Cnt = Seq.GetNumOutputs
 
-        If UnitIni(0).FermOverlay = 1 Then
+        If UnitIni(Unit).FermOverlay = 1 Then
             ' Every phase gets an OutMode for the new index; OutPct is set only where the mode is
             ' ON or CTRL.
             Seq.AddOutputs(Cnt + 1)
@@ -520,7 +520,7 @@ Partial Module Module1
 
         ' TY-24A is added when MagneticDrive is 0, the opposite sense of the other option checks,
         ' and runs at 20 percent only through Heat A, Heat B and Steril.
-        If UnitIni(0).MagneticDrive = 0 Then
+        If UnitIni(Unit).MagneticDrive = 0 Then
             Seq.AddOutputs(Cnt + 1)
             tmpout = Seq.Output(Cnt + 1)
             tmpout.Name = "TY-24A"
@@ -551,7 +551,7 @@ Partial Module Module1
 
         ' TY-4A runs at 100 percent in Growth and both cooling phases and is off from Drain
         ' through Steril.
-        If UnitIni(0).ExhaustCondenser = 1 Then
+        If UnitIni(Unit).ExhaustCondenser = 1 Then
             Seq.AddOutputs(Cnt + 1)
             tmpout = Seq.Output(Cnt + 1)
             tmpout.Name = "TY-4A"
@@ -596,7 +596,7 @@ Partial Module Module1
         ' CoolingMode 1 leaves TY-17A at its default and turns TY-5B off in Cool B and Growth, and
         ' any other mode does the reverse. If either output is missing, only a message is shown
         ' and the sequence is still written.
-        If UnitIni(0).CoolingMode = 1 Then
+        If UnitIni(Unit).CoolingMode = 1 Then
             If condCool > 0 And restrictCool > 0 Then
                 tmpPh = Seq.GetPhaseByName("Cool B")
                 tmpPh.OutMode(condCool) = "DEF"
@@ -620,7 +620,7 @@ Partial Module Module1
 
         ' With fewer than two TMFCs, GasMix1 to GasMix4 are appended; NumTMFCs is not among the
         ' fields that FillUnitIni reads.
-        If UnitIni(0).NumTMFCs < 2 Then
+        If UnitIni(Unit).NumTMFCs < 2 Then
             For i = 1 To 4
                 AddGasMixToSter(i, Cnt + 1, Seq)
                 Cnt += 1
@@ -629,7 +629,7 @@ Partial Module Module1
 
         ' Overlay gas mixes GasMix5 to GasMix8 are added only for Cell Culture units with overlay
         ' mix; the same condition below then appends TY-35A and TY-35B after them.
-        If UnitIni(0).OvlyMix = 1 And UnitIni(0).ControlMode = "Cell Culture" Then
+        If UnitIni(Unit).OvlyMix = 1 And UnitIni(Unit).ControlMode = "Cell Culture" Then
             For i = 5 To 8
                 AddGasMixToSter(i, Cnt + 1, Seq)
                 Cnt += 1
@@ -638,7 +638,7 @@ Partial Module Module1
 
         ' TY-35A and TY-35B both use control loop 1 with setpoint 121, and TY-35B is the only
         ' output in this routine put in CTRL mode, during Steril.
-        If UnitIni(0).OvlyMix = 1 And UnitIni(0).ControlMode = "Cell Culture" Then
+        If UnitIni(Unit).OvlyMix = 1 And UnitIni(Unit).ControlMode = "Cell Culture" Then
             Seq.AddOutputs(Cnt + 1)
             tmpout = Seq.Output(Cnt + 1)
             tmpout.Name = "TY-35A"
@@ -694,9 +694,9 @@ Partial Module Module1
             Cnt += 1
 
         End If
-        ' The result is always written to the unit-0 file name and then flushed.
-        Seq.WriteSeqConfig("D:\Active\510STERCFG0.XML")
-        FlushFileToDisk("D:\Active\510STERCFG0.XML")
+        ' The result is written to the unit's file name and then flushed.
+        Seq.WriteSeqConfig("D:\Active\510STERCFG" & CStr(Unit) & ".XML")
+        FlushFileToDisk("D:\Active\510STERCFG" & CStr(Unit) & ".XML")
 
 
     End Sub

@@ -289,4 +289,28 @@ Public Class ConfigFileTests
 
         Assert.Equal(1.5!, agit.CascadeLinearity)
     End Sub
+
+    ''' <summary>
+    ''' The sterilize sequence of a second BF510 unit, made from the default as the setup screen's Save makes it
+    ''' (CheckSterSeqFile with ForceCopy): it goes to that unit's file, with the outputs of that unit's options.
+    ''' </summary>
+    <Fact>
+    Public Sub CheckSterSeqFile_SecondBF510Unit_WritesItsOwnFileWithItsOptions()
+        Fx.Drives.Put("C:\DORVONIA\Locked\BF510SterSeq.DEF", File.ReadAllText(Path.Combine(Path.GetDirectoryName(Program.DefFile()), "BF510SterSeq.DEF")))
+        File.Delete(Fx.Drives.Real("D:\Active\510STERCFG0.XML"))
+        Dim units As Array = CType(GetGlobal("UnitIni"), Array)
+        Dim before As Object = units.GetValue(1)
+        Dim unit As ValueType = CType(units.GetValue(1), ValueType)
+        unit.GetType().GetField("UnitType").SetValue(unit, 2)
+        unit.GetType().GetField("ExhaustCondenser").SetValue(unit, 1)
+        units.SetValue(unit, 1)
+        Try
+            Reports(Sub() Module1.GetMethod("CheckSterSeqFile").Invoke(Nothing, {1, True}))
+        Finally
+            units.SetValue(before, 1)
+        End Try
+
+        Assert.False(File.Exists(Fx.Drives.Real("D:\Active\510STERCFG0.XML")))
+        Assert.Contains("TY-4A", File.ReadAllText(Fx.Drives.Real("D:\Active\510STERCFG1.XML")))
+    End Sub
 End Class
