@@ -369,8 +369,9 @@ Partial Public Class frmGauge
     End Sub
 
     ''' <summary>
-    ''' On a GasMix loop, Air is made the only selected gas and GasMixMode 1 is set. On any other
-    ''' loop, the first loop whose mix gas code is 3 is switched between ctGasArThresh and ctOff.
+    ''' On a GasMix loop, Air is made the only selected gas and GasMixMode 1 is set and saved. On
+    ''' any other loop, the first loop whose mix gas code is 3 is switched between ctGasArThresh and
+    ''' ctOff.
     ''' </summary>
     Private Sub chkAir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAir.Click
         'if the gas mix mode changes or it is in the on mode, look for an existing loop.  If found, only allow one LPAir there
@@ -391,6 +392,7 @@ Partial Public Class frmGauge
             ' it.
             chkAir.Checked = True
             UnitIni(m_UnitNumber).GasMixMode = 1
+            SaveControlIniValue(m_UnitNumber, "GasMixMode", "1")
             ShowCtlButtons(clsB310Loop.LpType.LT_GAS)
             SetGasMixMode()
             Exit Sub

@@ -310,6 +310,7 @@ Partial Friend Class frmGauge
             chkAir.Checked = True
             ' Gas mix mode codes used by these handlers: 1 air, 3 O2, 4 N2, 5 CO2.
             UnitIni(m_UnitNumber).GasMixMode = 1
+            SaveControlIniValue(m_UnitNumber, "GasMixMode", "1")
             ShowCtlButtons(5)
             SetGasMixMode()
         Else

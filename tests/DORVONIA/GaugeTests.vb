@@ -78,4 +78,26 @@ Public Class GaugeTests
         Assert.Equal("30", S.Saved(9, "Setpoint"))
     End Sub
 
+    ''' <summary>
+    ''' On a gas loop of a unit not in Fermentation mode, the gauge's gas boxes choose the unit's gas mix mode, which
+    ''' its settings keep (GasMixMode of D:\Active\CONTROL0.CFG): O2 is 3 and Air is 1.
+    ''' </summary>
+    <Fact>
+    Public Sub GasLoopGauge_TheGasChosenIsKeptInTheUnitSettings()
+        Dim units As Array = CType(GetType(frmMain).Assembly.GetType("DORVONIA.RalmeVo.Globals").GetField("UnitIni").GetValue(Nothing), Array)
+        Dim before As Object = units.GetValue(0)
+        Dim unit As ValueType = CType(units.GetValue(0), ValueType)
+        unit.GetType().GetField("ControlMode").SetValue(unit, "Cell Culture")
+        S.OnUi(Sub() units.SetValue(unit, 0))
+        Try
+            Dim g As Form = Gauge(9, "Air   (1)")
+            S.Touch(Find(Of CheckBox)(g, "chkO2"))
+            Assert.Equal("GasMixMode=3", File.ReadAllLines(P.Drives.Real("D:\Active\CONTROL0.CFG")).First(Function(l) l.StartsWith("GasMixMode=")))
+            S.Touch(Find(Of CheckBox)(g, "chkAir"))
+            Assert.Equal("GasMixMode=1", File.ReadAllLines(P.Drives.Real("D:\Active\CONTROL0.CFG")).First(Function(l) l.StartsWith("GasMixMode=")))
+        Finally
+            S.OnUi(Sub() units.SetValue(before, 0))
+        End Try
+    End Sub
+
 End Class
