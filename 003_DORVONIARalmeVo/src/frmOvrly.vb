@@ -143,12 +143,15 @@ Partial Public Class frmOvrly
         'Show the 4-gas button depending on control mode
         lval = UnitIni(m_Unit).ControlMode
         ' In Fermentation control mode 4-gas is not offered. If the air loop is still in 4-gas,
-        ' its mode is set to off so the buttons below do not show a hidden mode. Only the air
-        ' loop's mode is changed here.
+        ' all four loops are set off, as Off does, so the buttons below do not show a hidden
+        ' mode.
         If lval = "Fermentation" Then
             cmd4Gas.Visible = False
             If goLoops(m_Unit, m_Loop).ControlMode = B310CTRL.clsB310Loop.ContMode.CM_4GAS Then
                 ChangeControlMode(m_Unit, m_Loop, B310CTRL.clsB310Loop.ContMode.CM_OFF)
+                ChangeControlMode(m_Unit, m_Loop + 1, B310CTRL.clsB310Loop.ContMode.CM_OFF)
+                ChangeControlMode(m_Unit, m_Loop + 2, B310CTRL.clsB310Loop.ContMode.CM_OFF)
+                ChangeControlMode(m_Unit, m_Loop + 3, B310CTRL.clsB310Loop.ContMode.CM_OFF)
             End If
         Else
             cmd4Gas.Visible = True

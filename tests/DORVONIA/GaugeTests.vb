@@ -100,4 +100,28 @@ Public Class GaugeTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The overlay gas screen (frmOvrly, which CallGauge opens for a mix loop) on the gas loops Air, O2, N2 and CO2
+    ''' (9 to 12) left in 4-gas control: in Fermentation mode, which offers no 4-gas, it turns all four off.
+    ''' </summary>
+    <Fact>
+    Public Sub OverlayScreenInFermentationMode_TurnsAllFourGasLoopsOutOf4Gas()
+        For lp As Integer = 9 To 12
+            Screens.UnitLoop(lp).ControlMode = clsB310Loop.ContMode.CM_4GAS
+        Next
+        Dim mix As Form = S.OnUi(Function()
+                                     Dim f As New frmOvrly With {.MdiParent = P.Main, .Visible = False, .UnitNum = 0, .LoopNum = 9}
+                                     f.Show()
+                                     Return CType(f, Form)
+                                 End Function)
+        Try
+            For lp As Integer = 9 To 12
+                Assert.Equal(clsB310Loop.ContMode.CM_OFF, Screens.UnitLoop(lp).ControlMode)
+                Assert.Equal("0", S.Saved(lp, "ControlMode"))
+            Next
+        Finally
+            S.OnUi(Sub() mix.Close())
+        End Try
+    End Sub
+
 End Class
