@@ -472,12 +472,10 @@ Partial Public Class frmService
             tmpModule = locController.HdwModules(loc_ModuleNum)
             If tmpModule Is Nothing Then Exit Sub
             locVal30 = tmpModule.GetSPWMOutPct(loc_DeviceNum)
-            ' The third pump uses a threshold and offset of 1 instead of 5. For example, 1 shows
-            ' as 2.0 and 50 as 51.0, and both rules still meet at 1.
-            If locVal30 <= 1 Then
+            If locVal30 <= 5 Then
                 locVal30 = locVal30 * 2
             Else
-                locVal30 = locVal30 + 1
+                locVal30 = locVal30 + 5
             End If
             If locVal30 > 100 Then locVal30 = 100
             lblFSP3Out.Text = Format(locVal30, "##0.0")

@@ -342,12 +342,10 @@ Partial Public Class frmService
 		    objHdw = objController(mUnit).HdwModules(iMod)
 		    If objHdw Is Nothing Then Exit Sub
 		    fVal = objHdw.GetSPWMOutPct(iIdx)
-		    ' The third pump uses a threshold of 1 instead of 5: 0.5 shows 1.0, 1 shows 2.0, and
-		    ' 30 shows 31.0.
-		    If fVal <= 1 Then
+		    If fVal <= 5 Then
 		        fVal = fVal * 2
 		    Else
-		        fVal = fVal + 1
+		        fVal = fVal + 5
 		    End If
 		    If fVal > 100 Then fVal = 100
 		    lblFSP3Out.Text = Format(fVal, "##0.0")

@@ -88,4 +88,35 @@ Public Class PumpTests
         Assert.True(B310Bench.WaitFor(Function() Not Pump1.Prime, 5), "the pump still primes after Cancel")
     End Sub
 
+    ''' <summary>
+    ''' The Service screen (the setup screen's Service button opens it) on a unit whose three pumps are fixed-speed
+    ''' pumps, all run by hand at 40 percent: the first and the third pump's rows show the same output.
+    ''' </summary>
+    <Fact>
+    Public Sub ServiceScreen_FixedSpeedPumpsAtTheSameOutputShowTheSameValue()
+        Dim pumps() As clsB310Loop = {Screens.UnitLoop(2), Screens.UnitLoop(3), Screens.UnitLoop(4)}
+        Dim service As Form = Nothing
+        Try
+            For Each p As clsB310Loop In pumps
+                p.LoopType = clsB310Loop.LpType.LT_FS_PUMP
+                p.ControlMode = clsB310Loop.ContMode.CM_MANUAL
+                p.OutPercent = 40
+            Next
+            Assert.True(B310Bench.WaitFor(Function() pumps.All(Function(p) p.OutPercent = 40), 10), "the pumps do not run at 40")
+            service = S.OnUi(Function()
+                                 Dim f As New frmService With {.MdiParent = S.P.Main, .Visible = False, .Unit = 0}
+                                 f.Show()
+                                 Return CType(f, Form)
+                             End Function)
+            Assert.True(B310Bench.WaitFor(Function() S.Shows(service, "lblFSP1Out") = "45.0", 10), "the first pump shows " & S.Shows(service, "lblFSP1Out"))
+            Assert.Equal("45.0", S.Shows(service, "lblFSP3Out"))
+        Finally
+            If service IsNot Nothing Then S.OnUi(Sub() service.Close())
+            For Each p As clsB310Loop In pumps
+                p.ControlMode = clsB310Loop.ContMode.CM_OFF
+                p.LoopType = clsB310Loop.LpType.LT_VSPUMP
+            Next
+        End Try
+    End Sub
+
 End Class
