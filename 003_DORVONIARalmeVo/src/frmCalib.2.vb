@@ -527,19 +527,20 @@ Partial Public Class frmCalib
 
     ''' <summary>
     ''' Runs whenever the form becomes active again, including after a dialog opened from it closes.
-    ''' Each time, the list is rebuilt and the selection reset to 255.
+    ''' While no entry is selected (255), the list is rebuilt; a selected entry is kept.
     ''' </summary>
     Private Sub frmCalib_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.Detail, clsQUAVOVEXEventLogger.LogTargets.File, "frmCalib Activate")
-        m_LoopNumber = 255
-        lblLoop.Text = ""
-        txtCV.Text = ""
-        ' Must be set before FillControls so TMFC loops are listed. Only VisibleChanged clears it.
-        If MaintModeTimer > 0 Then mbEnCalTMFC = True
-        FillCAL()
-        FillControls()
-        Panel1.Visible = True
-        lblRawCnt.BackColor = System.Drawing.Color.Gainsboro
+        If m_LoopNumber = 255 Then
+            lblLoop.Text = ""
+            txtCV.Text = ""
+            ' Must be set before FillControls so TMFC loops are listed. Only VisibleChanged clears it.
+            If MaintModeTimer > 0 Then mbEnCalTMFC = True
+            FillCAL()
+            FillControls()
+            Panel1.Visible = True
+            lblRawCnt.BackColor = System.Drawing.Color.Gainsboro
+        End If
         lblFocus.Select()
         Timer1.Enabled = True
         Timer1.Start()

@@ -77,7 +77,7 @@ Partial Public Class frmCalib
     ''' </summary>
     Private m_UnitNumber As Integer = 255
     ''' <summary>
-    ''' 255 means no list entry selected. Activated and ChangeUnitUpdate reset it to 255, and
+    ''' 255 means no list entry selected. ChangeUnitUpdate resets it to 255, and
     ''' CalUpdate blanks the loop fields while it holds that value.
     ''' </summary>
     Private m_LoopNumber As Integer = 255
@@ -887,25 +887,26 @@ Partial Public Class frmCalib
 
 
     ''' <summary>
-    ''' Resets to no selection and rebuilds captions and the list on every activation, so the view
-    ''' reflects loop changes made on other screens.
+    ''' Rebuilds captions and the list on an activation while no entry is selected, so the view
+    ''' reflects loop changes made on other screens. A selected entry is kept, as the form is also
+    ''' activated again when its own keypad or confirm box closes.
     ''' </summary>
     Private Sub frmCalib_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         EvLogger?.LogEvent(clsQUAVOVEXEventLogger.LogType.DEBUG, clsQUAVOVEXEventLogger.LogTargets.FILE, "frmCalib Activate")
-        m_LoopNumber = 255
+        If m_LoopNumber = 255 Then
+            lblLoop.Text = ""
+            txtCV.Text = ""
 
-        lblLoop.Text = ""
-        txtCV.Text = ""
+            ' Must be set before FillControls so that TMFC loops are included in maintenance mode.
+            If MaintModeTimer > 0 Then mbEnCalTMFC = True
 
-        ' Must be set before FillControls so that TMFC loops are included in maintenance mode.
-        If MaintModeTimer > 0 Then mbEnCalTMFC = True
-
-        FillCAL()
-        FillControls()
-        Panel1.Visible = True
-        lblRawCnt.BackColor = Color.Gainsboro
-        cmdGSESetup.Visible = False
-        cmdGSEDef.Visible = False
+            FillCAL()
+            FillControls()
+            Panel1.Visible = True
+            lblRawCnt.BackColor = Color.Gainsboro
+            cmdGSESetup.Visible = False
+            cmdGSEDef.Visible = False
+        End If
 
         lblFocus.Select()
         ' Start the timer last, once the list and the sentinel loop number are in place.

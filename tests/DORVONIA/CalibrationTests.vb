@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports B310CTRL
 Imports DORVONIA.RalmeVo
@@ -17,9 +18,8 @@ Public Class CalibrationTests
         S = New Screens(Fixture)
     End Sub
 
-    <Fact>
-    Public Sub APh1ZeroAndSpanTypedOnThePadReachTheUnitAndItsFile()
-        Dim ph As clsB310Loop = Screens.UnitLoop(5)
+    ''' <summary>The Calibrate screen opened by its button, with pH-1 picked in its list and its zero and span panel up.</summary>
+    Private Function PickPh1() As frmCalib
         Dim c As frmCalib = S.OnUi(Function()
                                        S.P.Main.ChangeScreen(1)
                                        Return S.P.Main.MdiChildren.OfType(Of frmCalib)().Single(Function(x) Not x.IsDisposed)
@@ -27,6 +27,13 @@ Public Class CalibrationTests
         Dim list As ListBox = Find(Of ListBox)(c, "ListBox1")
         S.OnUi(Sub() list.SelectedIndex = list.FindStringExact("pH-1"))
         Assert.True(B310Bench.WaitFor(Function() S.OnUi(Function() Find(Of Button)(c, "cmdZero").Visible), 5), "the zero and span panel does not show")
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub APh1ZeroAndSpanTypedOnThePadReachTheUnitAndItsFile()
+        Dim ph As clsB310Loop = Screens.UnitLoop(5)
+        Dim c As frmCalib = PickPh1()
 
         ' The zero: the reading becomes the value typed, by the zero standard the unit and the file get. The reading
         ' still moves (the stand-in controls pH), so it is taken as Zero is pressed, not before the typing.
@@ -47,6 +54,24 @@ Public Class CalibrationTests
         Assert.NotEqual(gain, ph.CalSpanGain)
         Assert.True(S.UnitGot(5, 38, ph.CalSpanGain), "the unit was not sent the span gain") ' CalSpanGain: register 38
         Assert.Equal(ph.CalSpanGain, CSng(S.Saved(5, "CalSpanGain")), 4)
+    End Sub
+
+    <Fact>
+    Public Sub TheLoopPickedStaysWhenThePadsCloseActivatesTheScreenAgain()
+        Dim ph As clsB310Loop = Screens.UnitLoop(5)
+        Dim c As frmCalib = PickPh1()
+
+        ' Windows activates the screen again as the pad closes (Mono does not): Activated runs.
+        Dim activated As MethodInfo = GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim reading As Single, zero As Single = ph.ZeroStandard
+        S.TypeOn(Find(Of TextBox)(c, "txtZero"), "6.5")
+        S.OnUi(Sub() activated.Invoke(c, {EventArgs.Empty}))
+        Assert.Equal("pH-1", S.Shows(c, "lblLoop"))
+        S.OnUi(Sub()
+                   reading = ph.CurrValue
+                   Find(Of Button)(c, "cmdZero").PerformClick()
+               End Sub)
+        Assert.InRange(ph.ZeroStandard, zero + 6.5F - reading - 0.1F, zero + 6.5F - reading + 0.1F)
     End Sub
 
 End Class
