@@ -420,6 +420,7 @@ Partial Public Class frmCalib
         Try
             Dim ThisLoop As LpItems
 
+            If ListBox1.SelectedIndex < 0 Then Exit Sub
             ThisLoop = CType(ListBox1.Items.Item(ListBox1.SelectedIndex), LpItems)
 
             lblLoop.Text = ThisLoop.LoopName

@@ -738,6 +738,8 @@ Partial Public Class frmCalib
 
 
         Try
+            ' Clearing or resetting the list leaves no entry selected (-1): nothing to apply.
+            If ListBox1.SelectedIndex < 0 Then Exit Sub
             ' Casting back to LpItems unboxes the copy stored by FillControls.
             Dim item As LpItems = CType(ListBox1.Items(ListBox1.SelectedIndex), LpItems)
 
