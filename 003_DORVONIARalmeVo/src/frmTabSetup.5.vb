@@ -38,10 +38,6 @@ Partial Public Class frmTabSetup
         MainForm.Timer1.Enabled = False
         Me.Timer1.Enabled = False
         Thread.Sleep(100)
-        If Not objControlBus Is Nothing Then
-            objControlBus.PauseBusCommThread = True
-            objControlBus.Dispose()
-        End If
 
         frmWait = New frmProgress()
         frmWait.Text = "Software Update"
@@ -52,29 +48,43 @@ Partial Public Class frmTabSetup
         frmWait.Show()
         frmWait.Refresh()
 
-        UpdateName = lstUpdateFiles.SelectedItem & "\"
-        Directory.CreateDirectory("D:\UPDATE\")
-        frmWait.pbProgress.Value = 2
-        frmWait.Refresh()
-        CopyFilesRecursive(UpdateName, "D:\UPDATE\")
+        Try
+            UpdateName = lstUpdateFiles.SelectedItem & "\"
+            Directory.CreateDirectory("D:\UPDATE\")
+            frmWait.pbProgress.Value = 2
+            frmWait.Refresh()
+            CopyFilesRecursive(UpdateName, "D:\UPDATE\")
 
-        'copy FENNERIO.exe to D:\
-        FromSoft = "D:\FENNERIO.EXE"
-        If File.Exists(FromSoft) Then File.Delete(FromSoft)
-        frmWait.pbProgress.Value = 20
-        frmWait.Refresh()
+            'copy FENNERIO.exe to D:\
+            FromSoft = "D:\FENNERIO.EXE"
+            If File.Exists(FromSoft) Then File.Delete(FromSoft)
+            frmWait.pbProgress.Value = 20
+            frmWait.Refresh()
 
-        If File.Exists("D:\UPDATE\DRIVE_C\DORVONIA\FENNERIO.EXE") Then
-            ToSoft = "D:\UPDATE\DRIVE_C\DORVONIA\FENNERIO.EXE"
-        Else
-            ToSoft = "C:\DORVONIA\FENNERIO.EXE"
-            i = 1
-            Do Until File.Exists("C:\DORVONIA\FENNERIO" & i & ".EXE") = False
-                ToSoft = "C:\DORVONIA\FENNERIO" & i & ".EXE"
-                i = i + 1
-            Loop
+            If File.Exists("D:\UPDATE\DRIVE_C\DORVONIA\FENNERIO.EXE") Then
+                ToSoft = "D:\UPDATE\DRIVE_C\DORVONIA\FENNERIO.EXE"
+            Else
+                ToSoft = "C:\DORVONIA\FENNERIO.EXE"
+                i = 1
+                Do Until File.Exists("C:\DORVONIA\FENNERIO" & i & ".EXE") = False
+                    ToSoft = "C:\DORVONIA\FENNERIO" & i & ".EXE"
+                    i = i + 1
+                Loop
+            End If
+            FileCopy(ToSoft, FromSoft)
+        Catch ex As Exception
+            ' The copy failed: the program goes on as before, its bus still running.
+            frmWait.Close()
+            frmWait = Nothing
+            MainForm.Timer1.Enabled = True
+            Me.Timer1.Enabled = True
+            MsgBox(ex.Message, 0 + 16, "ERROR:Setup-Update")
+            Exit Sub
+        End Try
+        If Not objControlBus Is Nothing Then
+            objControlBus.PauseBusCommThread = True
+            objControlBus.Dispose()
         End If
-        FileCopy(ToSoft, FromSoft)
 
         frmWait.Hide()
         frmWait = Nothing

@@ -150,4 +150,24 @@ Public Class SetupScreenTests
         Assert.True(SpinWait.SpinUntil(Function() Not bus.ScanFlag, 5000), "the bus did not take the rescan")
     End Sub
 
+    <Fact>
+    Public Sub AnUpdateThatCannotBeCopied_LeavesTheBusRunningAndNoWaitScreen()
+        P.Drives.Put("E:\UPDATE_V9\DRIVE_C\DORVONIA\NEW.TXT", "new")
+        ' A file named UPDATE stands on D:\ where the update's folder is to be made: the copy fails.
+        P.Drives.Put("D:\UPDATE")
+        Try
+            Click("tabRegional", "cmdRefresh", Nothing)
+            P.Main.Invoke(Sub() CType(Find(P.Setup, "lstUpdateFiles"), ListBox).SelectedItem = "E:\UPDATE_V9")
+            Click("tabRegional", "cmdUpdate", Sub(f) Button(f, "Yes"))
+
+            Assert.False(CBool(P.Main.Invoke(Function() Application.OpenForms.OfType(Of frmProgress)().Any())), "the wait screen stays")
+            Dim bus As clsB310ControlBus = P.Bus()
+            Assert.False(bus.PauseBusCommThread)
+            Assert.True(SpinWait.SpinUntil(Function() bus.CommThreadStatus, 5000), "the bus stopped")
+        Finally
+            Directory.Delete(P.Drives.Real("E:\"), True)
+            File.Delete(P.Drives.Real("D:\UPDATE"))
+        End Try
+    End Sub
+
 End Class
