@@ -166,7 +166,7 @@ Partial Public Class frmTabSetup
         Try
             uName = UCase(Dir(Drive, FileAttribute.Directory))
             Do While uName <> ""
-                If InStr(uName, "UPDATE_") > 0 Then
+                If InStr(uName, "UPDATE_") > 0 AndAlso Directory.Exists(Drive & uName) Then
                     lstUpdateFiles.Items.Add(Drive & uName)
                     cmdUpdate.Enabled = True
                 End If

@@ -151,6 +151,18 @@ Public Class SetupScreenTests
     End Sub
 
     <Fact>
+    Public Sub TheUpdateListHoldsTheUpdateFoldersOfTheUsbDrive_NotFilesNamedSo()
+        P.Drives.Put("E:\UPDATE_V2\DRIVE_C\DORVONIA\NEW.TXT", "new")
+        P.Drives.Put("E:\UPDATE_NOTES.TXT", "notes")
+        Try
+            Click("tabRegional", "cmdRefresh", Nothing)
+            Assert.Equal({"E:\UPDATE_V2"}, CType(P.Main.Invoke(Function() CType(Find(P.Setup, "lstUpdateFiles"), ListBox).Items.Cast(Of String)().ToArray()), String()))
+        Finally
+            Directory.Delete(P.Drives.Real("E:\"), True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnUpdateThatCannotBeCopied_LeavesTheBusRunningAndNoWaitScreen()
         P.Drives.Put("E:\UPDATE_V9\DRIVE_C\DORVONIA\NEW.TXT", "new")
         ' A file named UPDATE stands on D:\ where the update's folder is to be made: the copy fails.
