@@ -17,7 +17,7 @@ Public Class clsUserInfo
         Dim tempname As String = ""
 
         While (i < 32) And (Not bBuff(i) = &H80)
-            dummy = dummy & Chr(bBuff(i) - &H80)
+            dummy = dummy & Chr((bBuff(i) + &H80) And 255)
             i = i + 1
         End While
 
@@ -25,7 +25,7 @@ Public Class clsUserInfo
         i = 32
 
         While (i < 48) And (Not bBuff(i) = &H80)
-            tempname = tempname & Chr(bBuff(i) - &H80)
+            tempname = tempname & Chr((bBuff(i) + &H80) And 255)
             i = i + 1
         End While
 
@@ -44,11 +44,11 @@ Public Class clsUserInfo
         Next
 
         For i = 0 To Math.Min(Len(m_Name), 32) - 1
-            bBuff(i) = Asc(Mid(m_Name, i + 1, 1)) + &H80
+            bBuff(i) = (Asc(Mid(m_Name, i + 1, 1)) + &H80) And 255
         Next
 
         For i = 0 To Math.Min(Len(m_PW), 16) - 1
-            bBuff(i + 32) = Asc(Mid(m_PW, i + 1, 1)) + &H80
+            bBuff(i + 32) = (Asc(Mid(m_PW, i + 1, 1)) + &H80) And 255
         Next
 
         bBuff(48) = m_PL + &H80

@@ -17,13 +17,13 @@ Public Class clsUserInfo
 		Dim sName As String = ""
 		Dim sPW As String = ""
 		Do While i < 32 And Not (bBuff(i) = 128)
-			sName = sName & Chr(bBuff(i) - 128)
+			sName = sName & Chr((bBuff(i) + 128) And 255)
 			i = i + 1
 		Loop
 		m_Name = sName
 		i = 32
 		Do While i < 48 And Not (bBuff(i) = 128)
-			sPW = sPW & Chr(bBuff(i) - 128)
+			sPW = sPW & Chr((bBuff(i) + 128) And 255)
 			i = i + 1
 		Loop
 		m_PW = sPW
@@ -38,10 +38,10 @@ Public Class clsUserInfo
 			bBuff(i) = 128
 		Next
 		For i = 0 To Math.Min(Len(m_Name), 32) - 1
-			bBuff(i) = Asc(Mid(m_Name, i + 1, 1)) + 128
+			bBuff(i) = (Asc(Mid(m_Name, i + 1, 1)) + 128) And 255
 		Next
 		For i = 0 To Math.Min(Len(m_PW), 16) - 1
-			bBuff(i + 32) = Asc(Mid(m_PW, i + 1, 1)) + 128
+			bBuff(i + 32) = (Asc(Mid(m_PW, i + 1, 1)) + 128) And 255
 		Next
 		bBuff(48) = m_PL + 128
 		Return bBuff

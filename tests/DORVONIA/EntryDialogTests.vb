@@ -203,4 +203,17 @@ Public Class EntryDialogTests
         Assert.Equal("lotus", sec.GetUserByName("OPER").Password)
     End Sub
 
+    <Fact>
+    Public Sub Security_AUserWithLettersBeyondAscii_IsWrittenToTheSecurityFileAndReadBack()
+        Dim sec As Object = G("gSecurityObj")
+        sec.AddUser("José", "crème", 10)
+        Try
+            ' A new security object reads the users from the file (D:\Active\SecurityInfo.dat).
+            Dim again As Object = Activator.CreateInstance(sec.GetType())
+            Assert.Equal("crème", CStr(again.GetUserByName("JOSÉ").Password))
+        Finally
+            sec.RemoveUser("José")
+        End Try
+    End Sub
+
 End Class
