@@ -73,11 +73,13 @@ Partial Public Class frmTabSetup
             End If
             FileCopy(ToSoft, FromSoft)
         Catch ex As Exception
-            ' The copy failed: the program goes on as before, its bus still running.
+            ' The copy failed: what was copied is removed, as the UPDATE folder alone makes the updater
+            ' install it, and the program goes on as before, its bus still running.
             frmWait.Close()
             frmWait = Nothing
             MainForm.Timer1.Enabled = True
             Me.Timer1.Enabled = True
+            If Directory.Exists("D:\UPDATE\") Then Directory.Delete("D:\UPDATE\", True)
             MsgBox(ex.Message, 0 + 16, "ERROR:Setup-Update")
             Exit Sub
         End Try

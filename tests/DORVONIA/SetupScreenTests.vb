@@ -165,8 +165,8 @@ Public Class SetupScreenTests
     <Fact>
     Public Sub AnUpdateThatCannotBeCopied_LeavesTheBusRunningAndNoWaitScreen()
         P.Drives.Put("E:\UPDATE_V9\DRIVE_C\DORVONIA\NEW.TXT", "new")
-        ' A file named UPDATE stands on D:\ where the update's folder is to be made: the copy fails.
-        P.Drives.Put("D:\UPDATE")
+        ' A file named DRIVE_C stands in D:\UPDATE where the update's folder DRIVE_C is to be made: the copy fails.
+        P.Drives.Put("D:\UPDATE\DRIVE_C")
         Try
             Click("tabRegional", "cmdRefresh", Nothing)
             P.Main.Invoke(Sub() CType(Find(P.Setup, "lstUpdateFiles"), ListBox).SelectedItem = "E:\UPDATE_V9")
@@ -176,9 +176,10 @@ Public Class SetupScreenTests
             Dim bus As clsB310ControlBus = P.Bus()
             Assert.False(bus.PauseBusCommThread)
             Assert.True(SpinWait.SpinUntil(Function() bus.CommThreadStatus, 5000), "the bus stopped")
+            Assert.False(Directory.Exists(P.Drives.Real("D:\UPDATE")), "the half-copied update is left to be installed")
         Finally
             Directory.Delete(P.Drives.Real("E:\"), True)
-            File.Delete(P.Drives.Real("D:\UPDATE"))
+            If Directory.Exists(P.Drives.Real("D:\UPDATE")) Then Directory.Delete(P.Drives.Real("D:\UPDATE"), True)
         End Try
     End Sub
 
