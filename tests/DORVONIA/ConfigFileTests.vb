@@ -259,6 +259,12 @@ Public Class ConfigFileTests
         Dim def As String = File.ReadAllText(Program.DefFile())
         Dim at As Integer = def.IndexOf("TotalFlowRate=0", def.IndexOf("[01]"))
         Fx.Drives.Put("D:\Active\CONTROL2.CFG", def)
+        ' Units 1 to 3 hold no loops but this one, whatever an earlier start in this process left.
+        For m As Integer = 0 To 31
+            Loops(1, m) = Nothing
+            Loops(2, m) = Nothing
+            Loops(3, m) = Nothing
+        Next
         Loops(2, 1) = CType(GetGlobal("objControlBus"), clsB310ControlBus).Controllers(2).Loops(1)
         Loops(2, 1).PumpTotalFlowRate = 12.5
         SetGlobal("dLastTotalUpdate", #1/1/2000#)
