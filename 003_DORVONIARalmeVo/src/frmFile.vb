@@ -333,6 +333,8 @@ Public Class frmFile
 
         Try
 
+            ' Clearing the list for another drive leaves no entry selected (-1): nothing to copy.
+            If lstFilename.SelectedIndex < 0 Then Exit Sub
             txtFilename.Text = CStr(lstFilename.Items(lstFilename.SelectedIndex))
 
         Catch ex As Exception
