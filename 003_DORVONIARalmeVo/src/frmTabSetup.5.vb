@@ -239,6 +239,9 @@ Partial Public Class frmTabSetup
 
 
         Catch e As Exception
+            ' The backup stopped partway: its progress box goes and the operator is told why.
+            If Not frmMsg Is Nothing Then frmMsg.Close()
+            MsgBox(e.Message, 0 + 16, "System Backup")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, e.Message & e.StackTrace)
         Finally
 
@@ -431,6 +434,9 @@ Partial Public Class frmTabSetup
             ChangeUnitUpdate(miUnitNumber)
 
         Catch ex As Exception
+            ' The defaults could not be loaded: the main screen's polling goes on and the operator is told why.
+            MainForm.Timer1.Enabled = True
+            MsgBox(ex.Message, 0 + 16, "Load Factory Defaults")
             If Not EvLogger Is Nothing Then EvLogger.LogEvent(clsQUAVOVEXEventLogger.LogType.ERR, clsQUAVOVEXEventLogger.LogTargets.FILE Or clsQUAVOVEXEventLogger.LogTargets.Console, ex.Message & ex.StackTrace)
         Finally
 

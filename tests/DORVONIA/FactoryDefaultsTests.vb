@@ -79,6 +79,19 @@ Public Class FactoryDefaultsTests
     End Sub
 
     <Fact>
+    Public Sub LoadDefaultThatCannotBeRead_KeepsTheMainScreenPolling()
+        Dim def As String = P.Drives.Real("C:\DORVONIA\Locked\BF510CONTROL.DEF")
+        Dim timer As System.Windows.Forms.Timer = CType(GetType(frmMain).GetProperty("Timer1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(P.Main), System.Windows.Forms.Timer)
+        File.Move(def, def & ".away")
+        Try
+            OnSetup("Yes", Sub(s) Press(s, "tabRecipe", "cmdFactory"))
+            Assert.True(CBool(P.Main.Invoke(Function() timer.Enabled)), "the main screen's timer stays off")
+        Finally
+            File.Move(def & ".away", def)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub HardwareListsShowTheUnitsModulesWhoseCountsGrowAndClear()
         Dim m As clsB310HdwModule = P.Bus().Controllers(0).HdwModules(0)
         Assert.True(B310Bench.WaitFor(Function() m.GoodCount > 2, 10), "good count " & m.GoodCount)

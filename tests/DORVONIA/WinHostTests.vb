@@ -72,6 +72,19 @@ Public Class WinHostTests
         End Using
     End Sub
 
+    ''' <summary>A backup that cannot be copied (the panel's recipe folder is gone): the operator is told why and its window goes.</summary>
+    <Fact>
+    Public Sub UsbBackup_ThatCannotBeCopied_SaysWhyAndClosesItsWindow()
+        Using d As New WinDrives(), bench As New B310Bench()
+            Seed(d.Root)
+            Directory.Delete(d.Real("D:\RECIPES"), True)
+            Directory.CreateDirectory(d.Real("E:\"))
+            Dim out As String = RunJob("BackupJob", bench)
+            Assert.Contains("dialog: System Backup: ", out)
+            Assert.DoesNotContain("Saving Backup Files", out.Split({vbLf}, StringSplitOptions.None).Single(Function(l) l.StartsWith("windows: ")))
+        End Using
+    End Sub
+
     ''' <summary>
     ''' A first boot (no D:\ACTIVE\TSCalDone.txt): the loader's prompt shows its texts in the program's language, a
     ''' touch starts the calibration tool (through the WMI stand-in's USB device list: no TouchKit here, so ELO's),
