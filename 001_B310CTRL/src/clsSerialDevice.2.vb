@@ -329,8 +329,6 @@ Public Class clsSerialDevice
                     Else
                         miCharSpace = 20
                     End If
-                Else
-                    miCharSpace = 20
                 End If
 
                 iPos = InStr(sCommParamsStr, vbCr)

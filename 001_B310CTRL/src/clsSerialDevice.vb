@@ -343,8 +343,6 @@ Public Class clsSerialDevice
                     Else
                         miCharSpace = 20                                            'Default
                     End If
-                Else
-                    miCharSpace = 20                                                'Default
                 End If
                 'Location a CR in remaining comm section and extract the line.
                 intCommaLoc = InStr(strCommSection, vbCr)

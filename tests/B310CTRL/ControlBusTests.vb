@@ -222,6 +222,29 @@ Public Class ControlBusTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SerialProbeLoop_CharSpaceZeroBeforeAnotherCommLine_SendsTheRequestWhole()
+        Dim lp As clsB310Loop = Ctrl.Loops(14)
+        Dim far As String = Fx.PtyPair(29)
+        Dim dcf As String = Path.Combine(Fx.Bench.Folder, "CharSpace0.dcf")
+        Dim shipped As String = File.ReadAllText(DataFile("ProbeAscii.dcf"))
+        File.WriteAllText(dcf, "[Comm Parameters]" & vbLf & "CharSpace=0" & vbLf & "CommSettings=9600,8,1,N" & vbLf & shipped.Substring(shipped.IndexOf("[Driver]")))
+        Using fs As New FileStream(far, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
+            Try
+                lp.PWMPeriod = 29
+                lp.AssignInputDev(0, -1, clsB310Loop.InType.SER)
+                lp.SerialConfigFile = dcf
+                ' Without spacing the request "PV?" CR is written at once; 20 ms spacing sends it a byte at a time.
+                Dim buf(15) As Byte
+                Dim reading As Task(Of Integer) = fs.ReadAsync(buf, 0, buf.Length)
+                Assert.True(reading.Wait(10000), "no request")
+                Assert.Equal(4, reading.Result)
+            Finally
+                lp.SerialConfigFile = ""
+            End Try
+        End Using
+    End Sub
+
     Private Shared Sub ReadAll(ByVal s As Stream, ByVal buf() As Byte)
         Dim got As Integer = 0
         While got < buf.Length
