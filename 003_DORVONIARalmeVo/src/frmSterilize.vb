@@ -471,7 +471,7 @@ Partial Public Class frmSterilize
         fNum.SetExistingValue(RM.Rs("HEATB"), txtHeatB.Text)
         ' Heat B must lie strictly between growth and sterilize temperatures. With growth 37.0 and
         ' sterilize 121.0 the range is 37.1 to 120.9.
-        fNum.SetLimits(goLoops(0, 1).SetPoint + 0.1, msSterTemp - 0.1)
+        fNum.SetLimits(goLoops(miUnit, 1).SetPoint + 0.1, msSterTemp - 0.1)
         fNum.ShowDialog()
         fNum.Dispose()
 
@@ -536,7 +536,7 @@ Partial Public Class frmSterilize
         fNum.SetExistingValue(RM.Rs("COOLB"), txtCoolB.Text)
         ' Cool B needs at least 1 degree above growth. With growth 37.0 and sterilize 121.0 the
         ' range is 38.0 to 120.9.
-        fNum.SetLimits(goLoops(0, 1).SetPoint + 1, msSterTemp - 0.1)
+        fNum.SetLimits(goLoops(miUnit, 1).SetPoint + 1, msSterTemp - 0.1)
         fNum.ShowDialog()
         fNum.Dispose()
 
@@ -617,18 +617,18 @@ Partial Public Class frmSterilize
             If iHold = 1 Then
                 cmdAbort.BackColor = Color.Gainsboro
                 cmdStart.BackColor = Color.MediumBlue
-                lblETime.Text = CStr(objController(0).LastSterCycleSeconds \ 60) & ":" & Format$(objController(0).LastSterCycleSeconds Mod 60, "00")
+                lblETime.Text = CStr(objController(miUnit).LastSterCycleSeconds \ 60) & ":" & Format$(objController(miUnit).LastSterCycleSeconds Mod 60, "00")
             Else
                 cmdAbort.BackColor = Color.MediumBlue
                 cmdStart.BackColor = Color.Gainsboro
                 ' CDate(Nothing) is DateTime.MinValue, meaning no start time has been recorded
                 ' yet.
-                If objController(0).SterilizeStartTime <> CDate(Nothing) Then
-                    iElapsed = DateDiff(DateInterval.Second, objController(0).SterilizeStartTime, Now())
+                If objController(miUnit).SterilizeStartTime <> CDate(Nothing) Then
+                    iElapsed = DateDiff(DateInterval.Second, objController(miUnit).SterilizeStartTime, Now())
                     lblETime.Text = CStr(iElapsed \ 60) & ":" & Format$(iElapsed Mod 60, "00")
                     ' Storing the running total lets the idle display keep showing the final cycle
                     ' length.
-                    objController(0).LastSterCycleSeconds = iElapsed
+                    objController(miUnit).LastSterCycleSeconds = iElapsed
                 End If
             End If
 
@@ -742,7 +742,7 @@ Partial Public Class frmSterilize
 
             ' Required: growth < Heat B < sterilize, and Cool B < sterilize. Cool B below growth +
             ' 1 only warns.
-            If msHeatBTemp <= goLoops(0, 1).SetPoint Then
+            If msHeatBTemp <= goLoops(miUnit, 1).SetPoint Then
                 MsgBox("Heat B Temperature must be greater than the Growth temperature setpoint.", , "Sterilize Parameter Error")
 
                 Exit Sub
@@ -752,7 +752,7 @@ Partial Public Class frmSterilize
             ElseIf msCoolBTemp >= msSterTemp Then
                 MsgBox("Cool B Temperature must be less than the Sterilize Temperature.", , "Sterilize Parameter Error")
                 Exit Sub
-            ElseIf msCoolBTemp < goLoops(0, 1).SetPoint + 1 Then
+            ElseIf msCoolBTemp < goLoops(miUnit, 1).SetPoint + 1 Then
                 ' 260 is YesNo (4) plus second-button default (256), so Enter answers No.
                 Result = MsgBox("The Cool B Temperature should be at least one Degree above the Growth temperature setpoint.  Are you sure you want to continue?", 260, "Sterilize Parameter Error")
                 If Result = MsgBoxResult.No Then Exit Sub
@@ -765,7 +765,7 @@ Partial Public Class frmSterilize
             ' recorded after Start so elapsed time counts from there.
             If UCase$(SeqCtrlr.Phase(i).TrigMode) = "START" Then
                 SeqCtrlr.Start()
-                objController(0).SterilizeStartTime = Now()
+                objController(miUnit).SterilizeStartTime = Now()
             Else
                 MsgBox("Sterilize cannot be started from the current phase.")
                 Exit Sub
@@ -788,16 +788,16 @@ Partial Public Class frmSterilize
         Dim Low, High As Double
 
         Try
-            Low = goLoops(0, 1).SPLowLimit
-            High = goLoops(0, 1).SPHighLimit
+            Low = goLoops(miUnit, 1).SPLowLimit
+            High = goLoops(miUnit, 1).SPHighLimit
 
             fNum = New frmInNumber
             fNum.Visible = False
 
             fNum.SetMasterCtl(txtGrowthSP)
-            fNum.SetUnitLoop(0, 1)
+            fNum.SetUnitLoop(miUnit, 1)
             fNum.IsPump(False)
-            ' Item 0 and loop (0, 1) pass the growth setpoint to the dialog; the limits are that
+            ' Item 0 and loop (miUnit, 1) pass the growth setpoint to the dialog; the limits are that
             ' loop's own setpoint limits.
             fNum.SetExistingValue(RM.Rs("SP") & " Deg C", txtGrowthSP.Text)
             fNum.SetChangeItem(0)

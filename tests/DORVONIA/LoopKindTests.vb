@@ -6,17 +6,24 @@ Imports SequenceController
 
 ''' <summary>
 ''' Jobs that test loop kinds, on the loops of the shipped BF510 configuration: the main window started against the
-''' B310 stand-in on drives seeded from the shipped data (as the setup screen's tests start it), its screens opened
-''' with the main window's buttons on its UI thread. A main window ends its process when it closes: these run in a
-''' test process of their own.
+''' B310 stand-in on drives seeded from the shipped data (as the setup screen's tests start it, here with two units),
+''' its screens opened with the main window's buttons on its UI thread. A main window ends its process when it closes:
+''' these run in a test process of their own.
 ''' </summary>
 <Collection("B310 stand-in")>
 Public Class LoopKindTests
-    Implements IClassFixture(Of SetupScreenTests.Program)
+    Implements IClassFixture(Of LoopKindTests.TwoUnits)
+
+    Public Class TwoUnits
+        Inherits SetupScreenTests.Program
+        Public Sub New()
+            MyBase.New(2)
+        End Sub
+    End Class
 
     Private ReadOnly P As SetupScreenTests.Program
 
-    Public Sub New(ByVal Fixture As SetupScreenTests.Program)
+    Public Sub New(ByVal Fixture As TwoUnits)
         P = Fixture
     End Sub
 
@@ -99,6 +106,28 @@ Public Class LoopKindTests
         Finally
             temp.SetPoint = 37
             seq.Abort()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Sterilize_GrowthSetpointOnUnit2sScreen_ChangesUnit2sTempLoop()
+        Dim loops As clsB310Loop(,) = CType(Globals("goLoops"), clsB310Loop(,))
+        Dim S As New Screens(P)
+        ' The second unit's button shows once the bus has found that unit.
+        Assert.True(B310Bench.WaitFor(Function() CBool(P.Main.Invoke(Function() Find(Of Button)(P.Main, "btnUnit2").Visible)), 60))
+        OnUI(Of Form)(Sub() Find(Of Button)(P.Main, "btnUnit2").PerformClick())
+        Try
+            Dim ster As frmSterilize = OnUI(Of frmSterilize)(Sub() Find(Of Button)(P.Main, "btnSteril").PerformClick())
+            S.TypeOn(Find(Of TextBox)(ster, "txtGrowthSP"), "38")
+            Assert.Equal(38.0F, loops(1, 1).SetPoint)
+            Assert.Equal(37.0F, loops(0, 1).SetPoint)
+        Finally
+            loops(0, 1).SetPoint = 37
+            loops(1, 1).SetPoint = 37
+            OnUI(Of Form)(Sub()
+                              Find(Of Button)(P.Main, "btnMain").PerformClick()
+                              Find(Of Button)(P.Main, "btnUnit1").PerformClick()
+                          End Sub)
         End Try
     End Sub
 

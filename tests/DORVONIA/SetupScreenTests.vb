@@ -23,8 +23,13 @@ Public Class SetupScreenTests
         Public Failed As Exception
 
         Public Sub New()
+            Me.New(1)
+        End Sub
+
+        ''' <summary>The main window of a system of Units units.</summary>
+        Protected Sub New(ByVal Units As Integer)
             Seed(Drives.Root)
-            Bench = New B310Bench(1, 2)
+            Bench = New B310Bench(Units, 2)
             Dim ready As New ManualResetEvent(False)
             Dim ui As New Thread(Sub()
                                      Environment.CurrentDirectory = Bench.Folder
