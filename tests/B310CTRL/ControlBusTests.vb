@@ -159,13 +159,8 @@ Public Class ControlBusTests
         Fx.StartProbe(Fx.PtyPair(25), "ascii value=7.25")
         Fx.StartProbe(Fx.PtyPair(26), "modbus value=3.5")
         Try
-            ' as the add-loop dialog stores a serial input: the port in PWMPeriod, the parameter index in InputModule
-            asciiLoop.PWMPeriod = 25
-            asciiLoop.AssignInputDev(0, -1, clsB310Loop.InType.SER)
-            asciiLoop.SerialConfigFile = DataFile("ProbeAscii.dcf")
-            modbusLoop.PWMPeriod = 26
-            modbusLoop.AssignInputDev(0, -1, clsB310Loop.InType.SER)
-            modbusLoop.SerialConfigFile = DataFile("ProbeModbus.dcf")
+            SerialInput(asciiLoop, 25, DataFile("ProbeAscii.dcf"))
+            SerialInput(modbusLoop, 26, DataFile("ProbeModbus.dcf"))
             Assert.True(B310Bench.WaitFor(Function() Math.Abs(asciiLoop.CurrValue - 7.25) < 0.1, 20), "ASCII " & asciiLoop.CurrValue)
             Assert.True(B310Bench.WaitFor(Function() Math.Abs(modbusLoop.CurrValue - 3.5) < 0.1, 20), "Modbus " & modbusLoop.CurrValue)
             Assert.False(asciiLoop.SerialDriverStatus Or modbusLoop.SerialDriverStatus)
@@ -180,9 +175,7 @@ Public Class ControlBusTests
         Dim lp As clsB310Loop = Ctrl.Loops(12)
         Dim far As String = Fx.PtyPair(27)
         Try
-            lp.PWMPeriod = 27
-            lp.AssignInputDev(0, -1, clsB310Loop.InType.SER)
-            lp.SerialConfigFile = DataFile("ProbeModbus.dcf")
+            SerialInput(lp, 27, DataFile("ProbeModbus.dcf"))
             ' Nothing answers yet: the polls time out and the loop reports its driver fault.
             Assert.True(B310Bench.WaitFor(Function() lp.SerialDriverStatus, 20), "no fault without a probe")
             Fx.StartProbe(far, "modbus value=4.5")
@@ -208,9 +201,7 @@ Public Class ControlBusTests
                                      End If
                                  End Sub)
         Try
-            lp.PWMPeriod = 28
-            lp.AssignInputDev(0, -1, clsB310Loop.InType.SER)
-            lp.SerialConfigFile = DataFile("ProbeAscii.dcf")
+            SerialInput(lp, 28, DataFile("ProbeAscii.dcf"))
             Assert.True(B310Bench.WaitFor(Function() Math.Abs(lp.CurrValue - 6.5) < 0.1, 20), "ASCII " & lp.CurrValue)
             ' While another client holds the port, no request goes out: after three cycles without a reading the loop reports its driver fault.
             holder.Start()
@@ -231,9 +222,7 @@ Public Class ControlBusTests
         File.WriteAllText(dcf, "[Comm Parameters]" & vbLf & "CharSpace=0" & vbLf & "CommSettings=9600,8,1,N" & vbLf & shipped.Substring(shipped.IndexOf("[Driver]")))
         Using fs As New FileStream(far, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
             Try
-                lp.PWMPeriod = 29
-                lp.AssignInputDev(0, -1, clsB310Loop.InType.SER)
-                lp.SerialConfigFile = dcf
+                SerialInput(lp, 29, dcf)
                 ' Without spacing the request "PV?" CR is written at once; 20 ms spacing sends it a byte at a time.
                 Dim buf(15) As Byte
                 Dim reading As Task(Of Integer) = fs.ReadAsync(buf, 0, buf.Length)
@@ -252,6 +241,13 @@ Public Class ControlBusTests
             If n <= 0 Then Exit While
             got += n
         End While
+    End Sub
+
+    ''' <summary>Makes the loop a serial input as the add-loop dialog stores one: the port in PWMPeriod, the parameter index in InputModule.</summary>
+    Private Shared Sub SerialInput(ByVal Lp As clsB310Loop, ByVal Port As Integer, ByVal Dcf As String)
+        Lp.PWMPeriod = Port
+        Lp.AssignInputDev(0, -1, clsB310Loop.InType.SER)
+        Lp.SerialConfigFile = Dcf
     End Sub
 
     Private Shared Function DataFile(ByVal Name As String, <CallerFilePath> Optional ByVal Here As String = "") As String
